@@ -1,0 +1,51 @@
+Partial Class Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CustomSoccerCouponMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem104 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem151 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem88 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem102 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem140 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem141 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem142 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FilterCouponMarketsByTime As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem85 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CouponMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem99 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem127 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TurftraxMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem167 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem69 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem110 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem168 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents refreshBetsLogMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem124 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TennisScoresMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem57 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem157 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem161 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem49 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem138 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem50 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem68 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem72 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MirrorBetsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem76 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem81 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem165 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem166 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents excelLinkMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem78 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents excelLogMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents triggerBettingMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem47 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem73 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem109 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem14 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AutoBetMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

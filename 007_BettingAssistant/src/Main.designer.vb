@@ -1,0 +1,51 @@
+Partial Class Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuItem160 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem136 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem153 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem25 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem56 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem91 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem105 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem17 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem103 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem18 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem154 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem77 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem137 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem155 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem79 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem143 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem87 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem125 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem126 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem129 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem144 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem145 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem146 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem156 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem111 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem86 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HistoricalDataMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem128 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem15 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents autoSelectMarketMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem29 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem59 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem30 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents hideSelecMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem51 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem148 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem149 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem52 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem150 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem101 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem100 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem53 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem94 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem95 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem96 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem97 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem98 As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' My Input Box
+''' </summary>
+Public Class MyInputBox
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class betfairTabPage
+    Inherits TabPage
+
+End Class

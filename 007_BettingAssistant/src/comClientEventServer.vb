@@ -1,0 +1,60 @@
+Imports System.IO.Pipes
+Imports System.Threading
+
+
+Public Class ComClientEventServer
+#Region "Globals"
+    Private outClientConnected As Boolean
+    Private threadId As Integer
+    Private pipeName As String
+
+
+#End Region
+
+    Public Sub New(newAPIServer As Boolean)
+        If newAPIServer Then
+            Select Case 1
+                Case 1
+                    pipeName = String.Format("raldador_api_events_server_{0}", My.Settings.comPort)
+                Case 2
+                    pipeName = String.Format("raldador_betdaq_api_events_server_{0}", My.Settings.comPort)
+
+            End Select
+        Else
+            Select Case 1
+                Case 1
+                    pipeName = String.Format("raldador_com_events_server_{0}", My.Settings.comPort)
+                Case 2
+                    pipeName = String.Format("raldador_betdaq_com_events_server_{0}", My.Settings.comPort)
+            End Select
+
+        End If
+
+        startOutPipeListen(newAPIServer)
+    End Sub
+
+    Private Sub outPipeListen(newAPIServer As Boolean)
+        Dim thrName = Threading.Thread.CurrentThread.Name
+        Try
+            Dim outPipeServer = New NamedPipeServerStream(pipeName, PipeDirection.Out, 200)
+            logDiagnostic(Nothing, String.Format("Waiting for client connection to {0} on thread:{1}", pipeName, thrName))
+            outPipeServer.WaitForConnection()
+            outClientConnected = True
+            startOutPipeListen(newAPIServer)
+            Dim ip = New comClientEventServerClient(newAPIServer)
+            logDiagnostic(Nothing, String.Format("Client connected to {0} on thread:{1}", pipeName, thrName))
+            ip.handleOutPipeClient(outPipeServer, newAPIServer)
+        Catch e As Exception
+            logDiagnostic(Nothing, e.ToString)
+        End Try
+
+    End Sub
+
+    Private Sub startOutPipeListen(newAPIServer As Boolean)
+        Dim t = New Thread(AddressOf outPipeListen) With {.IsBackground = True}
+        threadId += 1
+        t.Name = String.Format("outPipeListen{0}", threadId)
+        t.Start(newAPIServer)
+    End Sub
+
+End Class
