@@ -575,7 +575,7 @@ Public Class BetfairAPI
                 count += 1
                 ReDim Preserve bets(count)
 
-                bets(count) = New SettledBet With {
+                bets(count) = New BetDetail With {
                     .betType = newBet.Item("type"),
                     .handicap = newBet.Item("handicap"),
                     .marketId = cmd.Item("marketId"),
@@ -596,7 +596,7 @@ Public Class BetfairAPI
         If count = -1 Then
             ReDim Preserve bets(0)
 
-            bets(0) = New SettledBet
+            bets(0) = New BetDetail
         End If
         RaiseEvent marketSettled(bets)
 
@@ -619,7 +619,7 @@ Public Class BetfairAPI
                 count += 1
                 ReDim Preserve bets(count)
 
-                bets(count) = New CancelledBet With {
+                bets(count) = New BetDetail With {
                     .betType = newBet.Item("betType"),
                     .handicap = newBet.Item("handicap"),
                     .marketId = newBet.Item("marketId"),
@@ -638,7 +638,7 @@ Public Class BetfairAPI
         If count = -1 Then
             ReDim Preserve bets(0)
 
-            bets(0) = New CancelledBet
+            bets(0) = New BetDetail
         End If
         RaiseEvent betsCancelled(bets, tabIndex)
 
@@ -680,7 +680,7 @@ Public Class BetfairAPI
 
                     ' Record fields are "~"-separated: selection, ref, date, type, stake, odds,
                     ' matched flag ("M" means matched), selectionId, subMarket, marketId.
-                    objBets(objBetCount) = New Bet With {
+                    objBets(objBetCount) = New BetDetail With {
                         .betDate = a(2),
                         .betType = a(3),
                         .marketId = CInt(a(9)),
@@ -1395,7 +1395,7 @@ Public Class BetfairAPI
                 For i = 0 To a.Length - 2
 
                     b = Split(a(i), "~")
-                    bets(i) = New Bet
+                    bets(i) = New BetDetail
 
                     bets(i).selection = b(0)
                     bets(i).ref = b(1)

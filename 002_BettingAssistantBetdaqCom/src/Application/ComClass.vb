@@ -748,7 +748,7 @@ nextSel:
                 Dim betList(bets.Length - 2) As Object
                 For i As Integer = 0 To bets.Length - 2
                     unit = Split(bets(i), "~")
-                    betList(i) = New Bet
+                    betList(i) = New BetDetail
                     betList(i).selection = unit(0)
                     betList(i).ref = unit(1)
                     betList(i).betDate = unit(2)
@@ -1487,7 +1487,7 @@ nextSel:
                     index += 1
                     ReDim Preserve betList(index)
                     bet = Split(betStr, "~")
-                    betList(index) = New Bet With {
+                    betList(index) = New BetDetail With {
                         .betDate = bet(2),
                         .betType = bet(3),
                         .marketId = CInt(bet(9)),

@@ -1,0 +1,72 @@
+Imports Xunit
+
+''' <summary>
+''' The COM-style clients of parts 002, 004 and 005 against a test playing the program's side of
+''' their automation pipe. The clients are left open: each closes only when the program's events
+''' pipe tells it to.
+''' </summary>
+Public Class AutomationPipeClientTests
+
+    Private Const betRecord As String = "1001|2.5|EXECUTABLE|BACK|NORMAL||4|2.6|6|10|42|Horse A|-1.5|77|0"
+
+    <Fact>
+    Public Sub PipeRequestClientSendsFunctionRequestAndReturnsDecodedReply()
+        Using server As New PipeTestServer("raldador_api_server_8000", Function(line) "{""result"":""OK"",""balance"":10.5}")
+            Dim client As New BA_COM_Betfair.PipeRequestClient(1)
+            Dim reply = client.callAPIFunction("getBalance", 3, "x", Nothing)
+
+            Assert.Equal("OK", reply("result"))
+            Assert.Equal(10.5, reply("balance"))
+            Assert.Equal("{""FunctionName"":""getBalance"",""Arguments"":[3,""x""]}", server.Requests.Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PipeRequestClientGivesUnknownErrorForReplyWithoutResult()
+        Using server As New PipeTestServer("raldador_api_server_8000", Function(line) "{""balance"":10.5}")
+            Dim client As New BA_COM_Betfair.PipeRequestClient(1)
+            Dim reply = client.callAPIFunction("getBalance")
+
+            Assert.Equal("UNKNOWN_ERROR", reply("result"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OlderBetfairApiReadsBetStatusRecordsIntoBetDetails()
+        Using server As New PipeTestServer("raldador_api_server_8000",
+                                           Function(line) If(line.Contains("getBetStatus"), "{""bets"":""" & betRecord & """}", "{""result"":true}"))
+            Dim api As New BettingAssistantCom.Application.BetfairAPI()
+
+            Dim bets = api.getBetStatus(New String() {"1001"})
+
+            Dim bet = Assert.IsType(Of BA_COM_Betfair.BetDetail)(Assert.Single(bets))
+            assertBetRecord(bet)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BetdaqComClassReadsBetReplyIntoBetDetail()
+        Using server As New PipeTestServer("raldador_betdaq_com_server_9000", Function(line) "{""result"":""" & betRecord & """}")
+            Dim api As New BettingAssistantBetdaqCom.Application.ComClass()
+
+            Dim bet = Assert.IsType(Of BA_COM_Betfair.BetDetail)(api.getBet("1001"))
+
+            assertBetRecord(bet)
+            Assert.Contains("""getBet""", server.Requests.Last())
+        End Using
+    End Sub
+
+    Private Shared Sub assertBetRecord(ByVal bet As BA_COM_Betfair.BetDetail)
+        Assert.Equal("1001", bet.ref)
+        Assert.Equal(2.5, bet.avgPrice)
+        Assert.Equal("EXECUTABLE", bet.betStatus)
+        Assert.Equal("BACK", bet.betType)
+        Assert.Equal("NORMAL", bet.betCategoryType)
+        Assert.Equal(4.0, bet.matchedSize)
+        Assert.Equal(10.0, bet.requestedSize)
+        Assert.Equal(42, bet.selectionId)
+        Assert.Equal("Horse A", bet.selectionName)
+        Assert.Equal(-1.5, bet.profitAndLoss)
+        Assert.Equal(77, bet.marketId)
+    End Sub
+End Class
