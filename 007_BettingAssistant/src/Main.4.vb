@@ -32,7 +32,7 @@ Partial Public Class Main
 
     Private WithEvents globalKeyEvents As New ApplicationLevelKeyboardEvents
 
-    Private raldador As New Global.Betting_Assistant.raldador.Service1
+    Private raldador As New Global.BA_Launcher.raldador.Service1
     Private autoUserId As String = ""
     Private autoPassword As String = ""
     Private autoProfile As String = ""

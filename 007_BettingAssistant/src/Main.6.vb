@@ -11,12 +11,6 @@ Imports TimeZoneConverter
 Partial Public Class Main
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Gives the handle of the window under a screen point, so keys can act on the ladder or grid
-    ''' under the mouse.
-    ''' </summary>
-    Private Declare Ansi Function WindowFromPoint Lib "user32.dll" (ByVal pt As POINTSTRUC) As IntPtr
-
     Private Sub globalKeyEvents_keyDown(keyCode As Integer, keyChar As String, shiftDown As Boolean, ctrlDown As Boolean, altIsDown As Boolean) Handles globalKeyEvents.keyDown
         'get the mouse location
         Dim mouseX As Integer = MousePosition.X
@@ -101,7 +95,7 @@ Partial Public Class Main
                 End If
                 ' F3 cancels on the ladder popup under the cursor when there is one. Otherwise it
                 ' cancels on the selected coupon or main tab.
-                Dim myPointStruc As New POINTSTRUC
+                Dim myPointStruc As New betfairTabPage.POINTSTRUC
                 myPointStruc.x = System.Windows.Forms.Cursor.Position.X
                 myPointStruc.y = System.Windows.Forms.Cursor.Position.Y
                 Dim windowPtr As IntPtr = WindowFromPoint(myPointStruc)
@@ -154,7 +148,7 @@ Partial Public Class Main
                 thisTab = TabControl1.SelectedTab
                 'process hot key
                 'get the control under the mouse
-                Dim myPointStruc As New POINTSTRUC
+                Dim myPointStruc As New betfairTabPage.POINTSTRUC
                 myPointStruc.x = System.Windows.Forms.Cursor.Position.X
                 myPointStruc.y = System.Windows.Forms.Cursor.Position.Y
                 Dim windowPtr As IntPtr = WindowFromPoint(myPointStruc)

@@ -57,7 +57,7 @@ Partial Public Class Main
     ''' here. Its field layout has to match the native POINT (two 32-bit integers) or the lookup
     ''' hits the wrong window.
     ''' </summary>
-    Private Declare Function WindowFromPoint Lib "user32.dll" (ByVal pt As POINTSTRUC) As IntPtr
+    Private Declare Function WindowFromPoint Lib "user32.dll" (ByVal pt As betfairTabPage.POINTSTRUC) As IntPtr
     Private Declare Auto Function ShowWindow Lib "user32.dll" (ByVal handle As IntPtr, ByVal hideType As ShowWindowType) As Int32
     Private Declare Auto Function SetForegroundWindow Lib "user32.dll" (ByVal handle As IntPtr) As Boolean
     ''' <summary>

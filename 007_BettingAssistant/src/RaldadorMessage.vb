@@ -5,7 +5,7 @@
 Public Class RaldadorMessage
     Inherits System.Windows.Forms.ToolStripMenuItem
     Private WithEvents updateTimer As New System.Timers.Timer
-    Private raldador As New Betting_Assistant.raldador.Service1
+    Private raldador As New Global.BA_Launcher.raldador.Service1
     Private id As Long = -1
     Private message As String
     Private subject As String

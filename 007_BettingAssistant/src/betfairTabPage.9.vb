@@ -1,9 +1,6 @@
 Partial Class betfairTabPage
     Inherits TabPage
 
-    Public Property cashoutAvailable As Boolean
-    Public Property autoCashoutLevel As Decimal
-
     Private Sub createGridControls(r As Integer)
 
         Try

@@ -5,7 +5,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property customColBetType22() As Byte
             Get
@@ -18,7 +18,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property customColBetType23() As Byte
             Get
@@ -31,7 +31,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property customColBetType24() As Byte
             Get
@@ -44,7 +44,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds7() As Decimal
             Get
@@ -57,7 +57,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake7() As Decimal
             Get
@@ -70,7 +70,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake8() As Decimal
             Get
@@ -83,7 +83,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake9() As Decimal
             Get
@@ -96,7 +96,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake10() As Decimal
             Get
@@ -109,7 +109,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake11() As Decimal
             Get
@@ -122,7 +122,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake12() As Decimal
             Get
@@ -135,7 +135,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake13() As Decimal
             Get
@@ -148,7 +148,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake14() As Decimal
             Get
@@ -161,7 +161,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake15() As Decimal
             Get
@@ -174,7 +174,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake16() As Decimal
             Get
@@ -187,7 +187,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake17() As Decimal
             Get
@@ -200,7 +200,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake18() As Decimal
             Get
@@ -213,7 +213,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake19() As Decimal
             Get
@@ -226,7 +226,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake20() As Decimal
             Get
@@ -239,7 +239,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake21() As Decimal
             Get
@@ -252,7 +252,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake22() As Decimal
             Get
@@ -265,7 +265,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake23() As Decimal
             Get
@@ -278,7 +278,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("2")>  _
         Public Property customColStake24() As Decimal
             Get
@@ -291,7 +291,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled7() As Boolean
             Get
@@ -304,7 +304,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled8() As Boolean
             Get
@@ -317,7 +317,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled9() As Boolean
             Get
@@ -330,7 +330,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled10() As Boolean
             Get
@@ -343,7 +343,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled11() As Boolean
             Get
@@ -356,7 +356,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled12() As Boolean
             Get
@@ -369,7 +369,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled13() As Boolean
             Get
@@ -382,7 +382,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled14() As Boolean
             Get
@@ -395,7 +395,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled15() As Boolean
             Get
@@ -408,7 +408,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled16() As Boolean
             Get
@@ -421,7 +421,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled17() As Boolean
             Get
@@ -434,7 +434,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled18() As Boolean
             Get
@@ -447,7 +447,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled19() As Boolean
             Get
@@ -460,7 +460,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled20() As Boolean
             Get
@@ -473,7 +473,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled21() As Boolean
             Get
@@ -486,7 +486,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled22() As Boolean
             Get
@@ -499,7 +499,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled23() As Boolean
             Get
@@ -512,7 +512,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColEnabled24() As Boolean
             Get
@@ -525,7 +525,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds8() As Decimal
             Get
@@ -538,7 +538,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds9() As Decimal
             Get
@@ -551,7 +551,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds10() As Decimal
             Get
@@ -564,7 +564,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds11() As Decimal
             Get
@@ -577,7 +577,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds12() As Decimal
             Get
@@ -590,7 +590,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds13() As Decimal
             Get
@@ -603,7 +603,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds14() As Decimal
             Get
@@ -616,7 +616,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds15() As Decimal
             Get
@@ -629,7 +629,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds16() As Decimal
             Get
@@ -642,7 +642,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds17() As Decimal
             Get
@@ -655,7 +655,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds18() As Decimal
             Get
@@ -668,7 +668,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds19() As Decimal
             Get
@@ -681,7 +681,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds20() As Decimal
             Get
@@ -694,7 +694,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds21() As Decimal
             Get
@@ -707,7 +707,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds22() As Decimal
             Get
@@ -720,7 +720,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds23() As Decimal
             Get
@@ -733,7 +733,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1.01")>  _
         Public Property customColOdds24() As Decimal
             Get
@@ -746,7 +746,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive7() As Boolean
             Get
@@ -759,7 +759,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive8() As Boolean
             Get
@@ -772,7 +772,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive9() As Boolean
             Get
@@ -785,7 +785,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive10() As Boolean
             Get
@@ -798,7 +798,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive11() As Boolean
             Get
@@ -811,7 +811,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive12() As Boolean
             Get
@@ -824,7 +824,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive13() As Boolean
             Get
@@ -837,7 +837,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property customColFillKillActive14() As Boolean
             Get

@@ -9,7 +9,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("Black")>  _
         Public Property bfChartAxisColor() As Global.System.Drawing.Color
             Get
@@ -22,7 +22,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("185, 68, 45")>  _
         Public Property bfChartPriceColor() As Global.System.Drawing.Color
             Get
@@ -35,7 +35,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("48, 48, 48")>  _
         Public Property bfChartTradedVolumeColor() As Global.System.Drawing.Color
             Get
@@ -48,7 +48,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider))>  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider))>  _
         Public Property customColLayLiabAPIArray() As Global.System.Collections.Specialized.StringCollection
             Get
                 Return CType(Me("customColLayLiabAPIArray"),Global.System.Collections.Specialized.StringCollection)
@@ -60,7 +60,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property excelResultsFolder() As String
             Get
@@ -73,7 +73,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property excelResultsExpiryDays() As Integer
             Get
@@ -86,7 +86,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property bfChartOwnDraw() As Boolean
             Get
@@ -99,7 +99,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
         Public Property bfUseChartImageUrl() As Boolean
             Get
@@ -112,7 +112,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property excelIncludeMarketNameInResults() As Boolean
             Get
@@ -125,7 +125,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider))>  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider))>  _
         Public Property customColDelay() As Global.System.Collections.Specialized.StringCollection
             Get
                 Return CType(Me("customColDelay"),Global.System.Collections.Specialized.StringCollection)
@@ -137,7 +137,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("Arial")>  _
         Public Property gridFontName() As String
             Get
@@ -150,7 +150,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("8")>  _
         Public Property gridFontSize() As Double
             Get
@@ -163,7 +163,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("Microsoft Sans Serif")>  _
         Public Property QPFontName() As String
             Get
@@ -176,7 +176,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("7")>  _
         Public Property QPFontSize() As Double
             Get
@@ -189,7 +189,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("Segoe UI")>  _
         Public Property menuFontName() As String
             Get
@@ -202,7 +202,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("9")>  _
         Public Property menuFontSize() As Double
             Get
@@ -215,7 +215,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdWindowX() As Integer
             Get
@@ -228,7 +228,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdWindowY() As Integer
             Get
@@ -241,7 +241,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdWindowW() As Integer
             Get
@@ -254,7 +254,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdWindowH() As Integer
             Get
@@ -267,7 +267,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1")>  _
         Public Property tpdMapType() As Integer
             Get
@@ -280,7 +280,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdParsWindowX() As Integer
             Get
@@ -293,7 +293,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdParsWindowY() As Integer
             Get
@@ -306,7 +306,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdParsWindowW() As Integer
             Get
@@ -319,7 +319,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdParsWindowH() As Integer
             Get
@@ -332,7 +332,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdBothWindowX() As Integer
             Get
@@ -345,7 +345,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdBothWindowY() As Integer
             Get
@@ -358,7 +358,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdBothWindowW() As Integer
             Get
@@ -371,7 +371,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property tpdBothWindowH() As Integer
             Get
@@ -384,7 +384,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("10")>  _
         Public Property scrollBarWidth() As Integer
             Get
@@ -397,7 +397,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property dpiAware() As Boolean
             Get
@@ -410,7 +410,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property drawButtonBorders() As Boolean
             Get
@@ -423,7 +423,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.PortableSettingsProvider)),  _
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
         Public Property http2Enabled() As Boolean
             Get

@@ -1,0 +1,91 @@
+Imports System.Collections.Specialized
+Imports System.Configuration
+Imports System.IO
+
+''' <summary>
+''' Keeps the user's settings in a file of their own in the settings folder, one file a profile, so
+''' that they move with that folder. Setting profileName and reloading the settings reads that
+''' profile's file; saving writes it.
+''' </summary>
+Public Class PortableSettingsProvider
+    Inherits SettingsProvider
+
+    Private Shared ReadOnly fileLock As New Object
+
+    Public Shared Property settingsFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Raldador Software")
+
+    Public Shared Property profileName As String = "Default"
+
+    Public Overrides Property ApplicationName As String
+        Get
+            Return My.Application.Info.AssemblyName
+        End Get
+        Set(value As String)
+        End Set
+    End Property
+
+    Public Overrides Sub Initialize(ByVal name As String, ByVal config As NameValueCollection)
+        MyBase.Initialize(If(String.IsNullOrEmpty(name), "PortableSettingsProvider", name), config)
+    End Sub
+
+    Public Shared Function settingsFile(ByVal profile As String) As String
+        Return Path.Combine(settingsFolder, "BettingAssistant_" & profile & ".settings")
+    End Function
+
+    ''' <summary>
+    ''' Adds a profile: its file starts as a copy of the current profile's saved settings.
+    ''' </summary>
+    Public Shared Sub createProfile(ByVal profile As String)
+        SyncLock fileLock
+            If File.Exists(settingsFile(profile)) Then Return
+            writeValues(profile, readValues(profileName))
+        End SyncLock
+    End Sub
+
+    Public Overrides Function GetPropertyValues(ByVal context As SettingsContext, ByVal collection As SettingsPropertyCollection) As SettingsPropertyValueCollection
+        Dim saved As Dictionary(Of String, String)
+        SyncLock fileLock
+            saved = readValues(profileName)
+        End SyncLock
+        Dim values As New SettingsPropertyValueCollection
+        For Each prop As SettingsProperty In collection
+            Dim value As New SettingsPropertyValue(prop)
+            ' A setting that was never saved keeps the default of its attribute.
+            If saved.ContainsKey(prop.Name) Then value.SerializedValue = saved(prop.Name)
+            value.IsDirty = False
+            values.Add(value)
+        Next
+        Return values
+    End Function
+
+    Public Overrides Sub SetPropertyValues(ByVal context As SettingsContext, ByVal collection As SettingsPropertyValueCollection)
+        SyncLock fileLock
+            Dim saved = readValues(profileName)
+            For Each value As SettingsPropertyValue In collection
+                If value.Property.Attributes(GetType(UserScopedSettingAttribute)) IsNot Nothing Then
+                    saved(value.Name) = CStr(value.SerializedValue)
+                End If
+            Next
+            writeValues(profileName, saved)
+        End SyncLock
+    End Sub
+
+    Private Shared Function readValues(ByVal profile As String) As Dictionary(Of String, String)
+        Dim values As New Dictionary(Of String, String)
+        If File.Exists(settingsFile(profile)) Then
+            For Each setting In XDocument.Load(settingsFile(profile)).Root.Elements("setting")
+                values(setting.@name) = setting.Value
+            Next
+        End If
+        Return values
+    End Function
+
+    Private Shared Sub writeValues(ByVal profile As String, ByVal values As Dictionary(Of String, String))
+        Directory.CreateDirectory(settingsFolder)
+        Dim root As New XElement("settings")
+        For Each pair In values
+            root.Add(New XElement("setting", New XAttribute("name", pair.Key), pair.Value))
+        Next
+        root.Save(settingsFile(profile))
+    End Sub
+End Class
