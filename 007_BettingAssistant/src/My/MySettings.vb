@@ -1,6 +1,14 @@
 Namespace My
 
     Partial Friend NotInheritable Class MySettings
+
+        Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()),MySettings)
+
+        Public Shared ReadOnly Property [Default]() As MySettings
+            Get
+                Return defaultInstance
+            End Get
+        End Property
     End Class
 
 End Namespace
