@@ -1,0 +1,18 @@
+''' <summary>
+''' Tick offset box of the tab page: shows a plus sign on positive values when negatives are
+''' allowed, as OffsetNumericUpDownForGrid does, and raises OnValueChanged whenever its value
+''' changes, as CustomNumericUpDown does.
+''' </summary>
+Public Class OffsetNumericUpDown
+    Inherits OffsetNumericUpDownForGrid
+
+    ''' <summary>
+    ''' Shadows the base class's protected OnValueChanged method by name only; the base method still
+    ''' runs and raises ValueChanged, which raises this event.
+    ''' </summary>
+    Public Shadows Event OnValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+
+    Private Sub OffsetNumericUpDown_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ValueChanged
+        RaiseEvent OnValueChanged(Me, e)
+    End Sub
+End Class
