@@ -34,7 +34,7 @@ Partial Public Class Main
 
     Public ignoreMarketSelect As Boolean
 
-    Public server As RemoteLib
+    Public server As RemoteLibRemoting
     Public newServer As RemoteLibNew
     Public serverRemoting As IRemoteLib.IRemoteLib
     Dim autoRefreshBalance As Boolean

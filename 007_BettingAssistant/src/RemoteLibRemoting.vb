@@ -1,4 +1,4 @@
-Imports IRemoteLib.IRemoteLib
+Imports IRemoteLib
 Imports Betting_Assistant.PlaceBets
 Partial Public Class RemoteLibRemoting
 

@@ -1,0 +1,5 @@
+''' <summary>
+''' Refreshes the tote dividends of one betfairTabPage's market (the tab's toteDividends).
+''' </summary>
+Public Class RefreshToteDividend
+End Class
