@@ -198,7 +198,7 @@ Partial Public Class betfairTabPage
                 End If
             ElseIf colName = "alt back stake" Or colName = "alt lay stake" Then
                 If colName = "alt back stake" Then
-                    backLaySelection("Standard grid clicked", r, "B", sendOddsS, altBackStake, False, False, False, False, True, False, False, -1D, -1, -1, False, False, False, mirrorUserName(0) <> "", 0D, False, 0D, False, False, Nothing, "", False, "", 0, False, False, -1, False)
+                    backLaySelection("Standard grid clicked", r, "B", sendOddsS, My.Settings.altBackStake.ToString, False, False, False, False, True, False, False, -1D, -1, -1, False, False, False, mirrorUserName(0) <> "", 0D, False, 0D, False, False, Nothing, "", False, "", 0, False, False, -1, False)
                 Else
                     backLaySelection("Standard grid clicked", r, "L", sendOddsS, My.Settings.altLayStake.ToString, False, False, False, False, True, False, False, -1D, -1, -1, False, False, False, mirrorUserName(0) <> "", 0D, False, 0D, False, False, Nothing, "", False, "", 0, False, False, -1, False)
                 End If
