@@ -61,9 +61,9 @@ Public Class PortableSettingsProvider
     Public Overrides Sub SetPropertyValues(ByVal context As SettingsContext, ByVal collection As SettingsPropertyValueCollection)
         SyncLock fileLock
             Dim saved = readValues(profileName)
-            ' A setting that was never read keeps what its file holds: its value was never built.
+            ' A setting that was neither read nor set keeps what its file holds: its value was never built.
             For Each value As SettingsPropertyValue In collection
-                If value.Deserialized AndAlso value.Property.Attributes(GetType(UserScopedSettingAttribute)) IsNot Nothing Then
+                If (value.IsDirty OrElse value.Deserialized) AndAlso value.Property.Attributes(GetType(UserScopedSettingAttribute)) IsNot Nothing Then
                     saved(value.Name) = CStr(value.SerializedValue)
                 End If
             Next
