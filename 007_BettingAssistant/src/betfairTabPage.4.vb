@@ -411,7 +411,7 @@ Partial Public Class betfairTabPage
                 ' Success is logged only when the cancel returns no error and the remainder is
                 ' reported cancelled. Any other outcome moves on to the next stake without a log
                 ' entry.
-                If cancelBetsResp.errorCode = BetfairEnums.ErrorCode.NO_ERROR _
+                If cancelBetsResp.errorCode = CancelBetsErrorEnum.OK _
                     AndAlso cancelBetsResp.betResults(0).resultCode = CancelBetsResultEnum.REMAINING_CANCELLED Then
                     logDiagnostic(Nothing, testStake & " @ " & placeBets(0).price & " layed successfully.", Nothing)
                 End If

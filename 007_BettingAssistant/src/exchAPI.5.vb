@@ -387,7 +387,7 @@ Partial Public Class exchAPI
         End Try
     End Sub
 
-    Private Shared Sub betsRefreshTimerElapsed()
+    Private Shared Sub betsRefreshTimerElapsed(ByVal state As Object)
         ' Only BETDAQ and Matchbook are polled. For any other exchange the timer fires once and is
         ' not re-armed.
         Select Case thisExchangeId
