@@ -57,6 +57,13 @@ Namespace betdaq
             Return CType(results(0),ListSelectionsChangedSinceResponse)
         End Function
 
+        <System.Web.Services.Protocols.SoapHeaderAttribute("ExternalApiHeaderValue"),  _
+         System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.GlobalBettingExchange.com/ExternalAPI/GetMarketInformation", RequestNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", ResponseNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function GetMarketInformation(ByVal getMarketInformationRequest As GetMarketInformationRequest) As <System.Xml.Serialization.XmlElementAttribute("GetMarketInformationResult")> GetMarketInformationResponse
+            Dim results() As Object = Me.Invoke("GetMarketInformation", New Object() {getMarketInformationRequest})
+            Return CType(results(0),GetMarketInformationResponse)
+        End Function
+
         Public Overloads Sub ListSelectionsChangedSinceAsync(ByVal listSelectionsChangedSinceRequest As ListSelectionsChangedSinceRequest)
             Me.ListSelectionsChangedSinceAsync(listSelectionsChangedSinceRequest, Nothing)
         End Sub
@@ -112,6 +119,13 @@ Namespace betdaq
         Public Function ListOrdersChangedSince(ByVal listOrdersChangedSinceRequest As ListOrdersChangedSinceRequest) As <System.Xml.Serialization.XmlElementAttribute("ListOrdersChangedSinceResult")> ListOrdersChangedSinceResponse
             Dim results() As Object = Me.Invoke("ListOrdersChangedSince", New Object() {listOrdersChangedSinceRequest})
             Return CType(results(0),ListOrdersChangedSinceResponse)
+        End Function
+
+        <System.Web.Services.Protocols.SoapHeaderAttribute("ExternalApiHeaderValue"),  _
+         System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.GlobalBettingExchange.com/ExternalAPI/CancelOrders", RequestNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", ResponseNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function CancelOrders(ByVal cancelOrdersRequest As CancelOrdersRequest) As <System.Xml.Serialization.XmlElementAttribute("CancelOrdersResult")> CancelOrdersResponse
+            Dim results() As Object = Me.Invoke("CancelOrders", New Object() {cancelOrdersRequest})
+            Return CType(results(0),CancelOrdersResponse)
         End Function
 
         <System.Web.Services.Protocols.SoapHeaderAttribute("ExternalApiHeaderValue"),  _
@@ -177,6 +191,8 @@ Namespace betdaq
     ''' </summary>
     Public Enum OrderStatus As Byte
         Unmatched = 1
+        ''' <summary>The same value as Unmatched, the status of a partly matched order.</summary>
+        PartlyMatched = 1
         FullyMatched = 2
         CancelledUser = 3
         LapsedSystem = 4
@@ -307,6 +323,23 @@ Namespace betdaq
     Public Class MarketTypeWithPrices
         Public Property Id As Long
         Public Property Selections As SelectionTypeWithPrices()
+        Public Property Name As String
+        ''' <summary>1 inactive, 2 open, 3 suspended, 4 closed, 6 settled.</summary>
+        Public Property Status As Byte
+        Public Property NumberOfWinningSelections As Integer
+        Public Property IsCurrentlyInRunning As Boolean
+        Public Property InRunningDelaySeconds As Integer
+        ''' <summary>Raised by the exchange at each withdrawal; orders send the value they last saw.</summary>
+        Public Property WithdrawalSequenceNumber As Byte
+    End Class
+
+    ''' <summary>
+    ''' One price level of one side: the price and the stake offered at it.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class PricesType
+        Public Property Price As Decimal
+        Public Property Stake As Decimal
     End Class
 
     ''' <summary>
@@ -318,6 +351,18 @@ Namespace betdaq
         Public Property Id As Long
         Public Property MatchedSelectionForStake As Decimal
         Public Property MatchedSelectionAgainstStake As Decimal
+        Public Property Name As String
+        ''' <summary>4 marks a withdrawn selection, as in GetMarketInformation.</summary>
+        Public Property Status As Byte
+        Public Property DisplayOrder As Integer
+        Public Property LastMatchedPrice As Decimal
+        Public Property WithdrawalFactor As Decimal
+        ''' <summary>Raised by the exchange each time the selection is reset.</summary>
+        Public Property ResetCount As Byte
+        ''' <summary>Offers a backer can take, best (highest) price first.</summary>
+        Public Property ForSidePrices As PricesType()
+        ''' <summary>Offers a layer can take, best (lowest) price first.</summary>
+        Public Property AgainstSidePrices As PricesType()
     End Class
 
     ''' <summary>
@@ -464,6 +509,29 @@ Namespace betdaq
         Public Property CancelOnInRunning As Boolean
     End Class
 
+    ''' <summary>
+    ''' Cancels the unmatched stake of the given orders.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class CancelOrdersRequest
+        Public Property OrderHandle As Long()
+    End Class
+
+    ''' <summary>
+    ''' One cancelled order and the stake taken back.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class CancelOrdersResponseItem
+        Public Property OrderHandle As Long
+        Public Property cancelledForSideStake As Decimal
+    End Class
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class CancelOrdersResponse
+        Public Property ReturnStatus As ReturnStatus
+        Public Property Orders As CancelOrdersResponseItem()
+    End Class
+
     <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
     Public Class GetOrderDetailsRequest
         Public Property OrderId As Long
@@ -521,6 +589,14 @@ Namespace betdaq
         Public Property IsInRunningAllowed As Boolean
         Public Property NumberOfWinningSelections As Integer
         Public Property RaceGrade As String
+    End Class
+
+    ''' <summary>
+    ''' Asks for the information (selections, times, status) of the given markets.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class GetMarketInformationRequest
+        Public Property MarketIds As Long()
     End Class
 
     <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _

@@ -9,7 +9,7 @@ Public Class PlaceExchBets
     Public betCategoryType As BetCategoryTypeEnum
     Public betPersistenceType As BetPersistenceTypeEnum
     Public price As Double
-    Public size As Double
+    Public size As Double?
     Public bspLiability As Double
     Public fillOrKill As Boolean
 End Class

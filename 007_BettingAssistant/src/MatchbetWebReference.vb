@@ -75,6 +75,20 @@ Namespace matchbet
         End Function
 
         <System.Web.Services.Protocols.SoapHeaderAttribute("ExternalApiHeaderValue"),  _
+         System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.GlobalBettingExchange.com/ExternalAPI/ListOrdersChangedSince", RequestNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", ResponseNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function ListOrdersChangedSince(ByVal listOrdersChangedSinceRequest As ListOrdersChangedSinceRequest) As <System.Xml.Serialization.XmlElementAttribute("ListOrdersChangedSinceResult")> ListOrdersChangedSinceResponse
+            Dim results() As Object = Me.Invoke("ListOrdersChangedSince", New Object() {listOrdersChangedSinceRequest})
+            Return CType(results(0),ListOrdersChangedSinceResponse)
+        End Function
+
+        <System.Web.Services.Protocols.SoapHeaderAttribute("ExternalApiHeaderValue"),  _
+         System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.GlobalBettingExchange.com/ExternalAPI/CancelOrders", RequestNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", ResponseNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function CancelOrders(ByVal cancelOrdersRequest As CancelOrdersRequest) As <System.Xml.Serialization.XmlElementAttribute("CancelOrdersResult")> CancelOrdersResponse
+            Dim results() As Object = Me.Invoke("CancelOrders", New Object() {cancelOrdersRequest})
+            Return CType(results(0),CancelOrdersResponse)
+        End Function
+
+        <System.Web.Services.Protocols.SoapHeaderAttribute("ExternalApiHeaderValue"),  _
          System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.GlobalBettingExchange.com/ExternalAPI/GetOrderDetails", RequestNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", ResponseNamespace:="http://www.GlobalBettingExchange.com/ExternalAPI/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetOrderDetails(ByVal getOrderDetailsRequest As GetOrderDetailsRequest) As <System.Xml.Serialization.XmlElementAttribute("GetOrderDetailsResult")> GetOrderDetailsResponse
             Dim results() As Object = Me.Invoke("GetOrderDetails", New Object() {getOrderDetailsRequest})
@@ -267,6 +281,23 @@ Namespace matchbet
     Public Class MarketTypeWithPrices
         Public Property Id As Long
         Public Property Selections As SelectionTypeWithPrices()
+        Public Property Name As String
+        ''' <summary>1 inactive, 2 open, 3 suspended, 4 closed, 6 settled.</summary>
+        Public Property Status As Byte
+        Public Property NumberOfWinningSelections As Integer
+        Public Property IsCurrentlyInRunning As Boolean
+        Public Property InRunningDelaySeconds As Integer
+        ''' <summary>Raised by the exchange at each withdrawal; orders send the value they last saw.</summary>
+        Public Property WithdrawalSequenceNumber As Byte
+    End Class
+
+    ''' <summary>
+    ''' One price level of one side: the price and the stake offered at it.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class PricesType
+        Public Property Price As Decimal
+        Public Property Stake As Decimal
     End Class
 
     ''' <summary>
@@ -278,6 +309,18 @@ Namespace matchbet
         Public Property Id As Long
         Public Property MatchedSelectionForStake As Decimal
         Public Property MatchedSelectionAgainstStake As Decimal
+        Public Property Name As String
+        ''' <summary>4 marks a withdrawn selection, as in GetMarketInformation.</summary>
+        Public Property Status As Byte
+        Public Property DisplayOrder As Integer
+        Public Property LastMatchedPrice As Decimal
+        Public Property WithdrawalFactor As Decimal
+        ''' <summary>Raised by the exchange each time the selection is reset.</summary>
+        Public Property ResetCount As Byte
+        ''' <summary>Offers a backer can take, best (highest) price first.</summary>
+        Public Property ForSidePrices As PricesType()
+        ''' <summary>Offers a layer can take, best (lowest) price first.</summary>
+        Public Property AgainstSidePrices As PricesType()
     End Class
 
     ''' <summary>
@@ -349,6 +392,43 @@ Namespace matchbet
         Public Property MatchedPrice As Decimal
         Public Property Status As Byte
         Public Property CancelOnInRunning As Boolean
+    End Class
+
+    ''' <summary>
+    ''' Asks for the orders changed after SequenceNumber.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class ListOrdersChangedSinceRequest
+        Public Property SequenceNumber As Long
+    End Class
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class ListOrdersChangedSinceResponse
+        Public Property ReturnStatus As ReturnStatus
+        Public Property Orders As Order()
+    End Class
+
+    ''' <summary>
+    ''' Cancels the unmatched stake of the given orders.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class CancelOrdersRequest
+        Public Property OrderHandle As Long()
+    End Class
+
+    ''' <summary>
+    ''' One cancelled order and the stake taken back.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class CancelOrdersResponseItem
+        Public Property OrderHandle As Long
+        Public Property cancelledForSideStake As Decimal
+    End Class
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _
+    Public Class CancelOrdersResponse
+        Public Property ReturnStatus As ReturnStatus
+        Public Property Orders As CancelOrdersResponseItem()
     End Class
 
     <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.GlobalBettingExchange.com/ExternalAPI/")>  _

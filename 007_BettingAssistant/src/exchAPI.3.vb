@@ -159,7 +159,7 @@ Partial Public Class exchAPI
                         reqParameters &= """orderType"":""LIMIT"","
                         reqParameters &= """selectionId"":" & newOrder.selectionId & ","
                         reqParameters &= """handicap"":" & newOrder.handicap & ","
-                        If newOrder.betType = BetTypeEnum.Back Then
+                        If newOrder.betType = BetTypeEnum.B Then
                             reqParameters &= """side"":""BACK"","
                         Else
                             reqParameters &= """side"":""LAY"","

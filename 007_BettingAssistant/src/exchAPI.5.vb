@@ -1,4 +1,4 @@
-Imports JSON
+Imports JSON.JSON
 Imports System.Threading
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Collections.Generic
@@ -33,8 +33,8 @@ Partial Public Class exchAPI
     ''' reply. Paging, timeout handling and result codes follow getCurrentBetsBetfair.
     ''' </summary>
     Private Function getCurrentBetsBetfairOLd(marketId As String, settledSelecIds As Hashtable, betIds() As Long, ausMarket As Boolean, tb As betfairTabPage, timeout As Integer, ByRef resultCode As String) As MUBet()
-        Dim ci As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Dim cultInfo As New Globalization.CultureInfo("en-US")
+        Dim ci As System.Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim cultInfo As New System.Globalization.CultureInfo("en-US")
         cultInfo.NumberFormat.NumberDecimalSeparator = "."
         cultInfo.NumberFormat.NumberGroupSeparator = ","
         Threading.Thread.CurrentThread.CurrentCulture = cultInfo
@@ -160,8 +160,8 @@ Partial Public Class exchAPI
         ' The thread culture is set to en-US with "." as the decimal separator while numbers are
         ' formatted into the request and parsed from the reply. The Finally puts the caller's
         ' culture back on every exit, including the early stream returns.
-        Dim ci As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Dim cultInfo As New Globalization.CultureInfo("en-US")
+        Dim ci As System.Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim cultInfo As New System.Globalization.CultureInfo("en-US")
         cultInfo.NumberFormat.NumberDecimalSeparator = "."
         cultInfo.NumberFormat.NumberGroupSeparator = ","
         Threading.Thread.CurrentThread.CurrentCulture = cultInfo
@@ -470,8 +470,8 @@ Partial Public Class exchAPI
                     ' marking their market active.
                     For Each thisOrderPair As DictionaryEntry In betdaqOrders
                         Dim thisOrder As betdaq.Order = thisOrderPair.Value
-                        If thisOrder.Status = betdaq.OrderStatus.OrderStatus_Unmatched _
-                        Or thisOrder.Status = betdaq.OrderStatus.OrderStatus_PartlyMatched Then
+                        If thisOrder.Status = betdaq.OrderStatus.Unmatched _
+                        Or thisOrder.Status = betdaq.OrderStatus.PartlyMatched Then
                             If Not activeMarketIds.Contains(thisOrder.MarketId) Then
                                 activeMarketIds.Add(thisOrder.MarketId)
                             End If
