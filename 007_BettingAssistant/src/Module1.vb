@@ -300,6 +300,7 @@ Public Module Module1
     Public reqCounter As New RequestCounter
     Public respCounter As New RequestCounter
     Public listSelecTradesReqCounter As New RequestCounter
+    Public transCounter As New TransactionCounter
 
     ''' <summary>
     ''' Serialises the calls into the spreadsheet.
