@@ -28,7 +28,7 @@ Partial Public Class Excel
 
         wCells(2, 0) = "Total matched:"
         wCells(2, 3) = "Winners"
-        wCells(2, 4) = tb.numberOfWinners()
+        wCells(2, 4) = tb.numberOfWinners
 
         wCells(2, 5) = "NR"
         wCells(2, 6) = tb.nonRunnerCount

@@ -43,30 +43,30 @@ Partial Public Class Excel
 
                     ' Columns 1 to 12 hold odds and money pairs, running back 3, back 2, back 1,
                     ' then lay 1, lay 2, lay 3.
-                    wCells(col, 1) = getOdds(tb.BetsData.Rows(rCount)("Back Odds 3").ToString)
-                    wCells(col, 2) = getMoneyAvailable(tb.BetsData.Rows(rCount)("Back Odds 3").ToString)
+                    wCells(col, 1) = tb.getOdds(tb.BetsData.Rows(rCount)("Back Odds 3").ToString)
+                    wCells(col, 2) = tb.getMoneyAvailable(tb.BetsData.Rows(rCount)("Back Odds 3").ToString)
                     ' A price level with no money available shows 0 for its odds as well, not just
                     ' for the money.
                     If wCells(col, 2) = 0 Then wCells(col, 1) = 0
 
-                    wCells(col, 3) = getOdds(tb.BetsData.Rows(rCount)("Back Odds 2").ToString)
-                    wCells(col, 4) = getMoneyAvailable(tb.BetsData.Rows(rCount)("Back Odds 2").ToString)
+                    wCells(col, 3) = tb.getOdds(tb.BetsData.Rows(rCount)("Back Odds 2").ToString)
+                    wCells(col, 4) = tb.getMoneyAvailable(tb.BetsData.Rows(rCount)("Back Odds 2").ToString)
                     If wCells(col, 4) = 0 Then wCells(col, 3) = 0
 
-                    wCells(col, 5) = getOdds(tb.BetsData.Rows(rCount)("Back Odds 1").ToString)
-                    wCells(col, 6) = getMoneyAvailable(tb.BetsData.Rows(rCount)("Back Odds 1").ToString)
+                    wCells(col, 5) = tb.getOdds(tb.BetsData.Rows(rCount)("Back Odds 1").ToString)
+                    wCells(col, 6) = tb.getMoneyAvailable(tb.BetsData.Rows(rCount)("Back Odds 1").ToString)
                     If wCells(col, 6) = 0 Then wCells(col, 5) = 0
 
-                    wCells(col, 7) = getOdds(tb.BetsData.Rows(rCount)("Lay Odds 1").ToString)
-                    wCells(col, 8) = getMoneyAvailable(tb.BetsData.Rows(rCount)("Lay Odds 1").ToString)
+                    wCells(col, 7) = tb.getOdds(tb.BetsData.Rows(rCount)("Lay Odds 1").ToString)
+                    wCells(col, 8) = tb.getMoneyAvailable(tb.BetsData.Rows(rCount)("Lay Odds 1").ToString)
                     If wCells(col, 8) = 0 Then wCells(col, 7) = 0
 
-                    wCells(col, 9) = getOdds(tb.BetsData.Rows(rCount)("Lay Odds 2").ToString)
-                    wCells(col, 10) = getMoneyAvailable(tb.BetsData.Rows(rCount)("Lay Odds 2").ToString)
+                    wCells(col, 9) = tb.getOdds(tb.BetsData.Rows(rCount)("Lay Odds 2").ToString)
+                    wCells(col, 10) = tb.getMoneyAvailable(tb.BetsData.Rows(rCount)("Lay Odds 2").ToString)
                     If wCells(col, 10) = 0 Then wCells(col, 9) = 0
 
-                    wCells(col, 11) = getOdds(tb.BetsData.Rows(rCount)("Lay Odds 3").ToString)
-                    wCells(col, 12) = getMoneyAvailable(tb.BetsData.Rows(rCount)("Lay Odds 3").ToString)
+                    wCells(col, 11) = tb.getOdds(tb.BetsData.Rows(rCount)("Lay Odds 3").ToString)
+                    wCells(col, 12) = tb.getMoneyAvailable(tb.BetsData.Rows(rCount)("Lay Odds 3").ToString)
                     If wCells(col, 12) = 0 Then wCells(col, 11) = 0
 
                     ' Columns 13 to 15 hold reduction factor, last matched and total matched.

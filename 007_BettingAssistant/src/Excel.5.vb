@@ -399,17 +399,17 @@ Partial Public Class Excel
                                                 Else
                                                     betParams.newRefs(betNo) = "PENDINGR"
                                                 End If
-                                                betParams.Market(betNo) = getPricesGridItem(id, "MarketId")
+                                                betParams.Market(betNo) = tb.getBetsData(id, "MarketId")
                                                 ' A prices row from another market sets
                                                 ' triggerError, but the entry is still filled.
                                                 If betParams.Market(betNo) <> currentMarketId Then
                                                     triggerError = True
                                                 End If
 
-                                                betParams.subMarket(betNo) = getPricesGridItem(id, "SubMarket")
-                                                betParams.selec(betNo) = getPricesGridItem(id, "SelectionId")
+                                                betParams.subMarket(betNo) = tb.getBetsData(id, "SubMarket")
+                                                betParams.selec(betNo) = tb.getBetsData(id, "SelectionId")
                                                 betParams.lastBetType(betNo) = "B"
-                                                betParams.selecName(betNo) = getPricesGridItem(id, "Selection")
+                                                betParams.selecName(betNo) = tb.getBetsData(id, "Selection")
                                                 betParams.trigRowNr(betNo) = id
                                                 betParams.betType(betNo) = "B"
                                                 betParams.trigOdds(betNo) = getNearestOdds(getVal(splitBack(i)), 2, tb.asianMarket, My.Settings.excelTriggerRoundNearestOdds, tb.lineMarket, tb.lineMarketMinUnit, tb.lineMarketMaxUnit, tb.lineMarketInterval)
@@ -482,15 +482,15 @@ Partial Public Class Excel
                                                 Else
                                                     betParams.newRefs(betNo) = "PENDINGR"
                                                 End If
-                                                betParams.Market(betNo) = getPricesGridItem(id, "MarketId")
+                                                betParams.Market(betNo) = tb.getBetsData(id, "MarketId")
                                                 If betParams.Market(betNo) <> currentMarketId Then
                                                     triggerError = True
                                                 End If
 
-                                                betParams.subMarket(betNo) = getPricesGridItem(id, "SubMarket")
-                                                betParams.selec(betNo) = getPricesGridItem(id, "SelectionId")
+                                                betParams.subMarket(betNo) = tb.getBetsData(id, "SubMarket")
+                                                betParams.selec(betNo) = tb.getBetsData(id, "SelectionId")
                                                 betParams.lastBetType(betNo) = "L"
-                                                betParams.selecName(betNo) = getPricesGridItem(id, "Selection")
+                                                betParams.selecName(betNo) = tb.getBetsData(id, "Selection")
                                                 betParams.trigRowNr(betNo) = id
                                                 betParams.betType(betNo) = "L"
                                                 betParams.trigOdds(betNo) = getNearestOdds(getVal(splitBack(i)), 1, tb.asianMarket, My.Settings.excelTriggerRoundNearestOdds, tb.lineMarket, tb.lineMarketMinUnit, tb.lineMarketMaxUnit, tb.lineMarketInterval)
@@ -541,8 +541,8 @@ Partial Public Class Excel
                                 updateBetParams.upd_ref(updateBetNo) = Replace(ref0, "P", "")
                                 updateBetParams.upd_newPrice(updateBetNo) = getNearestOdds(getVal(wCellsT(r + 1, 2)), 1, tb.asianMarket, False, tb.lineMarket, tb.lineMarketMinUnit, tb.lineMarketMaxUnit, tb.lineMarketInterval)
                                 updateBetParams.upd_newSize(updateBetNo) = wCellsT(r + 1, 3)
-                                updateBetParams.upd_selec(updateBetNo) = getPricesGridItem(id, "SelectionId")
-                                updateBetParams.upd_selecName(updateBetNo) = getPricesGridItem(id, "Selection")
+                                updateBetParams.upd_selec(updateBetNo) = tb.getBetsData(id, "SelectionId")
+                                updateBetParams.upd_selecName(updateBetNo) = tb.getBetsData(id, "Selection")
                                 updateBetParams.upd_stakeFlag(updateBetNo) = (cmd = "UPDATESTAKE")
                             End If
 
@@ -603,8 +603,8 @@ Partial Public Class Excel
                                         If cancelAllLay Then strategy = "L"
                                         If cancelAllExIP Then strategy = "EXIP"
 
-                                        logDiagnostic(tb, "Excel cancel bets for selection triggered: " & w0 & ", Selection:" & getPricesGridItem(id, "Selection"), Nothing)
-                                        canceledSuccess = cancelBetBySelection(getPricesGridItem(id, "Selection"), strategy, Not cancelKillBet)
+                                        logDiagnostic(tb, "Excel cancel bets for selection triggered: " & w0 & ", Selection:" & tb.getBetsData(id, "Selection"), Nothing)
+                                        canceledSuccess = cancelBetBySelection(tb.getBetsData(id, "Selection"), strategy, Not cancelKillBet)
                                         If tb.excelUpdateBalanceOnTrigger Then
                                             updateBalanceCells()
                                         End If
@@ -619,7 +619,7 @@ Partial Public Class Excel
 
                         Case "LAYFIELD"
                             Dim retMsg As String
-                            retMsg = layField(getNearestOdds(getVal(wCellsT(r + 1, 2)), 1, tb.asianMarket, False, tb.lineMarket, tb.lineMarketMinUnit, tb.lineMarketMaxUnit, tb.lineMarketInterval), wCellsT(r + 1, 3), kb)
+                            retMsg = tb.layField(getNearestOdds(getVal(wCellsT(r + 1, 2)), 1, tb.asianMarket, False, tb.lineMarket, tb.lineMarketMinUnit, tb.lineMarketMaxUnit, tb.lineMarketInterval), wCellsT(r + 1, 3), kb)
                             ' layField reports OK on success, shown as VARIOUS; any other
                             ' message becomes the status.
                             If retMsg = "OK" Then
@@ -636,11 +636,11 @@ Partial Public Class Excel
 
                                 ' also cancel the selection's bets if "CLOSEC" specified
                                 If cmd = "CLOSEC" Then
-                                    cancelBetBySelection(getPricesGridItem(id, "Selection"), "", True)
+                                    cancelBetBySelection(tb.getBetsData(id, "Selection"), "", True)
                                 End If
 
                                 logDiagnostic(tb, "FillOrUpdate created for Excel CLOSE trigger", Nothing)
-                                Dim fillOrUpdate1 As New FillOrUpdate(0, getPricesGridItem(id, "SelectionId"), getPricesGridItem(id, "Selection"), CInt(Val(tb.currentMarketId)), getPricesGridItem(id, "SubMarket"), 1000, tb.ausMarket, 0, "", 0, Nothing, tb)
+                                Dim fillOrUpdate1 As New FillOrUpdate(0, tb.getBetsData(id, "SelectionId"), tb.getBetsData(id, "Selection"), CInt(Val(tb.currentMarketId)), tb.getBetsData(id, "SubMarket"), 1000, tb.ausMarket, 0, "", 0, Nothing, tb)
                                 closingIdxs.Add(id.ToString, fillOrUpdate1)
 
                             End If

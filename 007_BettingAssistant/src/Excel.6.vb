@@ -254,7 +254,7 @@ Partial Public Class Excel
 
             Next
 
-            updateActionLabel("Processing ...", Color.White)
+            tb.updateActionLabel("Processing ...", Color.White)
 
             If tb.historicMarket = False Then
 
@@ -750,11 +750,11 @@ Partial Public Class Excel
 
             If errDetail Then
 
-                updateActionLabel("Error placing bets: " & betParams.multiErrorMsg(1), Color.Red)
+                tb.updateActionLabel("Error placing bets: " & betParams.multiErrorMsg(1), Color.Red)
 
             Else
 
-                updateActionLabel("Placed excel triggered bet(s) (response time: " & totalResponseTime & " ms)", Color.White)
+                tb.updateActionLabel("Placed excel triggered bet(s) (response time: " & totalResponseTime & " ms)", Color.White)
 
             End If
 

@@ -807,9 +807,9 @@ Public Class LadderPopup
             ElseIf My.Settings.externalBetfairLiveStreamForm Then
                 Dim blv As New LaunchExternalLiveStream(tb)
             Else
-                Dim bst As New LiveStreamForm
+                Dim bst As New BetfairLiveStream.LiveStreamForm
                 bst.Show()
-                bst.showVideo(tb)
+                bst.showVideo(My.Settings.liveVideoZoomFactor, My.Settings.liveVideoScrollBars, tb.currentMarketNode.bfEvent.eventId, tb.currentMarketNode.bfEvent.parentId, tb.marketDetails.eventTypeId, tb.currentMarket)
             End If
 
         Catch ex As Exception

@@ -20,7 +20,7 @@ Partial Public Class betfairTabPage
             processSelectMarketTimerTick()
 
             If historicMarketClearTV Then
-                clearPriceHistory()
+                clearChartData()
                 RaiseEvent priceHistoryCleared()
                 If Not IsNothing(refreshPricesObj) Then
                     ' The flag is cleared only once refreshPricesObj exists, so the clearing

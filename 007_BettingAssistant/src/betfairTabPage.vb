@@ -25,22 +25,22 @@ Partial Public Class betfairTabPage
     Private WithEvents cancelBetsButton1 As MyButton
     Private WithEvents cancelBetsButton2 As MyButton
     Private WithEvents testButton As System.Windows.Forms.Button
-    Private WithEvents quickPickList As MyListBox
+    Public WithEvents quickPickList As MyListBox
     Private WithEvents verifyBetsCheckBox As MyCheckBox
     Private WithEvents tradingModeCheckBox As System.Windows.Forms.CheckBox
     Public label3 As System.Windows.Forms.Label
-    Private WithEvents fullStreamCheckBox As MyCheckBox
-    Private WithEvents overrideOddsCheckBox As MyCheckBox
-    Private WithEvents overrideLayOddsCheckbox As MyCheckBox
-    Private WithEvents keepInPlayCheckbox As MyCheckBox
-    Private WithEvents spInPlayCheckBox As MyCheckBox
+    Public WithEvents fullStreamCheckBox As MyCheckBox
+    Public WithEvents overrideOddsCheckBox As MyCheckBox
+    Public WithEvents overrideLayOddsCheckbox As MyCheckBox
+    Public WithEvents keepInPlayCheckbox As MyCheckBox
+    Public WithEvents spInPlayCheckBox As MyCheckBox
     Private WithEvents cancelAfterMatchCheckBox As MyCheckBox
-    Private WithEvents refreshRate As CustomNumericUpDown
+    Public WithEvents refreshRate As CustomNumericUpDown
     Public betsManagerMasterPanel As System.Windows.Forms.Panel
     Public masterBottomPanel As System.Windows.Forms.Panel
     Private WithEvents masterTopPanel As CollapsibleGroupBox
     Private WithEvents masterTopLeftPanel As System.Windows.Forms.Panel
-    Private WithEvents masterTopRightPanel As BettingOptionsTabControl
+    Public WithEvents masterTopRightPanel As BettingOptionsTabControl
     Private WithEvents mainFillPanel As CollapsibleGroupBox
     Public mainTopPanel As System.Windows.Forms.Panel
     Public betsTopPanel As System.Windows.Forms.Panel
@@ -70,7 +70,7 @@ Partial Public Class betfairTabPage
     Private mnuItems() As System.Windows.Forms.MenuItem
     Private WithEvents closeMenuItem As MyMenuItem
     Public BetsData As System.Data.DataTable
-    Private WithEvents BetsManData As System.Data.DataTable
+    Public WithEvents BetsManData As System.Data.DataTable
     Private sortedBets As System.Data.DataTable
     Private WithEvents stakeInput As MyTextBox
     Private WithEvents oddsInput As MyTextBox
@@ -102,7 +102,7 @@ Partial Public Class betfairTabPage
     ''' apart by a null check.
     ''' </summary>
     Public timeEnd As Date
-    Private WithEvents totalMatchedLabel As System.Windows.Forms.Label
+    Public WithEvents totalMatchedLabel As System.Windows.Forms.Label
     Private layAt1000Enabled As Boolean
     Public eventStart As Date
     Private totalMatched As Decimal
@@ -191,7 +191,7 @@ Partial Public Class betfairTabPage
     Public refreshPricesObj As RefreshPrices
     Public refreshRaceDetailsObj As UpdateRaceDetails
     Private refreshOCPricesObj As RefreshOCPrices
-    Private WithEvents refreshBetsObj As RefreshBets
+    Public WithEvents refreshBetsObj As RefreshBets
     Public refreshSilksObj As RefreshSilks
     Public repaintSelection As Boolean
     Private picCol As pictureColumn
@@ -504,8 +504,8 @@ Partial Public Class betfairTabPage
 
     Private countDownWAVPlayed As Boolean
     Private WithEvents calcTicksAsPercCB As MyCheckBox
-    Private WithEvents keepTickOffsetInPlayCB As MyCheckBox
-    Private WithEvents keepTickOffsetSPCB As MyCheckBox
+    Public WithEvents keepTickOffsetInPlayCB As MyCheckBox
+    Public WithEvents keepTickOffsetSPCB As MyCheckBox
     Private WithEvents dontWaitOffsetMatchCB As System.Windows.Forms.CheckBox
     Public excelLogTable As DataTable
 

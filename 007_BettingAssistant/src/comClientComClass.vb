@@ -166,7 +166,7 @@ Public Class ComClientComClass
                 TypeOf res Is UpdateBetsResp Or _
                 TypeOf res Is GetAccountFundsResp Or _
                 TypeOf res Is marketDepthStruc Or _
-                TypeOf res Is selectionMetaData Then
+                TypeOf res Is BA_COM_Betfair.SelectionMetaData Then
                     oe = res
                 Else
                     Dim r As New callResult
