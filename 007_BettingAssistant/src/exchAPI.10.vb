@@ -85,6 +85,17 @@ Partial Public Class exchAPI
     ''' Traded volumes of the current market as the prices brought them in, one entry a change.
     ''' </summary>
     Public tradedVolumeHistory As List(Of TradedVolumesWithTime)
+    ''' <summary>
+    ''' The depth of each selection of the market of marketDepthString (myMarketDepth by
+    ''' selection id), read from it whenever it is set.
+    ''' </summary>
+    Public marketDepths As Hashtable
+    ''' <summary>
+    ''' Traded volumes and depths of the place market shown beside a tab's win market, in the
+    ''' form of tradedVolumes and marketDepths.
+    ''' </summary>
+    Public tradedVolumesPlace As Hashtable
+    Public marketDepthsPlace As Hashtable
 
     Shared Sub New()
         selecSeqLock = New Object
@@ -521,6 +532,7 @@ Partial Public Class exchAPI
                 Dim streamed As String = bfStream.getPricesString(CStr(marketId), tradedVol)
                 If includeTradedVol And tradedVol <> "" Then extractTradedVolume(tradedVol, False, tb, marketId)
                 If streamed <> "" Or historicMarket Then
+                    If streamed <> "" And (includeFullDepth Or ladderDepth > 3) Then setMarketDepth(bfStream.getMarketDepthString(CStr(marketId)), marketId)
                     resultCode = "OK"
                     Return streamed
                 End If
@@ -566,8 +578,7 @@ Partial Public Class exchAPI
 
             If includeTradedVol Then extractTradedVolume(tradedVolumeFromBook(book), True, tb, marketId)
             If includeFullDepth Or ladderDepth > 3 Then
-                marketDepthString = marketDepthFromBook(book, marketId)
-                lastMarketDepthMarketId = marketId
+                setMarketDepth(marketDepthFromBook(book, marketId), marketId)
             End If
             resultCode = "OK"
             Return compressBook(book, marketId)
@@ -1488,14 +1499,70 @@ Partial Public Class exchAPI
     ''' marketDepthFromBook, and notes the market in lastMarketDepthMarketId.
     ''' </summary>
     Private Sub compressMarketDepthBetdaq(ByVal market As betdaq.MarketTypeWithPrices, ByVal tb As betfairTabPage)
-        marketDepthString = secondExchangeDepth(market)
-        lastMarketDepthMarketId = market.Id
+        setMarketDepth(secondExchangeDepth(market), market.Id)
     End Sub
 
     Private Sub compressMarketDepthMatchbet(ByVal market As matchbet.MarketTypeWithPrices, ByVal tb As betfairTabPage)
-        marketDepthString = secondExchangeDepth(market)
-        lastMarketDepthMarketId = market.Id
+        setMarketDepth(secondExchangeDepth(market), market.Id)
     End Sub
+
+    ''' <summary>
+    ''' Keeps a full depth string in marketDepthString, notes its market in lastMarketDepthMarketId
+    ''' and reads it into marketDepths: five fields a price (odds, back, lay, BSP back, BSP lay)
+    ''' after each selection's "|".
+    ''' </summary>
+    Private Sub setMarketDepth(ByVal depthString As String, ByVal marketId As Long)
+        Dim depths As Hashtable = Hashtable.Synchronized(New Hashtable)
+        For Each selection As String In Split(depthString, ":").Skip(1)
+            Dim details() As String = Split(selection, "|")
+            Dim md As New myMarketDepth
+            md.selecId = Split(details(0), "~")(0)
+            Dim fields() As String = If(details.Length > 1, Split(details(1), "~"), New String() {})
+            Dim levels As New List(Of AvailabilityInfo)
+            For i As Integer = 0 To fields.Length - 5 Step 5
+                Dim a As New AvailabilityInfo
+                a.odds = getVal(fields(i))
+                a.totalAvailableBackAmount = getVal(fields(i + 1))
+                a.totalAvailableLayAmount = getVal(fields(i + 2))
+                a.totalBspBackAmount = getVal(fields(i + 3))
+                a.totalBspLayAmount = getVal(fields(i + 4))
+                levels.Add(a)
+            Next
+            md.marketDepth = levels.ToArray
+            depths(md.selecId) = md
+        Next
+        marketDepthString = depthString
+        marketDepths = depths
+        lastMarketDepthMarketId = marketId
+    End Sub
+
+    ''' <summary>
+    ''' Drops the traded volumes read so far and their history, so that those of a replayed
+    ''' market build up again from where the replay now stands.
+    ''' </summary>
+    Public Sub clearRecentTradedVolumes()
+        SyncLock tradedVolumeHistory
+            tradedVolumeHistory.Clear()
+        End SyncLock
+        tradedVolumes.Clear()
+        averagePrices.Clear()
+        tradedVolumeString = ""
+    End Sub
+
+    ''' <summary>
+    ''' The exchange's rates from GBP by currency code (listCurrencyRates/ of the account
+    ''' operations), or Nothing when they could not be read.
+    ''' </summary>
+    Public Shared Function getCurrencyRates() As Hashtable
+        Dim reply As String = postExchangeRequest(accountURL & "listCurrencyRates/", "{""fromCurrency"":""GBP""}", 30000, True, False)
+        Dim rates As ArrayList = TryCast(JSON.JSON.JsonDecode(reply), ArrayList)
+        If IsNothing(rates) Then Return Nothing
+        Dim table As New Hashtable
+        For Each r As Hashtable In rates
+            table(CStr(r("currencyCode"))) = jsonDouble(r("rate"))
+        Next
+        Return table
+    End Function
 
     Private Shared Function secondExchangeDepth(ByVal market As Object) As String
         Dim sb As New StringBuilder
@@ -1604,6 +1671,14 @@ Public Class MarketData
     Public Const exchangeIdBetfair As Integer = 1
     Public Const exchangeIdBetdaq As Integer = 2
     Public Const exchangeIdMatchbook As Integer = 3
+End Class
+
+''' <summary>
+''' The depth of one selection: what is on offer at each price, prices ascending.
+''' </summary>
+Public Class myMarketDepth
+    Public selecId As String
+    Public marketDepth() As AvailabilityInfo
 End Class
 
 ''' <summary>
