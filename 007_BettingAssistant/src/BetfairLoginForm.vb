@@ -34,7 +34,7 @@ Public Class BetfairLoginForm
 
     Private Sub populateProfiles()
         Try
-            Dim profiles() As String = LoginForm.getProfileNames()
+            Dim profiles() As String = PortableSettingsProvider.getProfileNames()
             Dim i As Integer
             ProfileCombo.Items.Clear()
 

@@ -81,6 +81,15 @@ Public Class CancelBetsResult
     Public betId As Long
     Public resultCode As CancelBetsResultEnum
     Public sizeCancelled As Double
+
+    ''' <summary>
+    ''' The cancel went through: the whole remainder or the part asked for was cancelled.
+    ''' </summary>
+    Public ReadOnly Property success As Boolean
+        Get
+            Return resultCode = CancelBetsResultEnum.OK Or resultCode = CancelBetsResultEnum.REMAINING_CANCELLED
+        End Get
+    End Property
 End Class
 
 Public Class CancelBetsResp

@@ -156,7 +156,7 @@ Class layOddsCell
             Dim backBr As New SolidBrush(My.Settings.backOddsColor)
             Dim layBr As New SolidBrush(My.Settings.layOddsColor)
             Dim fnt As New Font(My.Settings.gridFontName, My.Settings.gridFontSize)
-            Dim fnt3 As New Font(My.Settings.gridFontName, My.Settings.gridFontSize * 1.25, FontStyle.Bold)
+            Dim fnt3 As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Bold)
             Dim format As New StringFormat
             Dim bodsBr As SolidBrush = Nothing
             Dim hiliteCrossAreaPen As Pen

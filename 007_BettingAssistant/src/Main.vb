@@ -114,7 +114,7 @@ Partial Public Class Main
     ''' Shared means this one icon is common to every Main instance in the AppDomain. Replacing it
     ''' affects all of them.
     ''' </summary>
-    Shared appIcon As Icon
+    Friend Shared appIcon As Icon
     Dim soundNotificationsOnIcon As Icon
     Dim soundNotificationsOffIcon As Icon
     Dim screenRecordingActive As Boolean

@@ -33,6 +33,21 @@ Public Class PortableSettingsProvider
     End Function
 
     ''' <summary>
+    ''' The profiles that have a settings file, other than "Default", in name order.
+    ''' </summary>
+    Public Shared Function getProfileNames() As String()
+        Dim names As New List(Of String)
+        If Directory.Exists(settingsFolder) Then
+            For Each f In Directory.GetFiles(settingsFolder, "BettingAssistant_*.settings")
+                Dim name As String = Path.GetFileNameWithoutExtension(f).Substring("BettingAssistant_".Length)
+                If name <> "" AndAlso Not String.Equals(name, "Default", StringComparison.OrdinalIgnoreCase) Then names.Add(name)
+            Next
+        End If
+        names.Sort(StringComparer.OrdinalIgnoreCase)
+        Return names.ToArray
+    End Function
+
+    ''' <summary>
     ''' Adds a profile: its file starts as a copy of the current profile's saved settings.
     ''' </summary>
     Public Shared Sub createProfile(ByVal profile As String)

@@ -427,7 +427,7 @@ Partial Public Class RemoteLibRemoting
 
             tP = MainForm.TabControl1.TabPages(tabIndex)
             If Not IsNothing(tP) Then
-                betDesc = tP.backField(False, False, odds, stake, True)
+                tP.backField(False, False, odds, stake, True)
                 ' As in layField1, refs are read from every BetsData row.
                 ReDim ret(tP.BetsData.Rows.Count - 1)
                 For count = 0 To tP.BetsData.Rows.Count - 1

@@ -183,7 +183,7 @@ Public Class SelectionChart
                 If tb.asianMarket Then s = s & " " & tb.marketDetails.runners(i).handicap.ToString
                 ' Each runner then gets a win entry at an even index and a place entry at the
                 ' following odd index; the selection handler relies on this layout.
-                If tb.showPlaceMarketSelected = False Or tb.betfairInterfaceType <> betfairInterface.BetFirst Then
+                If tb.showPlaceMarketSelected = False Or tb.betfairInterfaceType <> BetFairInterFaceTypeEnum.Internet Then
                     SelectionCombo.items.Add(New SelectionComboItem(s, "", "", 0, ""))
                 Else
                     SelectionCombo.items.Add(New SelectionComboItem(s, "", "", 0, ""))

@@ -10,7 +10,7 @@ Public Class getMarketDepthParams
 End Class
 
 ''' <summary>
-''' Same fields as getMarketDepthParams, but a separate type with no shared base.
+''' The fields of getMarketDepthParams plus ausMarket, but a separate type with no shared base.
 ''' </summary>
 Public Class getAllTradedVolumeParams
     Public marketId As Integer
@@ -18,4 +18,5 @@ Public Class getAllTradedVolumeParams
     Public historicMarket As Boolean
     Public historicTickTime As Date
     Public thisInstance As Integer
+    Public ausMarket As Boolean
 End Class

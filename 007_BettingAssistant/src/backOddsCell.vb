@@ -157,7 +157,7 @@ Class backOddsCell
             Dim backBrush As New SolidBrush(My.Settings.backOddsColor)
             Dim layBrush As New SolidBrush(My.Settings.layOddsColor)
             Dim sFont As New Font(My.Settings.gridFontName, My.Settings.gridFontSize)
-            Dim headingFont As New Font(My.Settings.gridFontName, My.Settings.gridFontSize * 1.25, FontStyle.Bold)
+            Dim headingFont As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Bold)
             Dim sFormat As New StringFormat
             Dim amountsBr As Brush = Nothing
             Dim backBrushS, layBrushS, backBrushSS, layBrushSS As SolidBrush

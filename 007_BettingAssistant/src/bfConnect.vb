@@ -17,7 +17,7 @@ Partial Public Class exchAPI
         trainer = 1
     End Enum
 
-    Private Delegate Sub doPostDataCallBack(ByVal t As String, ByVal token As String, ByVal reqUrl As String, ByVal reqData As String)
+    Friend Delegate Sub doPostDataCallBack(ByVal t As String, ByVal token As String, ByVal reqUrl As String, ByVal reqData As String)
 
     Public Delegate Sub matchbetOrdersUpdatedEventHandler()
     Public Delegate Sub betdaqOrdersUpdatedEventHandler()

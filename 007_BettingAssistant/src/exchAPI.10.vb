@@ -190,7 +190,7 @@ Partial Public Class exchAPI
     ''' "" is returned at once and callBack gets the reply with callBackToken, url and postData.
     ''' logExchange writes the request and the reply to the diagnostic log.
     ''' </summary>
-    Private Function doPostData(ByVal url As String, ByVal postData As String, ByVal timeout As Integer,
+    Friend Function doPostData(ByVal url As String, ByVal postData As String, ByVal timeout As Integer,
                                 Optional ByVal jsonContent As Boolean = True, Optional ByVal asyncCall As Boolean = False,
                                 Optional ByVal callBack As doPostDataCallBack = Nothing, Optional ByVal callBackToken As String = "",
                                 Optional ByVal logExchange As Boolean = False) As String
