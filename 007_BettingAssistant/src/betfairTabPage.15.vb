@@ -115,6 +115,9 @@ Partial Public Class betfairTabPage
                                       marketResp As GetMarketResp
                                      ) As String
     Private Delegate Sub unsubCouponMarketsDeleg()
+#If OTHER_LADDER_VERSION Then
+    ' Left out of the build: this method belongs to another version's ladders and stream client
+    ' (ladders, betsMan, clientId, BetfairPricesStream exist nowhere here), and nothing calls it.
     ''' <summary>
     ''' Ladder i and betsMan.bm(i) are paired by index, so bm must have at least ladders.Count
     ''' entries or this loop throws. Every ladder is emptied and its bet count zeroed before this
@@ -127,6 +130,7 @@ Partial Public Class betfairTabPage
         Next
         BetfairPricesStream.clearData(stream.name, clientId, True)
     End Sub
+#End If
     Private Delegate Sub updateAllLadderBetsDeleg()
 
 

@@ -1195,6 +1195,7 @@ Partial Public Class betfairTabPage
                     setColumnIfPresent(row, "SelectionId", rn.selectionId.ToString)
                     setColumnIfPresent(row, "Selection", rn.name)
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)
+                    setColumnIfPresent(row, "index", BetsData.Rows.Count)
                     BetsData.Rows.Add(row)
                 Next
             End If
