@@ -25,14 +25,14 @@ Public Class PortableSettingsProviderTests
 
     <Fact>
     Public Sub ChangedSettingIsReadBackByAFreshInstanceAndUnreadOnesKeepTheirDefaults()
-        Dim settings As New My.MySettings()
+        Dim settings As New Betting_Assistant.My.MySettings()
         Dim defaultColour = settings.backOddsColor
-        Dim other As New My.MySettings()
+        Dim other As New Betting_Assistant.My.MySettings()
         other.keepInPlayByDefault = Not settings.keepInPlayByDefault
         other.gridFontName = "Courier New"
         other.Save()
 
-        Dim fresh As New My.MySettings()
+        Dim fresh As New Betting_Assistant.My.MySettings()
 
         Assert.Equal(Not settings.keepInPlayByDefault, fresh.keepInPlayByDefault)
         Assert.Equal("Courier New", fresh.gridFontName)
@@ -41,19 +41,19 @@ Public Class PortableSettingsProviderTests
 
     <Fact>
     Public Sub SecondProfileKeepsItsOwnValue()
-        Dim first As New My.MySettings()
+        Dim first As New Betting_Assistant.My.MySettings()
         first.gridFontName = "Arial Narrow"
         first.Save()
         PortableSettingsProvider.createProfile("Second")
         PortableSettingsProvider.profileName = "Second"
-        Dim second As New My.MySettings()
+        Dim second As New Betting_Assistant.My.MySettings()
         Assert.Equal("Arial Narrow", second.gridFontName)
         second.gridFontName = "Courier New"
         second.Save()
 
         PortableSettingsProvider.profileName = "Default"
-        Assert.Equal("Arial Narrow", New My.MySettings().gridFontName)
+        Assert.Equal("Arial Narrow", New Betting_Assistant.My.MySettings().gridFontName)
         PortableSettingsProvider.profileName = "Second"
-        Assert.Equal("Courier New", New My.MySettings().gridFontName)
+        Assert.Equal("Courier New", New Betting_Assistant.My.MySettings().gridFontName)
     End Sub
 End Class
