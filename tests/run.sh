@@ -10,10 +10,5 @@ xunit() { xvfb-run -a mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/too
 dotnet build tests/PartsTests/PartsTests.vbproj -nologo -v q
 xunit tests/PartsTests/bin/Debug/PartsTests.dll
 
-# Part 007 does not compile yet: its errors are counted, and its tests run once it builds.
-if dotnet build 007_BettingAssistant/src/BettingAssistant.vbproj -nologo -v q > /tmp/build-007.log 2>&1; then
-    dotnet build tests/BettingAssistantTests/BettingAssistantTests.vbproj -nologo -v q
-    xunit tests/BettingAssistantTests/bin/Debug/BettingAssistantTests.dll
-else
-    echo "Part 007 does not compile yet: $(grep ' error ' /tmp/build-007.log | sort -u | wc -l) errors in its build."
-fi
+dotnet build tests/BettingAssistantTests/BettingAssistantTests.vbproj -nologo -v q
+xunit tests/BettingAssistantTests/bin/Debug/BettingAssistantTests.dll
