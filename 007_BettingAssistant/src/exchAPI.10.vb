@@ -156,7 +156,8 @@ Partial Public Class exchAPI
     Private Shared Function exchangeHttpClient() As HttpClient
         SyncLock httpClientSync
             If IsNothing(httpClientShared) Then
-                If My.Settings.http2Enabled Then
+                ' WinHttpHandler needs Windows' winhttp.dll: elsewhere it is built but every request fails.
+                If My.Settings.http2Enabled AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
                     httpClientShared = CreateHttpClientPreferH2()
                 Else
                     httpClientShared = New HttpClient(New HttpClientHandler With {.AutomaticDecompression = DecompressionMethods.GZip Or DecompressionMethods.Deflate})
