@@ -57,7 +57,8 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' BetsData holds one row per runner of the market shown: its prices, stakes and profit
     ''' columns, all read as text. "index" is the row's position in the table, so a row of the
-    ''' sorted view leads back to it. BetsManData holds the tab's bets, one row per bet and state
+    ''' sorted view leads back to it; "sortKey" is the number the view is sorted on (gridSortOrder).
+    ''' BetsManData holds the tab's bets, one row per bet and state
     ''' ("U" unmatched, "F" matched), keyed on both.
     ''' </summary>
     Private Sub createDataTables()
@@ -73,6 +74,7 @@ Partial Public Class betfairTabPage
             BetsData.Columns.Add(col, GetType(String))
         Next
         BetsData.Columns.Add("index", GetType(Integer))
+        BetsData.Columns.Add("sortKey", GetType(Decimal))
 
         BetsManData = New DataTable("BetsManData")
         For Each col As String In {"BetRef", "Status", "MarketId", "SelectionId", "Selection", "SubMarket", "Type", "Odds", "Stake"}
@@ -240,6 +242,7 @@ Partial Public Class betfairTabPage
     Private Sub createOptionControls()
         refreshRate = New CustomNumericUpDown With {.DecimalPlaces = 2, .Minimum = 0.05D, .Maximum = 600D, .Increment = 0.5D, .Value = 1D}
         autoRefreshTickBox = New MyCheckBox With {.Text = "Auto refresh", .Checked = True}
+        autoRefresh = autoRefreshTickBox.Checked
         fullStreamCheckBox = New MyCheckBox With {.Text = "Full stream"}
         throttleUpDown = New NumericUpDown With {.Minimum = 0, .Maximum = 1000}
         throttleChanged()
@@ -274,8 +277,8 @@ Partial Public Class betfairTabPage
         offsetRequestRightClickCB = New MyCheckBox With {.Text = "Right click"}
         addOptionsPage("Offset", optionLabel("Back"), backOffsetUpDown, optionLabel("Lay"), layOffsetUpDown, offsetRequestRightClickCB)
 
-        altLevelProfitTickOffset = New OffsetNumericUpDown
-        altLevelProfitOffsetOpposing = New MyCheckBox With {.Text = "Opposing"}
+        altLevelProfitTickOffset = New OffsetNumericUpDown With {.Minimum = -100, .Maximum = 100, .Value = Math.Max(-100, Math.Min(100, My.Settings.altLevelProfitTickOffset))}
+        altLevelProfitOffsetOpposing = New MyCheckBox With {.Text = "Opposing", .Checked = My.Settings.altLevelProfitOffsetOpposing}
         addOptionsPage("Alt level profit", optionLabel("Ticks"), altLevelProfitTickOffset, altLevelProfitOffsetOpposing)
 
         overrideOddsCheckBox = New MyCheckBox With {.Text = "Override back odds"}
@@ -283,6 +286,10 @@ Partial Public Class betfairTabPage
         overrideLayOddsCheckbox = New MyCheckBox With {.Text = "Override lay odds"}
         overrideLayOddsTB = New MyTextBox
         addOptionsPage("Override odds", overrideOddsCheckBox, overrideBackOddsTB, overrideLayOddsCheckbox, overrideLayOddsTB)
+        ' The boxes that only count while their check box is ticked start as their check box is.
+        fillKillCheckBox_CheckedChanged(Nothing, Nothing)
+        overrideOddsCheckBox_CheckedChanged(Nothing, Nothing)
+        overrideLayOddsCheckbox_CheckedChanged(Nothing, Nothing)
 
         fieldBetEnableTickOffset = New MyCheckBox With {.Text = "Tick offset"}
         fieldBetEnableStopLoss = New MyCheckBox With {.Text = "Stop loss"}

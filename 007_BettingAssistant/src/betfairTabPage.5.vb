@@ -593,7 +593,7 @@ Partial Public Class betfairTabPage
     End Function
 
 
-    Private Sub DoRefreshRateChange()
+    Private Sub DoRefreshRateChange() Handles refreshRate.OnValueChanged
         Try
             If beingCreated Then Exit Sub
             ' This compares the old rate, because currentRefreshRate is only updated below.

@@ -1,0 +1,501 @@
+Imports System.Threading
+
+Partial Public Class betfairTabPage
+    Inherits TabPage
+
+#Region "Header buttons"
+
+    Private Sub closeAllButton_Click(sender As Object, e As EventArgs) Handles closeAllButton.Click
+        placeMultiGreenUpBets(False)
+    End Sub
+
+    Private Sub altCloseAllButton_Click(sender As Object, e As EventArgs) Handles altCloseAllButton.Click
+        placeMultiGreenUpBets(True)
+    End Sub
+
+    ''' <summary>
+    ''' The level profit column is worked out afresh as the pointer reaches the button, so a click
+    ''' closes the positions it shows.
+    ''' </summary>
+    Private Sub closeAllButton_MouseEnter(sender As Object, e As EventArgs) Handles closeAllButton.MouseEnter
+        calcGreenUp()
+    End Sub
+
+    ''' <summary>
+    ''' A right click starts the auto close: once the seconds asked for have run down in the count
+    ''' down label, all positions are closed. The cancel button beside the label stops it.
+    ''' </summary>
+    Private Sub closeAllButton_MouseDown(sender As Object, e As MouseEventArgs) Handles closeAllButton.MouseDown
+        If e.Button <> MouseButtons.Right Then Exit Sub
+        Dim secs As Decimal = getVal(InputBox("Close all positions in (seconds):", "Auto close", "60"))
+        If secs <= 0 Then Exit Sub
+        stopAutoClose()
+        autoCloseTime = Now.AddSeconds(secs)
+        autoCloseCountDown.Visible = True
+        autoCloseCancelButton.Visible = True
+        autoCloseTimer = New Threading.Timer(AddressOf autoCloseTick, Nothing, 0, 1000)
+    End Sub
+
+    Private Sub autoCloseCancelButton_Click(sender As Object, e As EventArgs) Handles autoCloseCancelButton.Click
+        stopAutoClose()
+        setLastActionLabelText("Last action: auto close cancelled", Color.White)
+    End Sub
+
+    Private Sub stopAutoClose()
+        If Not IsNothing(autoCloseTimer) Then autoCloseTimer.Dispose()
+        autoCloseTimer = Nothing
+        autoCloseCountDown.Visible = False
+        autoCloseCancelButton.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Callback of autoCloseTimer (thread pool): the count down is shown on the UI thread, and at
+    ''' zero the positions are closed.
+    ''' </summary>
+    Private Sub autoCloseTick(ByVal state As Object)
+        Try
+            If closing Or Not IsHandleCreated Then Exit Sub
+            BeginInvoke(New MethodInvoker(Sub()
+                                              If IsNothing(autoCloseTimer) Then Exit Sub
+                                              Dim left As TimeSpan = autoCloseTime - Now
+                                              If left.TotalSeconds <= 0 Then
+                                                  stopAutoClose()
+                                                  placeMultiGreenUpBets(False)
+                                              Else
+                                                  autoCloseCountDown.Text = String.Format("{0:00}:{1:00}:{2:00}", Math.Floor(left.TotalHours), left.Minutes, left.Seconds)
+                                              End If
+                                          End Sub))
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sets the auto cash-out level of the market (0 cancels it), as the Excel CASHOUT trigger
+    ''' does: a new level is sent only while the highest profit is at least 0.02 and above it.
+    ''' </summary>
+    Private Sub autoCashoutButton_Click(sender As Object, e As EventArgs) Handles autoCashoutButton.Click
+        Dim answer As String = InputBox("Auto cash out at a profit of (0 cancels):", "Auto Cashout", autoCashoutLevel.ToString("0.00"))
+        If answer = "" Then Exit Sub
+        Dim level As Decimal = getVal(answer)
+        Dim marketId As String = String.Format("1.{0}", currentMarketId)
+        Dim t As New Thread(Sub()
+                                Try
+                                    Dim api As New exchAPI
+                                    Dim ok As Boolean
+                                    If level = autoCashoutLevel Then
+                                        ok = True
+                                    ElseIf level > 0 Then
+                                        ok = highestProfit >= CDec(0.02) And level < highestProfit AndAlso api.setCashOut(marketId, level).Result
+                                    Else
+                                        ok = api.cancelCashOut(marketId).Result
+                                    End If
+                                    If ok Then
+                                        autoCashoutLevel = Math.Max(level, 0)
+                                    Else
+                                        setLastActionLabelText("Auto cashout not set", Color.Red)
+                                    End If
+                                Catch ex As Exception
+                                    logDiagnostic(Me, "autoCashoutButton:" & ex.ToString)
+                                End Try
+                            End Sub)
+        t.IsBackground = True
+        t.Start()
+    End Sub
+
+    Private Sub backFieldButton_Click(sender As Object, e As EventArgs) Handles backFieldButton.Click
+        backField(True, verifyBetsCheckBox.Checked)
+    End Sub
+
+    Private Sub cancelBetsButton_Click(sender As Object, e As EventArgs) Handles cancelBetsButton.Click, cancelBetsButton1.Click, ladderCancelAllButton.Click
+        cancelUnmatched(False, "", "", True)
+    End Sub
+
+    ''' <summary>
+    ''' "Cancel all bets (All markets)": the unmatched bets of every market tab and of the markets
+    ''' of their coupons.
+    ''' </summary>
+    Private Sub cancelBetsButton2_Click(sender As Object, e As EventArgs) Handles cancelBetsButton2.Click
+        For Each tp As betfairTabPage In MainForm.TabControl1.TabPages
+            tp.cancelUnmatched(False, "", "", True)
+            For Each sub_ As betfairTabPage In tp.TabControl2.TabPages
+                sub_.cancelUnmatched(False, "", "", True)
+            Next
+        Next
+    End Sub
+
+    Private Sub ladderCloseAllLabel_Click(sender As Object, e As EventArgs) Handles ladderCloseAllLabel.Click
+        placeLadderHedgeAllBets()
+    End Sub
+
+    Private Sub switchInterface_Click(sender As Object, e As EventArgs) Handles gridToLadderButton.Click, ladderToGridButton.Click
+        switchInterfaceClicked(False)
+    End Sub
+
+    Private Sub ladderXMButton_Click(sender As Object, e As EventArgs) Handles ladderXMButton.Click
+        toggleCrossMatching()
+    End Sub
+
+    Private Sub popupLadderButton_Click(sender As Object, e As EventArgs) Handles popupLadderButton.Click
+        Dim lp As New LadderPopup(Me)
+        lp.Show()
+    End Sub
+
+    Private Sub ladderLiveStreamButton_Click(sender As Object, e As EventArgs) Handles ladderLiveStreamButton.Click
+        Try
+            If My.Settings.displayLiveVideoPopUpFromChromeBrowser Then
+                Dim blv As New BetfairLiveVideoChromePopUp
+                blv.showBetfairVideoPopUpDefaultBrowser(Me)
+            ElseIf My.Settings.externalBetfairLiveStreamForm Then
+                Dim blv As New LaunchExternalLiveStream(Me)
+            Else
+                Dim bst As New BetfairLiveStream.LiveStreamForm
+                bst.Show()
+                bst.showVideo(My.Settings.liveVideoZoomFactor, My.Settings.liveVideoScrollBars, currentMarketNode.bfEvent.eventId, currentMarketNode.bfEvent.parentId, marketDetails.eventTypeId, currentMarket)
+            End If
+        Catch ex As Exception
+            logDiagnostic(Nothing, ex.ToString, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The price charts of all the market's runners, in the market's order.
+    ''' </summary>
+    Private Sub ladderChartsButton_Click(sender As Object, e As EventArgs) Handles ladderChartsButton.Click
+        Try
+            Dim sport As String = "horseracing"
+            Select Case marketDetails.eventTypeId
+                Case 1 : sport = "soccer"
+                Case 2 : sport = "tennis"
+                Case 4 : sport = "cricket"
+                Case 4339 : sport = "greyhound"
+                Case 6422 : sport = "snooker"
+            End Select
+            Dim ids As New List(Of String)
+            For Each r As Runner In marketDetails.runners
+                ids.Add(r.selectionId.ToString)
+            Next
+            Dim hc As New HistoricalCharts
+            If historicMarket Then
+                hc.startUrl = "https://www.charts-vendor.example/bfcharts/historical_chart_all_runners.vbhtml?marketId=" & currentMarketId & "&order=" & String.Join(",", ids) & "&inPlay=1&sport=" & sport
+                hc.historicMarkets = True
+            Else
+                hc.startUrl = "https://www.charts-vendor.example/bfcharts/current_chart_all_runners.vbhtml?marketId=" & currentMarketId & "&order=" & String.Join(",", ids)
+            End If
+            hc.isChartsPopUp = True
+            hc.Text = currentMarket
+            hc.Show()
+        Catch ex As Exception
+            logDiagnostic(Me, "ladderChartsButton:" & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub manualRefresh_Click(sender As Object, e As EventArgs) Handles manualRefreshButton.Click, manualRefreshIcon.Click, totalMatchedLabel.DoubleClick
+        requestRefresh()
+    End Sub
+
+    Private Sub refreshBetsButton_Click(sender As Object, e As EventArgs) Handles refreshBetsButton.Click
+        requestBetsRefresh()
+    End Sub
+
+    Private Sub myBetsToolStripButton_Click(sender As Object, e As EventArgs) Handles myBetsToolStripButton.Click
+        toggleBetsManagerDisplayed()
+        My.Settings.myBetsDisplayed = betsManagerDisplayed
+    End Sub
+
+    ''' <summary>
+    ''' The bets manager options; bets are read again when a change asks for it.
+    ''' </summary>
+    Private Sub myBetsOptionsToolStripButton_Click(sender As Object, e As EventArgs) Handles myBetsOptionsToolStripButton.Click
+        Using f As New MyBetsOptions
+            If f.ShowDialog() = DialogResult.OK And f.refreshRequired Then requestBetsRefresh()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Shows only the unmatched bets ("U") of the bets manager while ticked.
+    ''' </summary>
+    Private Sub filterUnmatchedBetsManager_CheckedChanged(sender As Object, e As EventArgs) Handles filterUnmatchedBetsManager.CheckedChanged
+        BetsManData.DefaultView.RowFilter = If(filterUnmatchedBetsManager.Checked, "Status = 'U'", "")
+    End Sub
+
+    Private Sub testButton_Click(sender As Object, e As EventArgs) Handles testButton.Click
+        testBelowMinStakes()
+    End Sub
+
+    Private Sub closeMenuItem_Click(sender As Object, e As EventArgs) Handles closeMenuItem.Click
+        closeMarket()
+    End Sub
+
+    ''' <summary>
+    ''' Adds a stop loss on the selection chosen in the stop loss box to the stop loss bets window.
+    ''' </summary>
+    Private Sub stopLossSubmitButton_Click(sender As Object, e As EventArgs) Handles stopLossSubmitButton.Click
+        If stopLossSelection.SelectedIndex = -1 Then Exit Sub
+        If IsNothing(stopLBetsForm) Then stopLBetsForm = New StopLossBetsForm(Me)
+        stopLBetsForm.addSelection(stopLossSelection.SelectedIndex, True)
+        stopLBetsForm.Show()
+        setStopLossButtonActive(True)
+    End Sub
+
+#End Region
+
+#Region "Markets and quick pick"
+
+    Private Sub marketsRefreshButton_Click(sender As Object, e As EventArgs) Handles marketsRefreshButton.Click
+        listMarkets(True, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Finds the first market of the tree whose name or path holds the text asked for and shows
+    ''' it in the tree.
+    ''' </summary>
+    Private Sub marketSearchButton_Click(sender As Object, e As EventArgs) Handles marketSearchButton.Click
+        Dim key As String = InputBox("Market name:", "Search").Trim
+        If key = "" Then Exit Sub
+        Dim tree As MyTreeView = MainForm.selectMarketTreeFrm.selectMarketTree
+        Dim found() As eventTreeNode = tree.searchMarkets(key, "", False, False, Date.MinValue, Date.MaxValue)
+        If IsNothing(found) Then
+            MsgBox("No market found for " & key)
+            Exit Sub
+        End If
+        tree.SelectedNode = found(0)
+        found(0).EnsureVisible()
+    End Sub
+
+    Private Sub selectMarketClose_Click(sender As Object, e As EventArgs) Handles selectMarketClose.Click
+        MainForm.selectMarketTreeFrm.Hide()
+    End Sub
+
+    ''' <summary>
+    ''' Enter opens the market picked in the quick pick list; Delete takes it off the list.
+    ''' </summary>
+    Private Sub quickPickList_KeyUp(sender As Object, e As KeyEventArgs) Handles quickPickList.KeyUp
+        Dim i As Integer = quickPickList.SelectedIndex
+        If i = -1 Then Exit Sub
+        If e.KeyCode = Keys.Enter Then
+            quickPickList.selecIndex = i
+        ElseIf e.KeyCode = Keys.Delete Then
+            quickPickList.Items.RemoveAt(i)
+            quickPickList.itemsList.RemoveAt(i)
+            checkQuickPickList(currentMarketId)
+            quickPickItemsDeleted()
+            quickPickListContentChanged()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' While the pointer is over the list the mouse wheel scrolls it, as for the market tree.
+    ''' </summary>
+    Private Sub quickPickList_MouseEnter(sender As Object, e As EventArgs) Handles quickPickList.MouseEnter
+        RedirectMessageFilter.AddMessageFilter(quickPickList.Handle)
+    End Sub
+
+    Private Sub wheelTarget_MouseLeave(sender As Object, e As EventArgs) Handles quickPickList.MouseLeave, betsManGrid.MouseLeave
+        RedirectMessageFilter.RemoveMessageFilter()
+    End Sub
+
+    Private Sub betsManGrid_MouseEnter(sender As Object, e As EventArgs) Handles betsManGrid.MouseEnter
+        RedirectMessageFilter.AddMessageFilter(betsManGrid.Handle)
+    End Sub
+
+    ''' <summary>
+    ''' The owner-drawn quick pick items are drawn again at the panel's new width.
+    ''' </summary>
+    Private Sub leftPanel_Resize(sender As Object, e As EventArgs) Handles leftPanel.Resize
+        If Not IsNothing(quickPickList) Then quickPickList.Invalidate()
+    End Sub
+
+#End Region
+
+#Region "Prices area"
+
+    ''' <summary>
+    ''' As over the grids themselves: the space bar is ignored and, where the setting asks for it,
+    ''' the mouse wheel scrolls the grids while the pointer is over them.
+    ''' </summary>
+    Private Sub pricesPanelTableLayoutPanel_MouseEnter(sender As Object, e As EventArgs) Handles pricesPanelTableLayoutPanel.MouseEnter
+        ApplicationLevelKeyboardEvents.ignoreSpaceBar = True
+        If My.Settings.mouseWheelScrollsGrid Then RedirectMessageFilter.AddMessageFilter(pricesPanelTableLayoutPanel.Handle)
+    End Sub
+
+    Private Sub pricesPanelTableLayoutPanel_MouseLeave(sender As Object, e As EventArgs) Handles pricesPanelTableLayoutPanel.MouseLeave
+        ApplicationLevelKeyboardEvents.ignoreSpaceBar = False
+        If My.Settings.mouseWheelScrollsGrid Then RedirectMessageFilter.RemoveMessageFilter()
+    End Sub
+
+    ''' <summary>
+    ''' Sorts the runners of the grid in the order chosen, as they stand now; a choice made by the
+    ''' user also becomes the order new markets open with (runnerOrder). Runners without a price, draw
+    ''' or SP go last. "Other" keeps the order shown.
+    ''' </summary>
+    Private Sub gridSortOrder_SelectedIndexChanged(sender As Object, e As EventArgs) Handles gridSortOrder.SelectedIndexChanged
+        Dim order As Integer = gridSortOrder.SelectedIndex
+        If order = -1 Or order = 9 Then Exit Sub
+        If Not ignoreSortOrderChange Then runnerOrder = order
+        Try
+            For i As Integer = 0 To BetsData.Rows.Count - 1
+                Dim row As DataRow = BetsData.Rows(i)
+                Dim k As Decimal = 0
+                Select Case order
+                    Case 1 : k = getOdds(row("Back Odds 1").ToString)
+                    Case 2 : k = getOdds(row("Lay Odds 1").ToString)
+                    Case 3 : k = getVal(row("raceCardNo").ToString)
+                    Case 5 : k = If(IsNothing(stallDraw) OrElse i > stallDraw.Length - 1, 0, stallDraw(i))
+                    Case 6 : k = If(IsNothing(stallDraw) OrElse i > stallDraw.Length - 1, 0, -stallDraw(i))
+                    Case 7 : k = -getVal(row("totalMatched").ToString)
+                    Case 8 : k = getVal(row("projectedSP").ToString)
+                End Select
+                If k = 0 And order <> 7 Then k = Decimal.MaxValue
+                row("sortKey") = k
+            Next
+            Select Case order
+                Case 0 : BetsData.DefaultView.Sort = ""
+                Case 4 : BetsData.DefaultView.Sort = "Selection"
+                Case Else : BetsData.DefaultView.Sort = "sortKey, index"
+            End Select
+            If Not IsNothing(gridInterface) Then gridInterface.refreshCells()
+        Catch ex As Exception
+            logDiagnostic(Me, "gridSortOrder:" & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub pricesPanel_SizeChanged(sender As Object, e As EventArgs) Handles pricesPanel.SizeChanged
+        resizeTableLayout()
+    End Sub
+
+    ''' <summary>
+    ''' The race progress bar and the historic time line span the header's width.
+    ''' </summary>
+    Private Sub pricesHeaderRightPanel_Resize(sender As Object, e As EventArgs) Handles pricesHeaderRightPanel.Resize
+        If Not IsNothing(raceProgBar) Then raceProgBar.Width = pricesHeaderRightPanel.Width
+        If historicMarket And IsNothing(parentTabPage) AndAlso pricesHeaderRightPanel.Controls.Contains(MainForm.HistoricTimeLine) Then
+            MainForm.HistoricTimeLine.Width = pricesHeaderRightPanel.Width
+        End If
+    End Sub
+
+#End Region
+
+#Region "Betting options"
+
+    ''' <summary>
+    ''' The four ways to keep a bet at the off exclude each other, as the automation interface sets
+    ''' them: ticking one clears the other three.
+    ''' </summary>
+    Private Sub keepBetOption_CheckedChanged(sender As Object, e As EventArgs) Handles keepInPlayCheckbox.CheckedChanged, spInPlayCheckBox.CheckedChanged, keepTickOffsetInPlayCB.CheckedChanged, keepTickOffsetSPCB.CheckedChanged
+        If Not CType(sender, CheckBox).Checked Then Exit Sub
+        For Each cb As CheckBox In {keepInPlayCheckbox, spInPlayCheckBox, keepTickOffsetInPlayCB, keepTickOffsetSPCB}
+            If Not cb Is sender Then cb.Checked = False
+        Next
+    End Sub
+
+    Private Sub fillKillCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles fillKillCheckBox.CheckedChanged
+        fillKillDelay.Enabled = fillKillCheckBox.Checked
+        fillKillBfAPICheckBox.Enabled = fillKillCheckBox.Checked
+    End Sub
+
+    Private Sub overrideOddsCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles overrideOddsCheckBox.CheckedChanged
+        overrideBackOddsTB.Enabled = overrideOddsCheckBox.Checked
+    End Sub
+
+    Private Sub overrideLayOddsCheckbox_CheckedChanged(sender As Object, e As EventArgs) Handles overrideLayOddsCheckbox.CheckedChanged
+        overrideLayOddsTB.Enabled = overrideLayOddsCheckbox.Checked
+    End Sub
+
+    ''' <summary>
+    ''' A tick offset delay (other than 0) is never shorter than the refresh rate, as a refresh
+    ''' rate change keeps it.
+    ''' </summary>
+    Private Sub tickOffsetDelay_OnValueChanged(sender As Object, e As EventArgs) Handles tickOffsetDelay.OnValueChanged
+        If tickOffsetDelay.Value < refreshRate.Value And tickOffsetDelay.Value <> 0 Then tickOffsetDelay.Value = refreshRate.Value
+        prevTickOffsetDelay = tickOffsetDelay.Value
+    End Sub
+
+    Private Sub refreshRate_KeyUp(sender As Object, e As KeyEventArgs) Handles refreshRate.KeyUp
+        If e.KeyCode = Keys.Enter Then setRefreshRate(refreshRate.Value)
+    End Sub
+
+    Private Sub autoRefreshTickBox_CheckedChanged(sender As Object, e As EventArgs) Handles autoRefreshTickBox.CheckedChanged
+        autoRefresh = autoRefreshTickBox.Checked
+        If autoRefresh And Not beingCreated Then requestRefresh()
+    End Sub
+
+    ''' <summary>
+    ''' Full streaming of this market's prices: the refresh rate box is shown only while prices
+    ''' are not fully streamed, and the stream subscription is checked again. Unless the change
+    ''' came from Excel, the markets of the coupon follow.
+    ''' </summary>
+    Private Sub fullStreamCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles fullStreamCheckBox.CheckedChanged
+        fullStreamingEnabled = fullStreamCheckBox.Checked
+        refreshRate.Visible = Not fullStreamingEnabled Or Not My.Settings.streamPrices
+        If Not IsNothing(label3) Then label3.Visible = refreshRate.Visible
+        If applyFullStreamAllCoupon Then
+            For Each tp As betfairTabPage In TabControl2.TabPages
+                tp.fullStreamingEnabled = fullStreamingEnabled
+            Next
+        End If
+        If Not IsNothing(exchAPI.bfStream) Then exchAPI.bfStream.checkResubRequired()
+    End Sub
+
+    Private Sub fullStreamRefreshTimer_Tick(sender As Object, e As EventArgs) Handles fullStreamRefreshTimer.Tick
+        If Not fullStreamRefreshReq Then Exit Sub
+        fullStreamRefreshReq = False
+        requestRefresh()
+    End Sub
+
+    ''' <summary>
+    ''' The request throttle is one setting for all tabs: a change here is saved and the other
+    ''' tabs show it.
+    ''' </summary>
+    Private Sub throttleUpDown_ValueChanged(sender As Object, e As EventArgs) Handles throttleUpDown.ValueChanged
+        If beingCreated OrElse My.Settings.throttleLimit = CInt(throttleUpDown.Value) Then Exit Sub
+        My.Settings.throttleLimit = CInt(throttleUpDown.Value)
+        RaiseEvent throttleLimitChanged()
+    End Sub
+
+    Private Sub altLevelProfitOffsetOpposing_CheckedChanged(sender As Object, e As EventArgs) Handles altLevelProfitOffsetOpposing.CheckedChanged
+        My.Settings.altLevelProfitOffsetOpposing = altLevelProfitOffsetOpposing.Checked
+        If Not beingCreated Then calcGreenUp()
+    End Sub
+
+    Private Sub altLevelProfitTickOffset_OnValueChanged(sender As Object, e As EventArgs) Handles altLevelProfitTickOffset.OnValueChanged
+        My.Settings.altLevelProfitTickOffset = CInt(altLevelProfitTickOffset.Value)
+        If Not beingCreated Then calcGreenUp()
+    End Sub
+
+    Private Sub altLevelProfitVisible_CheckedChanged(sender As Object, e As EventArgs) Handles altLevelProfitVisible.CheckedChanged
+        My.Settings.altLevelProfitEnabled = altLevelProfitVisible.Checked
+        altCloseAllButton.Visible = altLevelProfitVisible.Checked
+    End Sub
+
+#End Region
+
+#Region "Silks and web view"
+
+    ''' <summary>
+    ''' Loads the market's silks again (off the UI thread) and shows them.
+    ''' </summary>
+    Private Sub refreshSilksTimer_Tick(sender As Object, e As EventArgs) Handles refreshSilksTimer.Tick
+        refreshSilksTimer.Enabled = False
+        Dim m As Market = marketDetails
+        Dim id As String = currentMarketId
+        If IsNothing(m) Then Exit Sub
+        ThreadPool.QueueUserWorkItem(Sub()
+                                         Try
+                                             Dim s As New RefreshSilks(m)
+                                             BeginInvoke(New MethodInvoker(Sub()
+                                                                               refreshSilksObj = s
+                                                                               getSilks(id)
+                                                                           End Sub))
+                                         Catch ex As Exception
+                                             logDiagnostic(Me, "refreshSilksTimer:" & ex.ToString)
+                                         End Try
+                                     End Sub)
+    End Sub
+
+    Private Sub webView2_NavigationCompleted(sender As Object, e As Microsoft.Web.WebView2.Core.CoreWebView2NavigationCompletedEventArgs) Handles webView2.NavigationCompleted
+        If Not e.IsSuccess Then logDiagnostic(Me, "Web page not loaded: " & e.WebErrorStatus.ToString)
+    End Sub
+
+#End Region
+
+End Class
