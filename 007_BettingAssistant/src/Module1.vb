@@ -71,6 +71,7 @@ Public Module Module1
         OK = 0
         REMAINING_CANCELLED
         TAKEN_OR_LAPSED
+        UNKNOWN_ERROR
     End Enum
 
     Public Enum GetBetErrorEnum

@@ -667,7 +667,8 @@ Partial Public Class exchAPI
 
     ''' <summary>
     ''' The full depth of a book: "marketId~betDelay~" then per runner
-    ''' ":selectionId~index~matched~lastPrice~handicap~reductionFactor~~farSP~nearSP~bsp|" and
+    ''' ":selectionId~index~matched~lastPrice~handicap~reductionFactor~~~farSP~nearSP~bsp|" (the
+    ''' starting prices at fields 8 to 10, where part 005's decompressMarketDepth reads them) and
     ''' "odds~backAmount~layAmount~0~0~" per price, prices ascending.
     ''' </summary>
     Private Shared Function marketDepthFromBook(ByVal book As Hashtable, ByVal marketId As Integer) As String
@@ -679,7 +680,13 @@ Partial Public Class exchAPI
             If CStr(r("status")) <> "ACTIVE" Then Continue For
             Dim ltp As String = ""
             If Not IsNothing(r("lastPriceTraded")) Then ltp = jsonNumber(jsonDouble(r("lastPriceTraded")))
-            sb.Append(":").Append(CLng(jsonDouble(r("selectionId")))).Append("~").Append(index).Append("~").Append(jsonNumber(jsonDouble(r("totalMatched")))).Append("~").Append(ltp).Append("~").Append(jsonNumber(jsonDouble(r("handicap")))).Append("~").Append(jsonNumber(jsonDouble(r("adjustmentFactor")))).Append("~~~~|")
+            sb.Append(":").Append(CLng(jsonDouble(r("selectionId")))).Append("~").Append(index).Append("~").Append(jsonNumber(jsonDouble(r("totalMatched")))).Append("~").Append(ltp).Append("~").Append(jsonNumber(jsonDouble(r("handicap")))).Append("~").Append(jsonNumber(jsonDouble(r("adjustmentFactor")))).Append("~~~")
+            Dim sp As Hashtable = TryCast(r("sp"), Hashtable)
+            For Each key As String In {"farPrice", "nearPrice", "actualSP"}
+                If Not IsNothing(sp) AndAlso Not IsNothing(sp(key)) Then sb.Append(jsonNumber(jsonDouble(sp(key))))
+                If key <> "actualSP" Then sb.Append("~")
+            Next
+            sb.Append("|")
             Dim levels As New SortedDictionary(Of Double, Double())
             If Not IsNothing(r("ex")) Then
                 addDepthSide(levels, r("ex")("availableToBack"), 0)
@@ -952,6 +959,8 @@ Partial Public Class exchAPI
                         End If
                     ElseIf CStr(rep("errorCode")) = "BET_TAKEN_OR_LAPSED" Then
                         cr.resultCode = CancelBetsResultEnum.TAKEN_OR_LAPSED
+                    Else
+                        cr.resultCode = CancelBetsResultEnum.UNKNOWN_ERROR
                     End If
                     result.betResults(i) = cr
                 Next
