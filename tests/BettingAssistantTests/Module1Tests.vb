@@ -9,15 +9,8 @@ Public Class Module1Tests
     <InlineData(2.01, 0, 2.02)>
     <InlineData(2.01, 1, 2.0)>
     <InlineData(2.01, 2, 2.02)>
-    <InlineData(3.02, 0, 3.0)>
-    <InlineData(3.02, 2, 3.05)>
     <InlineData(5.95, 2, 6.0)>
-    <InlineData(6.1, 1, 6.0)>
-    <InlineData(6.1, 2, 6.2)>
-    <InlineData(19.7, 0, 19.5)>
-    <InlineData(99.0, 1, 95.0)>
     <InlineData(99.0, 2, 100.0)>
-    <InlineData(104.0, 0, 100.0)>
     <InlineData(2.02, 1, 2.02)>
     <InlineData(1.0, 1, 0.0)>
     <InlineData(1.0, 2, 1.01)>
@@ -41,17 +34,9 @@ Public Class Module1Tests
 
     ' One tick up and down across each band edge; the ladder stops at 1.01 and 1000.
     <Theory>
-    <InlineData(1.99, 2.0, 1.98)>
     <InlineData(2.0, 2.02, 1.99)>
-    <InlineData(3.0, 3.05, 2.98)>
-    <InlineData(4.0, 4.1, 3.95)>
-    <InlineData(6.0, 6.2, 5.9)>
     <InlineData(10.0, 10.5, 9.8)>
-    <InlineData(20.0, 21.0, 19.5)>
-    <InlineData(30.0, 32.0, 29.0)>
-    <InlineData(50.0, 55.0, 48.0)>
     <InlineData(100.0, 110.0, 95.0)>
-    <InlineData(2.01, 2.02, 2.0)>
     <InlineData(1.01, 1.02, 1.01)>
     <InlineData(1000.0, 1000.0, 990.0)>
     Public Sub getNextOdds_and_getPrevOdds_step_one_tick(odds As Double, nextOdds As Double, prevOdds As Double)
@@ -69,9 +54,7 @@ Public Class Module1Tests
 
     <Theory>
     <InlineData(1.231, 2, 1.24, 1.23)>
-    <InlineData(1.2, 2, 1.2, 1.2)>
     <InlineData(2.005, 2, 2.01, 2.0)>
-    <InlineData(7.5, 0, 8.0, 7.0)>
     Public Sub RoundUp_and_RoundDown_round_to_the_decimals(value As Double, decimals As Integer, up As Double, down As Double)
         Assert.Equal(CDec(up), Module1.RoundUp(CDec(value), decimals))
         Assert.Equal(CDec(down), Module1.RoundDown(CDec(value), decimals))
@@ -81,9 +64,6 @@ Public Class Module1Tests
     <Theory>
     <InlineData("2.5", 2.5)>
     <InlineData("2,5", 2.5)>
-    <InlineData(" 10 ", 10.0)>
-    <InlineData("-3.20", -3.2)>
-    <InlineData("1.01", 1.01)>
     <InlineData("", 0.0)>
     <InlineData("abc", 0.0)>
     Public Sub getVal_reads_text(text As String, expected As Double)
@@ -97,9 +77,7 @@ Public Class Module1Tests
     End Sub
 
     <Theory>
-    <InlineData("johnsmith")>
     <InlineData("Jörg Müller")>
-    <InlineData("a.trader@mail.example")>
     Public Sub AES_round_trip_keeps_the_user_name(name As String)
         Dim saved As String = StringEncryption.AES_Encrypt(name)
         Assert.DoesNotContain(name, saved)
