@@ -121,6 +121,9 @@ Partial Public Class Main
     ''' </summary>
     Private Sub startServers()
         Try
+            exchAPI.bfStream = New PricesStream
+            exchAPI.bfOrderStream = New BetfairOrderStream
+            exchAPI.bfOrderTestStream = New BetfairOrderStream
             server = New RemoteLibRemoting
             serverRemoting = server
             newServer = New RemoteLibNew
