@@ -176,7 +176,7 @@ Partial Public Class Excel
     Private Sub excelLog(ByVal action As String, ByVal errText As String)
         Try
             SyncLock excelLogSync
-                IO.File.AppendAllText(Module1.logPath & "\ExcelErrorLog.txt", Format(Now, "dd/MM/yyyy HH:mm:ss") & " " & action & ": " & errText & vbCrLf)
+                IO.File.AppendAllText(Module1.logPath & "\Excel_error_log.txt", Format(Now, "dd/MM/yyyy HH:mm:ss") & " " & action & ": " & errText & vbCrLf)
             End SyncLock
         Catch ex As Exception
         End Try
@@ -555,6 +555,7 @@ Partial Public Class Excel
                 If IsNothing(xlWS) Then Exit Try
                 If shouldChangeQuickPickWS And tb.excelExportQuickPick Then exportQuickPickList()
                 getData()
+                If tb.excelLogMyBets And Not IsNothing(myBetsWS) Then writeMyBets()
                 Dim row, col As Integer
                 Dim errMsg As String = ""
                 excelRefToRowCol(tb.excelCell, row, col)
@@ -622,7 +623,7 @@ Partial Public Class Excel
             Dim offsetMatchedFlag As String = ""
             ' A ref that an update replaced is written over with the new one, markers kept.
             SyncLock updatedRefs
-                Dim shown As String = Replace(Replace(Replace(Str1(wCellsT1(r + 1, 1)), "PENDING_", ""), "P", ""), "N", "")
+                Dim shown As String = Str1(Replace(Replace(Replace(Str1(wCellsT1(r + 1, 1)), "PENDING_", ""), "P", ""), "N", ""))
                 If updatedRefs.ContainsKey(shown) Then
                     wCellsT1(r + 1, 1) = Replace(Replace(Str1(wCellsT1(r + 1, 1)), "PENDING_", ""), shown, updatedRefs(shown))
                     updatedRefs.Remove(shown)
@@ -699,6 +700,92 @@ Partial Public Class Excel
             logDiagnostic(tb, "Error exporting quick pick list:" & ex.ToString, Nothing)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Rows of bets that the MyBets sheet shows below its heading row.
+    ''' </summary>
+    Private myBetsRows As Integer
+
+    ''' <summary>
+    ''' Writes the market's current bets, as getData read them, to the MyBets sheet: a heading row,
+    ''' then a bet a row (a bet's matched and unmatched parts on rows of their own). The rows that
+    ''' earlier bets left below them are blanked.
+    ''' </summary>
+    Private Sub writeMyBets()
+        Dim bets As New List(Of MUBet)
+        If Not IsNothing(currentBets) Then bets.AddRange(currentBets.Where(Function(b) Not IsNothing(b) AndAlso b.betId <> 0))
+        Dim n As Integer = Math.Max(bets.Count, myBetsRows)
+        Dim values(n, 7) As Object
+        Dim headings() As String = {"Bet ref", "Selection", "Type", "Odds", "Stake", "Status", "Placed", "Market"}
+        For c As Integer = 0 To 7
+            values(0, c) = headings(c)
+        Next
+        For i As Integer = 0 To bets.Count - 1
+            Dim b As MUBet = bets(i)
+            Dim name As String = b.selectionName
+            For Each pr As ExcelPriceRow In pricesData
+                If pr.selectionId = b.selectionId Then name = pr.selectionName
+            Next
+            values(i + 1, 0) = b.betId.ToString
+            values(i + 1, 1) = "'" & name
+            values(i + 1, 2) = b.betType.ToString
+            values(i + 1, 3) = b.price
+            values(i + 1, 4) = b.size
+            values(i + 1, 5) = If(b.betStatus = BetStatusEnum.U, "Unmatched", "Matched")
+            values(i + 1, 6) = Format(b.placedDate, "HH:mm:ss")
+            values(i + 1, 7) = tb.currentMarket
+        Next
+        Dim errMsg As String = setCells(getXLRange("A1", rowColToExcelRef(n + 1, 8), "Getting my bets range", myBetsWS), values, "Writing my bets")
+        If errMsg <> "" Then Throw New Exception(errMsg)
+        myBetsRows = bets.Count
+    End Sub
+
+    ''' <summary>
+    ''' What the link reaches, step by step (Excel Connection Problem Diagnosis): the spreadsheet
+    ''' application, its open workbooks, the linked workbook's sheets and the top left cell.
+    ''' </summary>
+    Public Function connectionDiagnosis() As String
+        Dim report As New Text.StringBuilder
+        report.AppendLine("Workbook: " & tb.excelWorkBook & "  Sheet: " & tb.excelSheet & "  Top left cell: " & tb.excelCell)
+        If tb.excelFileName <> "" Then report.AppendLine("Workbook file: " & tb.excelFileName)
+        Try
+            SyncLock Module1.excelCOMSync
+                Dim app As Object
+                If tb.excelFileName = "" Then
+                    app = GetObject(, "Excel.Application")
+                Else
+                    app = GetObject(tb.excelFileName).Application
+                End If
+                report.AppendLine("Excel application: found")
+                Dim books As Object = app.Workbooks
+                Dim book As Object = Nothing
+                For i As Integer = 1 To books.Count
+                    report.AppendLine("Open workbook: " & books.Item(i).Name)
+                    If books.Item(i).Name = tb.excelWorkBook Then book = books.Item(i)
+                Next
+                If IsNothing(book) Then
+                    report.AppendLine("The workbook " & tb.excelWorkBook & " is not open.")
+                Else
+                    Dim sheets As Object = book.Worksheets
+                    Dim sheet As Object = Nothing
+                    For i As Integer = 1 To sheets.Count
+                        report.AppendLine("Sheet: " & sheets.Item(i).Name)
+                        If sheets.Item(i).Name = tb.excelSheet Then sheet = sheets.Item(i)
+                    Next
+                    If IsNothing(sheet) Then
+                        report.AppendLine("The workbook has no sheet " & tb.excelSheet & ".")
+                    Else
+                        report.AppendLine("Top left cell " & tb.excelCell & ": " & Str1(sheet.Range(tb.excelCell).Value))
+                    End If
+                End If
+            End SyncLock
+        Catch ex As Exception
+            report.AppendLine("Error: " & ex.Message)
+            excelLog("Connection diagnosis", ex.ToString)
+        End Try
+        report.AppendLine("Last refreshed market: " & lastRefreshedMarketId)
+        Return report.ToString
+    End Function
 
     ''' <summary>
     ''' The tab's quick pick list changed: the next refresh writes it out again.

@@ -1000,6 +1000,116 @@ Partial Public Class Main
         f.Show()
     End Sub
 
+    ''' <summary>
+    ''' Log Current Prices: links the selected tab to a sheet of a workbook (the workbook's file, the
+    ''' sheet and the top left cell are asked for), or ends the link that it has.
+    ''' </summary>
+    Private Sub excelLinkMenuItem_Click(sender As Object, e As EventArgs) Handles excelLinkMenuItem.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) Then Exit Sub
+        If tb.excelSheet <> "" Then
+            unlinkExcel(tb)
+        Else
+            Dim fileName As String = Trim(displayMyInputBox("Workbook file", "Log Current Prices", IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "Book1.xlsx"), -1, -1))
+            If fileName = "" Then Exit Sub
+            Dim sheet As String = Trim(displayMyInputBox("Worksheet", "Log Current Prices", "Sheet1", -1, -1))
+            If sheet = "" Then Exit Sub
+            Dim cell As String = Trim(displayMyInputBox("Top left cell", "Log Current Prices", "A1", -1, -1))
+            If cell = "" Then Exit Sub
+            linkExcel(tb, fileName, sheet, cell)
+        End If
+        excelLinkMenuItem.Checked = (tb.excelSheet <> "")
+    End Sub
+
+    ''' <summary>
+    ''' Log Multiple Sheets Quick Link: links each tab, in tab order, to the sheet of the same
+    ''' position in one workbook, each from its top left cell.
+    ''' </summary>
+    Private Sub MenuItem78_Click(sender As Object, e As EventArgs) Handles MenuItem78.Click
+        Dim fileName As String = Trim(displayMyInputBox("Workbook file", "Log Multiple Sheets Quick Link", IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "Book1.xlsx"), -1, -1))
+        If fileName = "" Then Exit Sub
+        Dim sheets As New List(Of String)
+        Try
+            SyncLock excelCOMSync
+                Dim ws As Object = GetObject(fileName).Worksheets
+                For i As Integer = 1 To ws.Count
+                    sheets.Add(ws.Item(i).Name)
+                Next
+            End SyncLock
+        Catch ex As Exception
+            logDiagnostic(Nothing, "Excel quick link error:" & ex.ToString, Nothing)
+            MsgBox("Could not open workbook " & fileName & ": " & ex.Message, MsgBoxStyle.SystemModal)
+            Exit Sub
+        End Try
+        Dim linked As Integer = 0
+        For Each page As TabPage In TabControl1.TabPages
+            Dim tb As betfairTabPage = TryCast(page, betfairTabPage)
+            If IsNothing(tb) Or linked >= sheets.Count Then Continue For
+            linkExcel(tb, fileName, sheets(linked), "A1")
+            linked += 1
+        Next
+        If Not IsNothing(selectedTabPage) Then excelLinkMenuItem.Checked = (selectedTabPage.excelSheet <> "")
+        MsgBox(linked & " tab(s) linked to the sheets of " & fileName & ".", MsgBoxStyle.SystemModal)
+    End Sub
+
+    ''' <summary>
+    ''' Log Current Bets: the linked sheets also log the market's current bets on their
+    ''' "&lt;sheet&gt;_MyBets" (or "MyBets") sheet, or stop doing so.
+    ''' </summary>
+    Private Sub MenuItem139_Click(sender As Object, e As EventArgs) Handles MenuItem139.Click
+        My.Settings.excelLogCurrentBets = Not My.Settings.excelLogCurrentBets
+        MenuItem139.Checked = My.Settings.excelLogCurrentBets
+        For Each page As TabPage In TabControl1.TabPages
+            Dim tb As betfairTabPage = TryCast(page, betfairTabPage)
+            If Not IsNothing(tb) Then tb.excelLogMyBets = My.Settings.excelLogCurrentBets
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Excel Connection Problem Diagnosis: what the selected tab's link reaches of the workbook,
+    ''' written to the Excel diagnostic file and shown.
+    ''' </summary>
+    Private Sub MenuItem47_Click(sender As Object, e As EventArgs) Handles MenuItem47.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        Dim report As String
+        If IsNothing(tb) OrElse tb.excelSheet = "" OrElse IsNothing(tb.xl) Then
+            report = "The selected tab is not linked to a worksheet (Excel, Log Current Prices)."
+        Else
+            report = tb.xl.connectionDiagnosis()
+        End If
+        Try
+            IO.File.WriteAllText(IO.Path.Combine(logPath, "BA_Excel_Diagnostic.txt"), report)
+        Catch ex As Exception
+            logDiagnostic(Nothing, "Excel diagnosis file error:" & ex.ToString, Nothing)
+        End Try
+        MsgBox(report, MsgBoxStyle.SystemModal, "Excel Connection Problem Diagnosis")
+    End Sub
+
+    ''' <summary>
+    ''' Links the tab to the sheet of the workbook file, with the cell as its top left, and writes
+    ''' the market there at once.
+    ''' </summary>
+    Private Sub linkExcel(ByVal tb As betfairTabPage, ByVal fileName As String, ByVal sheet As String, ByVal cell As String)
+        Dim conn As New betfairTabPage.excelConnectionInfo
+        conn.excelFileName = fileName
+        conn.excelWorkBook = IO.Path.GetFileName(fileName)
+        conn.excelSheet = sheet
+        conn.excelCell = cell
+        tb.connectExcel(conn)
+        tb.excelUpdate()
+    End Sub
+
+    ''' <summary>
+    ''' Ends the tab's link: nothing more is written to or read from its sheet.
+    ''' </summary>
+    Private Sub unlinkExcel(ByVal tb As betfairTabPage)
+        tb.excelSheet = ""
+        tb.excelWorkBook = ""
+        tb.xlLinkActive = False
+        If Not IsNothing(tb.xl) Then tb.xl.releaseExcel()
+        logDiagnostic(tb, "Excel logging stopped.", Nothing)
+    End Sub
+
 #End Region
 
 #Region "Hidden menu items"

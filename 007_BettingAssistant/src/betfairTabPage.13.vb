@@ -12,7 +12,7 @@ Partial Public Class betfairTabPage
   ''' values come from excelConn; the rest come from My.Settings. Any exception is caught here, so
   ''' fields assigned before a failure stay set and the later ones keep their old values.
   ''' </summary>
-  Private Sub connectExcel(excelConn As excelConnectionInfo)
+  Friend Sub connectExcel(excelConn As excelConnectionInfo)
     Try
       Module1.logDiagnostic(Nothing, "Excel logging activated.", Nothing)
       excelLogMyBets = My.Settings.excelLogCurrentBets

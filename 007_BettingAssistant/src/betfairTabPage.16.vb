@@ -819,6 +819,7 @@ Partial Public Class betfairTabPage
         ThreadPool.QueueUserWorkItem(Sub()
                                          Try
                                              refreshPricesObj.requestRefreshWait()
+                                             excelUpdate()
                                          Catch ex As Exception
                                              logDiagnostic(Me, "requestRefresh:" & ex.ToString)
                                          Finally
@@ -1199,6 +1200,8 @@ Partial Public Class betfairTabPage
                     BetsData.Rows.Add(row)
                 Next
             End If
+            ReDim gridProfit(marketDetails.runners.Length - 1)
+            ReDim gridLiability(marketDetails.runners.Length - 1)
             Text = nde.Text
             createGridControls(marketDetails.runners.Length)
             checkQuickPickList(currentMarketId)

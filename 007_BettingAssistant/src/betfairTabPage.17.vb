@@ -89,6 +89,7 @@ Partial Public Class betfairTabPage
     Private Sub createOwnedObjects()
         refreshPricesObj = New RefreshPrices(Me)
         refreshBetsObj = New RefreshBets(Me)
+        bf = New BetfairAPI(False)
         refreshRaceDetailsObj = New UpdateRaceDetails
         excelSync = New Object
         marketLoadedFlag = New AutoResetEvent(False)

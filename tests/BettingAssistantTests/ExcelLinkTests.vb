@@ -1,0 +1,106 @@
+Imports System.IO
+Imports System.Reflection
+Imports Betting_Assistant
+Imports ExchangeStandIn
+Imports Xunit
+
+''' <summary>
+''' The Excel link of a tab (Excel*.vb) as the program joins it: a tab opens a market of the
+''' exchange stand-in and is linked to a sheet of a workbook of the spreadsheet stand-in, whose
+''' sheets are text files beside the workbook's file.
+''' </summary>
+Public Class ExcelLinkTests
+    Implements IDisposable
+
+    Private Const marketId As String = "1.170000001"
+    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly oldApiURL As String = exchAPI.apiURL
+    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ExcelLinkTests_" & Guid.NewGuid.ToString("N"))
+    ' Each test its own workbook name: the running spreadsheet application keeps the workbooks
+    ' that earlier tests opened, and the link finds its workbook by name.
+    Private ReadOnly bookName As String = "Prices_" & Guid.NewGuid.ToString("N") & ".xlsx"
+    Private ReadOnly book As String = Path.Combine(folder, bookName)
+
+    Public Sub New()
+        exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
+        exchange.addRunner(marketId, 101, "Alpha")
+        exchange.addRunner(marketId, 102, "Bravo")
+        exchange.addOffer(marketId, 101, "BACK", 3.1, 5)
+        exchange.addOffer(marketId, 101, "LAY", 3.2, 30)
+        exchange.addOffer(marketId, 102, "BACK", 4.5, 40)
+        exchange.start()
+        exchAPI.whichProxy = exchAPI.Proxies.betfair
+        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
+        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(book, "Sheet1" & vbLf)
+        ' The link answers to the program's one Main window.
+        Dim mainField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.NonPublic Or BindingFlags.Static)
+        If IsNothing(mainField.GetValue(Nothing)) Then mainField.SetValue(Nothing, New Main)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        exchange.stop()
+        exchAPI.apiURL = oldApiURL
+        exchAPI.accountURL = oldAccountURL
+        Directory.Delete(folder, True)
+    End Sub
+
+    ''' <summary>A tab on the market, linked to Sheet1 from its cell A1 as Log Current Prices
+    ''' links it.</summary>
+    Private Function linkedTab() As betfairTabPage
+        Dim tb As New betfairTabPage(False, Nothing, 0, 0)
+        Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .isWinMarket = True}, "\Horse Racing\Newbury")
+        Assert.Equal("", tb.goMarket(node, False, False, False, Nothing))
+        tb.connectExcel(New betfairTabPage.excelConnectionInfo With {.excelFileName = book, .excelWorkBook = bookName, .excelSheet = "Sheet1", .excelCell = "A1"})
+        Return tb
+    End Function
+
+    Private Sub refresh(ByVal tb As betfairTabPage)
+        tb.xl.excelUpdateComplete.Reset()
+        tb.excelUpdate()
+        Assert.True(tb.xl.excelUpdateComplete.WaitOne(30000))
+    End Sub
+
+    ''' <summary>The sheet's file as a user reads it: its rows and their cells.</summary>
+    Private Function sheetRows() As List(Of List(Of String))
+        Return File.ReadAllLines(book & ".Sheet1.txt").Select(Function(l) l.Split(CChar(vbTab)).ToList).ToList
+    End Function
+
+    <Fact>
+    Public Sub logging_a_market_writes_its_runners_into_the_sheet()
+        Dim tb As betfairTabPage = linkedTab()
+        refresh(tb)
+        Dim rows = sheetRows()
+        Assert.Equal("Total matched:", rows(2)(0))
+        Assert.Equal("Selection name", rows(3)(0))
+        Assert.Equal("Back Odds 1", rows(3)(5))
+        Assert.Equal("Alpha", rows(4)(0))
+        Assert.Equal("Bravo", rows(5)(0))
+        Assert.Equal(6, rows.Count)
+    End Sub
+
+    ' A back of 10 at 3 typed into the first runner's trigger cells (Q5:S5) is placed on the
+    ' exchange, and its ref comes back into the bet ref cell (T5).
+    <Fact>
+    Public Sub a_back_trigger_typed_into_the_sheet_places_its_bet()
+        Dim tb As betfairTabPage = linkedTab()
+        tb.enableTriggeredBetting = True
+        refresh(tb)
+        Dim rows = sheetRows()
+        While rows(4).Count < 19
+            rows(4).Add("")
+        End While
+        rows(4)(16) = "BACK"
+        rows(4)(17) = "3"
+        rows(4)(18) = "10"
+        File.WriteAllLines(book & ".Sheet1.txt", rows.Select(Function(r) String.Join(vbTab, r)))
+        refresh(tb)
+        Dim ref As String = sheetRows()(4)(19)
+        Dim bets As GetBetResp() = New exchAPI().getBets({ref}, False)
+        Assert.Equal(101, bets(0).bet.selectionId)
+        Assert.Equal(BetTypeEnum.B, bets(0).bet.betType)
+        Assert.Equal(10.0, bets(0).bet.requestedSize)
+    End Sub
+End Class
