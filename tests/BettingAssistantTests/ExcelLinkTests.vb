@@ -103,4 +103,33 @@ Public Class ExcelLinkTests
         Assert.Equal(BetTypeEnum.B, bets(0).bet.betType)
         Assert.Equal(10.0, bets(0).bet.requestedSize)
     End Sub
+
+    ' Log Current Bets: the market's bets are listed on the sheet's MyBets sheet.
+    <Fact>
+    Public Sub logging_current_bets_lists_the_markets_bets_on_the_mybets_sheet()
+        File.WriteAllText(book, "Sheet1" & vbLf & "Sheet1_MyBets" & vbLf)
+        Dim lay As New PlaceExchBets With {.selectionId = 102, .betType = BetTypeEnum.L, .betCategoryType = BetCategoryTypeEnum.E,
+                                           .betPersistenceType = BetPersistenceTypeEnum.NONE, .price = 4.0, .size = 6}
+        Dim placed As PlaceBetsResp = New exchAPI().placeOrders("170000001", False, {lay}, 10000, Nothing, Nothing, True, False)
+        Dim tb As betfairTabPage = linkedTab()
+        tb.excelLogMyBets = True
+        refresh(tb)
+        Dim rows = File.ReadAllLines(book & ".Sheet1_MyBets.txt").Select(Function(l) l.Split(CChar(vbTab))).ToList
+        Assert.Equal("Bet ref", rows(0)(0))
+        Assert.Equal(placed.betResults(0).betId.ToString, rows(1)(0))
+        Assert.Equal({"Bravo", "L", "4", "6", "Unmatched"}, rows(1).Skip(1).Take(5))
+        Assert.Equal(2, rows.Count)
+    End Sub
+
+    ' Excel Connection Problem Diagnosis: a link to a sheet that the workbook lacks is named, with
+    ' the workbook and the sheets that the link does reach.
+    <Fact>
+    Public Sub the_connection_diagnosis_names_a_sheet_the_workbook_lacks()
+        Dim tb As betfairTabPage = linkedTab()
+        tb.excelSheet = "Race9"
+        Dim report As String = tb.xl.connectionDiagnosis()
+        Assert.Contains("Open workbook: " & bookName, report)
+        Assert.Contains("Sheet: Sheet1", report)
+        Assert.Contains("The workbook has no sheet Race9.", report)
+    End Sub
 End Class
