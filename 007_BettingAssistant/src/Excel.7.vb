@@ -757,21 +757,20 @@ Partial Public Class Excel
                     app = GetObject(tb.excelFileName).Application
                 End If
                 report.AppendLine("Excel application: found")
-                Dim books As Object = app.Workbooks
-                Dim book As Object = Nothing
-                For i As Integer = 1 To books.Count
-                    report.AppendLine("Open workbook: " & books.Item(i).Name)
-                    If books.Item(i).Name = tb.excelWorkBook Then book = books.Item(i)
-                Next
+                ' Lists the workbooks or sheets of a collection and returns the one of that name.
+                Dim listAndFind = Function(items As Object, kind As String, name As String) As Object
+                                      Dim found As Object = Nothing
+                                      For i As Integer = 1 To items.Count
+                                          report.AppendLine(kind & ": " & items.Item(i).Name)
+                                          If items.Item(i).Name = name Then found = items.Item(i)
+                                      Next
+                                      Return found
+                                  End Function
+                Dim book As Object = listAndFind(app.Workbooks, "Open workbook", tb.excelWorkBook)
                 If IsNothing(book) Then
                     report.AppendLine("The workbook " & tb.excelWorkBook & " is not open.")
                 Else
-                    Dim sheets As Object = book.Worksheets
-                    Dim sheet As Object = Nothing
-                    For i As Integer = 1 To sheets.Count
-                        report.AppendLine("Sheet: " & sheets.Item(i).Name)
-                        If sheets.Item(i).Name = tb.excelSheet Then sheet = sheets.Item(i)
-                    Next
+                    Dim sheet As Object = listAndFind(book.Worksheets, "Sheet", tb.excelSheet)
                     If IsNothing(sheet) Then
                         report.AppendLine("The workbook has no sheet " & tb.excelSheet & ".")
                     Else
