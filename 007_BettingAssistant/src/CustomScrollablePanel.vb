@@ -26,8 +26,18 @@ Public Class CustomScrollablePanel
         Public nTrackPos As Integer
     End Structure
 
-    <DllImport("user32.dll", SetLastError:=True)>
+    <DllImport("user32.dll", SetLastError:=True, EntryPoint:="GetScrollInfo")>
+    Private Shared Function GetScrollInfoNative(ByVal hWnd As IntPtr, ByVal nBar As Integer, ByRef lpsi As SCROLLINFO) As Boolean
+    End Function
+
+    ' Where user32 lacks the entry point (Mono), the call fails as it does for a control with no
+    ' scroll range: the control keeps its own scroll bars.
     Private Shared Function GetScrollInfo(ByVal hWnd As IntPtr, ByVal nBar As Integer, ByRef lpsi As SCROLLINFO) As Boolean
+        Try
+            Return GetScrollInfoNative(hWnd, nBar, lpsi)
+        Catch ex As TypeLoadException
+            Return False
+        End Try
     End Function
 
     <DllImport("user32.dll", SetLastError:=True)>

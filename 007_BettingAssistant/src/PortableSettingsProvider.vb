@@ -79,7 +79,12 @@ Public Class PortableSettingsProvider
             ' A setting that was neither read nor set keeps what its file holds: its value was never built.
             For Each value As SettingsPropertyValue In collection
                 If (value.IsDirty OrElse value.Deserialized) AndAlso value.Property.Attributes(GetType(UserScopedSettingAttribute)) IsNot Nothing Then
-                    saved(value.Name) = CStr(value.SerializedValue)
+                    ' A setting still at its default is kept as its default: Mono gives no serialized value for it.
+                    If value.UsingDefaultValue AndAlso value.SerializedValue Is Nothing Then
+                        saved.Remove(value.Name)
+                    Else
+                        saved(value.Name) = CStr(value.SerializedValue)
+                    End If
                 End If
             Next
             writeValues(profileName, saved)
