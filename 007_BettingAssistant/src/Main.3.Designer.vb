@@ -1439,6 +1439,8 @@ Partial Class Main
         '
         'MenuItem49
         '
+        Me.MenuItem49.Checked = True
+        Me.MenuItem49.CheckState = System.Windows.Forms.CheckState.Checked
         Me.MenuItem49.MergeIndex = 1
         Me.MenuItem49.Name = "MenuItem49"
         Me.MenuItem49.Size = New System.Drawing.Size(360, 26)
@@ -1446,6 +1448,8 @@ Partial Class Main
         '
         'MenuItem138
         '
+        Me.MenuItem138.Checked = True
+        Me.MenuItem138.CheckState = System.Windows.Forms.CheckState.Checked
         Me.MenuItem138.MergeIndex = 2
         Me.MenuItem138.Name = "MenuItem138"
         Me.MenuItem138.Size = New System.Drawing.Size(360, 26)

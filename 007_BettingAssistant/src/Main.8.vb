@@ -374,7 +374,7 @@ Partial Public Class Main
         Dim f As New Preferences
         f.tb = selectedTabPage
         f.Owner = Me
-        f.Show()
+        f.ShowDialog()
     End Sub
 
     Private Sub MenuItem61_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem61.Click
@@ -391,6 +391,14 @@ Partial Public Class Main
         If IsNothing(tb) OrElse IsNothing(tb.mainTopPanel) Then Exit Sub
         tb.mainTopPanel.Visible = Not tb.mainTopPanel.Visible
         displayBettingOptionsMenuItem.Checked = tb.mainTopPanel.Visible
+    End Sub
+
+    ''' <summary>
+    ''' The Options menu ticks Display Bets Manager when the selected tab shows its bets manager.
+    ''' </summary>
+    Private Sub MenuItem3_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem3.DropDownOpening
+        Dim tb As betfairTabPage = selectedTabPage
+        If Not IsNothing(tb) Then displayBetsManagerMenuItem.Checked = tb.betsManagerDisplayed
     End Sub
 
     Private Sub displayBetsManagerMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles displayBetsManagerMenuItem.Click
@@ -718,14 +726,15 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Open Market By Id: the market of the tree with that id opens in the selected tab.
+    ''' Open Market By Id: the market of the tree with that id opens in the selected tab. The id is
+    ''' typed as the exchange writes it ("1.170000001"); the tree keys a market by the number after the point.
     ''' </summary>
     Private Sub MenuItem157_Click(sender As Object, e As EventArgs) Handles MenuItem157.Click
         Dim tb As betfairTabPage = selectedTabPage
         If IsNothing(tb) Then Exit Sub
         Dim id As String = displayMyInputBox("Market id", "Open Market By Id", "", -1, -1)
         If Trim(id) = "" Then Exit Sub
-        Dim nde As eventTreeNode = selectMarketTreeFrm.selectMarketTree.getNodeByMarketId(CInt(getVal(id)), True)
+        Dim nde As eventTreeNode = selectMarketTreeFrm.selectMarketTree.getNodeByMarketId(CInt(getVal(Mid(id, InStr(id, ".") + 1))), True)
         If IsNothing(nde) Then
             MsgBox("Market " & id & " not found.", MsgBoxStyle.SystemModal)
         Else

@@ -22,6 +22,9 @@ Partial Public Class Preferences
             altBackStakeTB.Text = .altBackStake
             altLayStakeTB.Text = .altLayStake
             layAt1000TB.Text = .layAt1000Stake
+            backStake.Text = .defaultBackStake
+            layStake.Text = .defaultLayStake
+            dutchProfit.Text = .defaultDutchProfit
             IgnoreMinPayoutCB.Checked = .ignoreMinPayout
             If .stakingMode >= 0 And .stakingMode < StakingMode.Items.Count Then StakingMode.SelectedIndex = .stakingMode
             nettProfitLossCheckBox.Checked = .nettProfitAndLoss
@@ -198,6 +201,9 @@ Partial Public Class Preferences
             .altBackStake = getVal(altBackStakeTB.Text)
             .altLayStake = getVal(altLayStakeTB.Text)
             .layAt1000Stake = getVal(layAt1000TB.Text)
+            .defaultBackStake = getVal(backStake.Text)
+            .defaultLayStake = getVal(layStake.Text)
+            .defaultDutchProfit = getVal(dutchProfit.Text)
             .ignoreMinPayout = IgnoreMinPayoutCB.Checked
             If StakingMode.SelectedIndex >= 0 Then .stakingMode = StakingMode.SelectedIndex
             .nettProfitAndLoss = nettProfitLossCheckBox.Checked

@@ -293,5 +293,53 @@ Namespace My
             End Set
         End Property
 
+        ''' <summary>
+        ''' The default back stake of the Preferences dialog.
+        ''' </summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),
+         Global.System.Configuration.DefaultSettingValueAttribute("0")>
+        Public Property defaultBackStake() As Decimal
+            Get
+                Return CType(Me("defaultBackStake"), Decimal)
+            End Get
+            Set
+                Me("defaultBackStake") = Value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The default lay stake of the Preferences dialog.
+        ''' </summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),
+         Global.System.Configuration.DefaultSettingValueAttribute("0")>
+        Public Property defaultLayStake() As Decimal
+            Get
+                Return CType(Me("defaultLayStake"), Decimal)
+            End Get
+            Set
+                Me("defaultLayStake") = Value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The default dutch profit of the Preferences dialog.
+        ''' </summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),
+         Global.System.Configuration.DefaultSettingValueAttribute("0")>
+        Public Property defaultDutchProfit() As Decimal
+            Get
+                Return CType(Me("defaultDutchProfit"), Decimal)
+            End Get
+            Set
+                Me("defaultDutchProfit") = Value
+            End Set
+        End Property
+
     End Class
 End Namespace
