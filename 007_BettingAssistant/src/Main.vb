@@ -57,7 +57,19 @@ Partial Public Class Main
     ''' here. Its field layout has to match the native POINT (two 32-bit integers) or the lookup
     ''' hits the wrong window.
     ''' </summary>
-    Private Declare Function WindowFromPoint Lib "user32.dll" (ByVal pt As betfairTabPage.POINTSTRUC) As IntPtr
+    Private Declare Function WindowFromPointNative Lib "user32.dll" Alias "WindowFromPoint" (ByVal pt As betfairTabPage.POINTSTRUC) As IntPtr
+
+    ''' <summary>
+    ''' Where user32 lacks the entry point (Mono), the lookup fails as it does where no window lies
+    ''' at the point: IntPtr.Zero.
+    ''' </summary>
+    Private Shared Function WindowFromPoint(ByVal pt As betfairTabPage.POINTSTRUC) As IntPtr
+        Try
+            Return WindowFromPointNative(pt)
+        Catch ex As TypeLoadException
+            Return IntPtr.Zero
+        End Try
+    End Function
     Private Declare Auto Function ShowWindow Lib "user32.dll" (ByVal handle As IntPtr, ByVal hideType As ShowWindowType) As Int32
     Private Declare Auto Function SetForegroundWindow Lib "user32.dll" (ByVal handle As IntPtr) As Boolean
     ''' <summary>
