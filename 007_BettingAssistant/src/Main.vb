@@ -70,6 +70,7 @@ Partial Public Class Main
             Return IntPtr.Zero
         End Try
     End Function
+
     Private Declare Auto Function ShowWindow Lib "user32.dll" (ByVal handle As IntPtr, ByVal hideType As ShowWindowType) As Int32
     Private Declare Auto Function SetForegroundWindow Lib "user32.dll" (ByVal handle As IntPtr) As Boolean
     ''' <summary>
