@@ -1002,6 +1002,597 @@ Partial Public Class Main
 
 #End Region
 
+#Region "Options, coupons, account, help and custom menu items"
+
+    ''' <summary>
+    ''' Shows lines of text in a log window under the title given.
+    ''' </summary>
+    Private Sub showLines(ByVal title As String, ByVal lines As ArrayList)
+        Dim f As New RefreshLog
+        f.Text = title
+        f.Owner = Me
+        f.setLogText(lines)
+        f.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the preferences at the page given.
+    ''' </summary>
+    Private Sub showPreferencesPage(ByVal page As TabPage)
+        Dim f As New Preferences
+        f.tb = selectedTabPage
+        f.Owner = Me
+        f.TabControl1.SelectedTab = page
+        f.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Chart Preferences: the page of the preferences that holds the chart options.
+    ''' </summary>
+    Private Sub MenuItem114_Click(sender As Object, e As EventArgs) Handles MenuItem114.Click
+        Dim f As New Preferences
+        showPreferencesPage(f.TabPage9)
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Performance Options: the throttling page of the preferences (request limits and refresh).
+    ''' </summary>
+    Private Sub MenuItem62_Click(sender As Object, e As EventArgs) Handles MenuItem62.Click
+        Dim f As New Preferences
+        showPreferencesPage(f.TabPage6)
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Custom Columns: the grid interface page of the preferences, with its display columns.
+    ''' </summary>
+    Private Sub MenuItem80_Click(sender As Object, e As EventArgs) Handles MenuItem80.Click
+        Dim f As New Preferences
+        showPreferencesPage(f.TabPage2)
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Log Response Times: the response times of the price and bet requests so far go to
+    ''' Response_Times.txt in the settings folder.
+    ''' </summary>
+    Private Sub MenuItem66_Click(sender As Object, e As EventArgs) Handles MenuItem66.Click
+        Dim fName As String = IO.Path.Combine(logPath, "Response_Times.txt")
+        Try
+            Dim lines As New List(Of String)
+            For Each data As ResponseTimesData In {exchAPI.pricesResponseTimes, exchAPI.betsResponseTimes}
+                If IsNothing(data) Then Continue For
+                SyncLock data.entries
+                    For Each t As ResponseTimesData.ResponseTimeEntry In data.entries
+                        lines.Add(String.Join(",", Format(t.reqTime, "dd/MM/yyyy HH:mm:ss.fff"), t.requestType.ToString, t.responseTime, t.timeout, t.marketId, t.selectionId, t.betId, t.info))
+                    Next
+                End SyncLock
+            Next
+            IO.File.WriteAllLines(fName, lines)
+            MsgBox(lines.Count & " response times saved to " & fName, MsgBoxStyle.SystemModal)
+        Catch ex As Exception
+            logDiagnostic(Nothing, "Error saving response times:" & ex.ToString, Nothing)
+            MsgBox("Cannot save the response times to " & fName, MsgBoxStyle.SystemModal)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Throttle Requests: the most requests a second sent for one market (0 sends them unthrottled).
+    ''' </summary>
+    Private Sub ThrottleRequestsMenuItem_Click(sender As Object, e As EventArgs) Handles ThrottleRequestsMenuItem.Click
+        Dim limit As String = displayMyInputBox("Most requests a second for one market (0 for no limit)", "Throttle Requests", My.Settings.throttleLimit.ToString, -1, -1)
+        If Trim(limit) = "" Then Exit Sub
+        betfairTabPage.setThrottleLimit(CInt(getVal(limit)))
+        ThrottleRequestsMenuItem.Checked = My.Settings.throttleLimit > 0
+    End Sub
+
+    ''' <summary>
+    ''' Restore Standard Grid Column Layout: the grid of every market open in the grid interface
+    ''' gets its standard columns again.
+    ''' </summary>
+    Private Sub MenuItem67_Click(sender As Object, e As EventArgs) Handles MenuItem67.Click
+        For Each tp As betfairTabPage In TabControl1.TabPages
+            Dim tabs As New List(Of betfairTabPage) From {tp}
+            tabs.AddRange(tp.TabControl2.TabPages.OfType(Of betfairTabPage))
+            For Each tb As betfairTabPage In tabs
+                If tb.betfairInterfaceType = 0 AndAlso Not IsNothing(tb.gridInterface) AndAlso tb.currentMarketId <> "" Then tb.gridInterface.initGrid()
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Profiles: the settings profiles there are, and a new one made from the name given; a
+    ''' profile is chosen at the sign-in.
+    ''' </summary>
+    Private Sub MenuItem71_Click(sender As Object, e As EventArgs) Handles MenuItem71.Click
+        Dim profiles() As String = PortableSettingsProvider.getProfileNames()
+        Dim names As String = If(IsNothing(profiles), "", String.Join(", ", profiles))
+        Dim name As String = Trim(displayMyInputBox("Profile in use: " & currentProfile & vbLf & "Profiles: " & names & vbLf & "Name of a new profile", "Profiles", "", -1, -1))
+        If name = "" Then Exit Sub
+        If Not IsNothing(profiles) AndAlso profiles.Contains(name, StringComparer.OrdinalIgnoreCase) Then
+            MsgBox("Profile " & name & " already exists.", MsgBoxStyle.SystemModal)
+            Exit Sub
+        End If
+        PortableSettingsProvider.createProfile(name)
+        MsgBox("Profile " & name & " created. Choose it when you sign in.", MsgBoxStyle.SystemModal)
+    End Sub
+
+    ''' <summary>
+    ''' Market Overview Chart: the price charts of all the runners of the selected tab's market.
+    ''' </summary>
+    Private Sub MenuItem124_Click(sender As Object, e As EventArgs) Handles MenuItem124.Click
+        If Not IsNothing(selectedTabPage) AndAlso selectedTabPage.currentMarketId <> "" Then selectedTabPage.showMarketCharts()
+    End Sub
+
+    ''' <summary>
+    ''' Tennis Scores: follows the live tennis scores of the exchange's scores service, or stops.
+    ''' </summary>
+    Private Sub TennisScoresMenuItem_Click(sender As Object, e As EventArgs) Handles TennisScoresMenuItem.Click
+        If IsNothing(exchAPI.betfairTennisScores) Then
+            exchAPI.betfairTennisScores = New tennisScoresRefresher
+        Else
+            exchAPI.betfairTennisScores = Nothing
+        End If
+        TennisScoresMenuItem.Checked = Not IsNothing(exchAPI.betfairTennisScores)
+    End Sub
+
+    ''' <summary>
+    ''' Export Polled API Orders To File: the replies of the exchange's current orders that the
+    ''' selected tab polled (kept while the preference to record them is on) go to a file in the
+    ''' settings folder.
+    ''' </summary>
+    Private Sub MenuItem161_Click(sender As Object, e As EventArgs) Handles MenuItem161.Click
+        If IsNothing(selectedTabPage) Then Exit Sub
+        selectedTabPage.refreshBetsObj.exportOrdersHistory(IO.Path.Combine(logPath, "API_Orders_" & Format(Now, "yyyyMMdd_HHmmss") & ".txt"))
+    End Sub
+
+    ''' <summary>
+    ''' The account's bets on all markets from the exchange: its current ones, or its settled ones.
+    ''' </summary>
+    Private Function accountBets(ByVal settled As Boolean, ByRef resultCode As String) As MUBet()
+        Return bfExch.getCurrentBets("0", Nothing, Nothing, False, Nothing, 30000, resultCode, False, True, False, settled)
+    End Function
+
+    ''' <summary>
+    ''' The name of a market of the tree, or its id when the tree does not hold it.
+    ''' </summary>
+    Private Function marketName(ByVal marketId As Integer) As String
+        Dim nde As eventTreeNode = Nothing
+        If Not IsNothing(selectMarketTreeFrm) Then nde = selectMarketTreeFrm.selectMarketTree.getNodeByMarketId(marketId, True)
+        If IsNothing(nde) Then Return "1." & marketId
+        Return If(IsNothing(nde.path), "", nde.path & "\") & nde.Text
+    End Function
+
+    ''' <summary>
+    ''' P&amp;L Statement: the profit and loss of the account's settled bets, market by market,
+    ''' with the total.
+    ''' </summary>
+    Private Sub MenuItem166_Click(sender As Object, e As EventArgs) Handles MenuItem166.Click
+        Dim lines As ArrayList = profitAndLossStatement()
+        If IsNothing(lines) Then
+            MsgBox("Cannot fetch the settled bets.", MsgBoxStyle.SystemModal)
+        Else
+            showLines("P&L Statement", lines)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The lines of the P&amp;L statement, or Nothing when the exchange did not answer.
+    ''' </summary>
+    Public Function profitAndLossStatement() As ArrayList
+        Dim resultCode As String = ""
+        Dim bets() As MUBet = accountBets(True, resultCode)
+        If resultCode <> "OK" And resultCode <> "NO_RESULTS" Then Return Nothing
+        Dim lines As New ArrayList
+        Dim total As Decimal = 0
+        If Not IsNothing(bets) Then
+            For Each g In bets.GroupBy(Function(b) b.marketId)
+                Dim pl As Decimal = g.Sum(Function(b) CDec(b.profit))
+                total += pl
+                lines.Add(marketName(g.Key) & ": " & g.Count & " bets, profit and loss " & FormatNumber(pl, 2))
+                For Each b As MUBet In g
+                    lines.Add("    " & b.betId & " " & b.selectionName & " " & b.betType.ToString & " " & b.size & " @ " & b.price & " " & b.betOutcome & " " & FormatNumber(b.profit, 2))
+                Next
+            Next
+        End If
+        lines.Add("Total: " & FormatNumber(total, 2))
+        Return lines
+    End Function
+
+    ''' <summary>
+    ''' View All Unmatched Bets: the unmatched bets of every market of the account.
+    ''' </summary>
+    Private Sub MenuItem50_Click(sender As Object, e As EventArgs) Handles MenuItem50.Click
+        Dim resultCode As String = ""
+        Dim bets() As MUBet = accountBets(False, resultCode)
+        If resultCode <> "OK" And resultCode <> "NO_RESULTS" Then
+            MsgBox("Cannot fetch the current bets.", MsgBoxStyle.SystemModal)
+            Exit Sub
+        End If
+        Dim lines As New ArrayList
+        If Not IsNothing(bets) Then
+            For Each b As MUBet In bets
+                If b.betStatus = BetStatusEnum.U Then lines.Add(marketName(b.marketId) & ": " & b.betId & " " & b.selectionId & " " & b.betType.ToString & " " & b.size & " @ " & b.price)
+            Next
+        End If
+        If lines.Count = 0 Then lines.Add("No unmatched bets.")
+        showLines("All unmatched bets", lines)
+    End Sub
+
+    ''' <summary>
+    ''' Calculate Data Requests Allowed: the price requests a second the open markets make at
+    ''' their refresh rates, against the throttle limit.
+    ''' </summary>
+    Private Sub MenuItem68_Click(sender As Object, e As EventArgs) Handles MenuItem68.Click
+        Dim markets As Integer = 0
+        Dim perSecond As Decimal = 0
+        For Each tp As betfairTabPage In TabControl1.TabPages
+            Dim tabs As New List(Of betfairTabPage) From {tp}
+            tabs.AddRange(tp.TabControl2.TabPages.OfType(Of betfairTabPage))
+            For Each tb As betfairTabPage In tabs
+                If tb.currentMarketId = "" Or tb.currentRefreshRate <= 0 Then Continue For
+                markets += 1
+                perSecond += 1 / tb.currentRefreshRate
+            Next
+        Next
+        MsgBox(markets & " markets open, " & FormatNumber(perSecond, 2) & " price requests a second." & vbLf &
+               If(My.Settings.throttleLimit > 0, "Throttle limit: " & My.Settings.throttleLimit & " requests a second for each market.", "No throttle limit."), MsgBoxStyle.SystemModal)
+    End Sub
+
+    ''' <summary>
+    ''' Dashboard: the account's figures and the program's activity at a glance.
+    ''' </summary>
+    Private Sub MenuItem81_Click(sender As Object, e As EventArgs) Handles MenuItem81.Click
+        Dim lines As New ArrayList From {
+            "Balance: " & currencySymbol & FormatNumber(BetfairBalance.UKBalance, 2),
+            "Exposure: " & currencySymbol & FormatNumber(BetfairBalance.UKExposure, 2),
+            "Transactions this hour: " & transCounter.currentTransCount,
+            "Requests in the last second: " & reqCounter.lastSecExcessCount,
+            "Tabs open: " & TabControl1.TabCount}
+        For Each tp As betfairTabPage In TabControl1.TabPages
+            If tp.currentMarketId <> "" Then lines.Add(tp.Text & ": refresh " & tp.currentRefreshRate & " s")
+        Next
+        showLines("Dashboard", lines)
+    End Sub
+
+    ''' <summary>
+    ''' Mirror Bets: the linked account whose bets copy this one's, with the share of each stake
+    ''' placed on it; an empty name stops it.
+    ''' </summary>
+    Private Sub MirrorBetsMenuItem_Click(sender As Object, e As EventArgs) Handles MirrorBetsMenuItem.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) Then Exit Sub
+        Dim name As String = displayMyInputBox("User name of the account that mirrors the bets (empty stops it)", "Mirror Bets", tb.mirrorUserName(0), -1, -1)
+        If IsNothing(name) Then Exit Sub
+        tb.mirrorUserName(0) = Trim(name)
+        If tb.mirrorUserName(0) <> "" Then
+            Dim perc As Decimal = getVal(displayMyInputBox("Percentage of each stake", "Mirror Bets", tb.mirrorBackPerc(0).ToString, -1, -1))
+            If perc > 0 Then
+                tb.mirrorBackPerc(0) = perc
+                tb.mirrorLayPerc(0) = perc
+            End If
+        End If
+        MirrorBetsMenuItem.Checked = tb.mirrorUserName(0) <> ""
+    End Sub
+
+    ''' <summary>
+    ''' Coupon Markets: Match, Half Time and Over/Under in play (CustomSoccerCouponMenuItem).
+    ''' </summary>
+    Private Sub CustomSoccerCouponMenuItem_Click(sender As Object, e As EventArgs) Handles CustomSoccerCouponMenuItem.Click
+        openCouponMarkets(treeMarkets(Function(n) soccerCouponMarket(n, "Match Odds", True) Or soccerCouponMarket(n, "Half Time", True) Or
+                                          (soccerCouponMarket(n, n.bfEvent.eventName, True) AndAlso n.bfEvent.eventName.StartsWith("Over/Under"))))
+    End Sub
+
+    ''' <summary>
+    ''' Soccer match odds by the exchange's books: the in-play ones (MenuItem101), those in play
+    ''' that the market tree does not show as in play, unmanaged (MenuItem100), or all open ones
+    ''' (MenuItem102).
+    ''' </summary>
+    Private Sub MenuItem100_Click(sender As Object, e As EventArgs) Handles MenuItem100.Click, MenuItem101.Click, MenuItem102.Click
+        Dim all() As eventTreeNode = treeMarkets(Function(n) soccerCouponMarket(n, "Match Odds", False))
+        Dim managed As New HashSet(Of eventTreeNode)(all.Where(Function(n) n.bfEvent.inPlay))
+        Dim nodes() As eventTreeNode = bfExch.filterInPlayMarkets(all, 0, False, sender IsNot MenuItem102)
+        If Not IsNothing(nodes) And sender Is MenuItem100 Then nodes = nodes.Where(Function(n) Not managed.Contains(n)).ToArray
+        openCouponMarkets(nodes)
+    End Sub
+
+    ''' <summary>
+    ''' Coupon Markets: all markets currently in play.
+    ''' </summary>
+    Private Sub MenuItem85_Click(sender As Object, e As EventArgs) Handles MenuItem85.Click
+        openCouponMarkets(treeMarkets(Function(n) n.bfEvent.inPlay And couponTimeOk(n)))
+    End Sub
+
+    ''' <summary>
+    ''' Coupon Markets: My Active Markets, the markets where the account has current bets.
+    ''' </summary>
+    Private Sub MenuItem99_Click(sender As Object, e As EventArgs) Handles MenuItem99.Click
+        Dim resultCode As String = ""
+        Dim bets() As MUBet = accountBets(False, resultCode)
+        If resultCode <> "OK" And resultCode <> "NO_RESULTS" Then
+            MsgBox("Cannot fetch the current bets.", MsgBoxStyle.SystemModal)
+            Exit Sub
+        End If
+        Dim ids As New HashSet(Of Integer)
+        If Not IsNothing(bets) Then
+            For Each b As MUBet In bets
+                ids.Add(b.marketId)
+            Next
+        End If
+        openCouponMarkets(treeMarkets(Function(n) ids.Contains(n.bfEvent.eventId)))
+    End Sub
+
+    ''' <summary>
+    ''' Add To Quick Pick List, Soccer: opens its list of soccer markets.
+    ''' </summary>
+    Private Sub MenuItem87_Click(sender As Object, e As EventArgs) Handles MenuItem87.Click
+        MenuItem87.ShowDropDown()
+    End Sub
+
+    ''' <summary>
+    ''' Add To Quick Pick List, Historical Events: with a market replay subscription in force, the
+    ''' recorded horse racing events of the day asked for, from the vendor's service.
+    ''' </summary>
+    Private Sub HistoricalDataMenuItem_Click(sender As Object, e As EventArgs) Handles HistoricalDataMenuItem.Click
+        If historicalDataSubExpired Then
+            MsgBox("Your Market Replay subscription has expired.", MsgBoxStyle.SystemModal)
+            Exit Sub
+        End If
+        Dim day As String = displayMyInputBox("Date of the events (yyyy-MM-dd)", "Historical Events", Format(Today.AddDays(-1), "yyyy-MM-dd"), -1, -1)
+        If Trim(day) = "" Then Exit Sub
+        Try
+            Dim files() As String = raldador.listHistoricalFiles("Horse Racing", Trim(day))
+            Dim lines As New ArrayList
+            If Not IsNothing(files) Then lines.AddRange(files)
+            If lines.Count = 0 Then lines.Add("No recorded events on " & day & ".")
+            showLines("Historical events " & day, lines)
+        Catch ex As Exception
+            logDiagnostic(Nothing, "Error listing historical events:" & ex.ToString, Nothing)
+            MsgBox("Cannot fetch the historical events.", MsgBoxStyle.SystemModal)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' User Forum and User Guide: pages of the vendor's web site, in the browser.
+    ''' </summary>
+    Private Sub MenuItem74_Click(sender As Object, e As EventArgs) Handles MenuItem74.Click, MenuItem75.Click
+        Dim url As String = "https://www.vendor-software.example/" & If(sender Is MenuItem74, "forum", "userguide")
+        Try
+            Process.Start(url)
+        Catch ex As Exception
+            logDiagnostic(Nothing, "Cannot open " & url & ":" & ex.Message, Nothing)
+            MsgBox("Please visit " & url, MsgBoxStyle.SystemModal)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Debugging: Display error messages shows the errors of today's diagnostic log.
+    ''' </summary>
+    Private Sub MenuItem28_Click(sender As Object, e As EventArgs) Handles MenuItem28.Click
+        Dim lines As New ArrayList
+        Try
+            Trace.Flush()
+            For Each fName As String In IO.Directory.GetFiles(logPath, "BA_Diagnostic*" & Format(Today, "yyyy-MM-dd") & "*.log")
+                Using r As New IO.StreamReader(New IO.FileStream(fName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                    Do While Not r.EndOfStream
+                        Dim line As String = r.ReadLine
+                        If InStr(line, "Error", CompareMethod.Text) <> 0 Or InStr(line, "Exception") <> 0 Then lines.Add(line)
+                    Loop
+                End Using
+            Next
+        Catch ex As Exception
+            lines.Add("Cannot read the diagnostic log: " & ex.Message)
+        End Try
+        If lines.Count = 0 Then lines.Add("No errors today.")
+        showLines("Error messages", lines)
+    End Sub
+
+    ''' <summary>
+    ''' Debugging: Save activity log writes the selected tab's activity log to a file.
+    ''' </summary>
+    Private Sub MenuItem43_Click(sender As Object, e As EventArgs) Handles MenuItem43.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) Then Exit Sub
+        Dim fName As String = IO.Path.Combine(logPath, "Activity_log_" & Format(Now, "yyyyMMdd_HHmmss") & ".txt")
+        Try
+            Dim lines As New List(Of String)
+            For Each line As Object In tb.activityLog
+                lines.Add(line.ToString)
+            Next
+            IO.File.WriteAllLines(fName, lines)
+            MsgBox("Activity log saved to " & fName, MsgBoxStyle.SystemModal)
+        Catch ex As Exception
+            logDiagnostic(Nothing, "Error saving the activity log:" & ex.ToString, Nothing)
+            MsgBox("Cannot save the activity log to " & fName, MsgBoxStyle.SystemModal)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Record SP in Excel, Get Results (MenuItem36) and Get Greyhound Results (MenuItem38): the
+    ''' winners of the open markets that the exchange has settled.
+    ''' </summary>
+    Private Sub MenuItem36_Click(sender As Object, e As EventArgs) Handles MenuItem36.Click, MenuItem38.Click
+        Dim lines As New ArrayList
+        For Each tp As betfairTabPage In TabControl1.TabPages
+            Dim tabs As New List(Of betfairTabPage) From {tp}
+            tabs.AddRange(tp.TabControl2.TabPages.OfType(Of betfairTabPage))
+            For Each tb As betfairTabPage In tabs
+                If tb.currentMarketId = "" Or tb.greyhoundRacing <> (sender Is MenuItem38) Or IsNothing(tb.refreshPricesObj) Then Continue For
+                Dim settled As Hashtable = tb.refreshPricesObj.exchAPI.settledSelecIds
+                If IsNothing(settled) Then Continue For
+                For Each row As DataRow In tb.BetsData.Rows
+                    Dim result As Object = settled(row("SelectionId").ToString & "_" & row("SubMarket").ToString)
+                    If Not IsNothing(result) AndAlso InStr(result.ToString, "WINNER") <> 0 Then lines.Add(tb.currentMarket & ": " & row("Selection").ToString)
+                Next
+            Next
+        Next
+        If lines.Count = 0 Then lines.Add("No results yet.")
+        showLines("Results", lines)
+    End Sub
+
+    ''' <summary>
+    ''' Record SP in Excel, Get Results without the exchange: the latest results page.
+    ''' </summary>
+    Private Sub MenuItem37_Click(sender As Object, e As EventArgs) Handles MenuItem37.Click, MenuItem39.Click
+        Dim f As New LatestHorseResults
+        f.Owner = Me
+        f.Show()
+    End Sub
+
+    ''' <summary>
+    ''' The stake asked for a custom betting item; 0 when none was given.
+    ''' </summary>
+    Private Function askStake(ByVal title As String) As Decimal
+        Return getVal(displayMyInputBox("Stake", title, My.Settings.altLayStake.ToString, -1, -1))
+    End Function
+
+    ''' <summary>
+    ''' Lays the runners of the selected tab's market at their best lay prices in one request.
+    ''' keep 1 keeps the bets in play; stopLoss ticks (0 for none) go with each bet.
+    ''' </summary>
+    Private Sub layRunners(ByVal tb As betfairTabPage, ByVal rows As List(Of DataRow), ByVal stake As Decimal, ByVal keep As Byte, ByVal stopLoss As Integer, ByVal desc As String)
+        Dim n As Integer = rows.Count
+        If n = 0 Or stake <= 0 Then Exit Sub
+        Dim reasons(n - 1), marketIds(n - 1), subMarkets(n - 1), selecIds(n - 1), names(n - 1), types(n - 1), oddsArr(n - 1), stakes(n - 1) As String
+        Dim keeps(n - 1) As Byte
+        Dim stops(n - 1) As Integer
+        For i As Integer = 0 To n - 1
+            reasons(i) = desc
+            marketIds(i) = rows(i)("MarketId").ToString
+            subMarkets(i) = rows(i)("SubMarket").ToString
+            selecIds(i) = rows(i)("SelectionId").ToString
+            names(i) = rows(i)("Selection").ToString
+            types(i) = "L"
+            oddsArr(i) = tb.getOdds(rows(i)("Lay Odds 1").ToString).ToString(Globalization.CultureInfo.InvariantCulture)
+            stakes(i) = stake.ToString(Globalization.CultureInfo.InvariantCulture)
+            keeps(i) = keep
+            stops(i) = stopLoss
+        Next
+        tb.multiBet(reasons, marketIds, subMarkets, selecIds, names, types, oddsArr, stakes, Nothing, keeps, Nothing, If(stopLoss <> 0, stops, Nothing), Nothing, Nothing, Nothing, Nothing,
+                    "Last action: " & desc, False, Nothing, Nothing, True)
+    End Sub
+
+    ''' <summary>
+    ''' The runners of the tab's market with a lay price, shortest first.
+    ''' </summary>
+    Private Function runnersByLayPrice(ByVal tb As betfairTabPage) As List(Of DataRow)
+        Return tb.BetsData.Rows.Cast(Of DataRow).Where(Function(r) tb.getOdds(r("Lay Odds 1").ToString) > 1).OrderBy(Function(r) tb.getOdds(r("Lay Odds 1").ToString)).ToList
+    End Function
+
+    ''' <summary>
+    ''' Custom, Lay favourite: the favourite of the selected tab's market at its best lay price.
+    ''' </summary>
+    Private Sub MenuItem54_Click(sender As Object, e As EventArgs) Handles MenuItem54.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) OrElse tb.currentMarketId = "" Then Exit Sub
+        Dim stake As Decimal = askStake("Lay favourite")
+        If stake <= 0 Then Exit Sub
+        tb.layFavouriteStake = stake
+        layRunners(tb, runnersByLayPrice(tb).Take(1).ToList, stake, 0, 0, "Lay favourite")
+    End Sub
+
+    ''' <summary>
+    ''' Auto Betting, Lay 3 horses - stop loss in running: the three favourites of the selected
+    ''' tab's market laid and kept in play, each with the stop loss of the tab's options.
+    ''' </summary>
+    Private Sub MenuItem14_Click(sender As Object, e As EventArgs) Handles MenuItem14.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) OrElse tb.currentMarketId = "" Then Exit Sub
+        If tb.stopLossOptionsPanel.stopLoss = 0 Then
+            MsgBox("Set the stop loss ticks in the betting options first.", MsgBoxStyle.SystemModal)
+            Exit Sub
+        End If
+        Dim stake As Decimal = askStake("Lay 3 horses")
+        If stake <= 0 Then Exit Sub
+        layRunners(tb, runnersByLayPrice(tb).Take(3).ToList, stake, 1, tb.stopLossOptionsPanel.stopLoss, "Lay 3 horses - stop loss in running")
+    End Sub
+
+    ''' <summary>
+    ''' Custom, Cancel remaining lays and back when matched: the selected tab's "Cancel after
+    ''' match" option.
+    ''' </summary>
+    Private Sub MenuItem32_Click(sender As Object, e As EventArgs) Handles MenuItem32.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) Then Exit Sub
+        tb.cancelAfterMatch = Not tb.cancelAfterMatch
+        MenuItem32.Checked = tb.cancelAfterMatch
+    End Sub
+
+    ''' <summary>
+    ''' Bookmaking: the selected tab's whole field made ready to lay as a book, in the dutching
+    ''' options.
+    ''' </summary>
+    Private Sub MenuItem48_Click(sender As Object, e As EventArgs) Handles MenuItem48.Click
+        If Not IsNothing(selectedTabPage) AndAlso selectedTabPage.currentMarketId <> "" Then selectedTabPage.startBookmaking()
+    End Sub
+
+    ''' <summary>
+    ''' Custom, Greyhound system: on the selected tab, backs or lays at the stake given the
+    ''' seconds given before the off, or stops.
+    ''' </summary>
+    Private Sub MenuItem70_Click(sender As Object, e As EventArgs) Handles MenuItem70.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) Then Exit Sub
+        If tb.greyHoundSystem.active Then
+            tb.greyHoundSystem.active = False
+        Else
+            Dim stake As Decimal = askStake("Greyhound system")
+            If stake <= 0 Then Exit Sub
+            tb.greyHoundSystem.stake = stake
+            tb.greyHoundSystem.secondsBeforeStart = CInt(getVal(displayMyInputBox("Seconds before the off", "Greyhound system", "10", -1, -1)))
+            ReDim tb.greyHoundSystem.selec(Math.Max(tb.BetsData.Rows.Count - 1, 0))
+            tb.greyHoundSystem.betPlaced = False
+            tb.greyHoundSystem.active = True
+        End If
+        MenuItem70.Checked = tb.greyHoundSystem.active
+    End Sub
+
+    ''' <summary>
+    ''' Custom, Lay field when lay matched (LayFieldWhenLayMatchedMenuItem) and Lay selection when
+    ''' back bet matched (LaySelectionWhenBackBetMatchedMenuItem): the stake and odds of the
+    ''' follow-up lays on each runner of the selected tab; a stake of 0 stops them.
+    ''' </summary>
+    Private Sub LayFieldWhenLayMatchedMenuItem_Click(sender As Object, e As EventArgs) Handles LayFieldWhenLayMatchedMenuItem.Click, LaySelectionWhenBackBetMatchedMenuItem.Click
+        Dim tb As betfairTabPage = selectedTabPage
+        If IsNothing(tb) Then Exit Sub
+        Dim item As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
+        Dim stake As Decimal = getVal(displayMyInputBox("Stake (0 stops it)", item.Text, "0", -1, -1))
+        Dim odds As Decimal = If(stake > 0, getVal(displayMyInputBox("Odds", item.Text, "", -1, -1)), 0D)
+        Dim n As Integer = Math.Max(tb.BetsData.Rows.Count - 1, 0)
+        Dim stakes(n), oddsArr(n) As Decimal
+        For i As Integer = 0 To n
+            stakes(i) = stake
+            oddsArr(i) = odds
+        Next
+        If sender Is LayFieldWhenLayMatchedMenuItem Then
+            tb.layFieldWhenLayMatchedStake = stakes
+            tb.layFieldWhenLayMatchedOdds = oddsArr
+        Else
+            tb.laySelecWhenBackMatchedStake = stakes
+            tb.laySelecWhenBackMatchedOdds = oddsArr
+        End If
+        item.Checked = stake > 0
+    End Sub
+
+    ''' <summary>
+    ''' Custom, Lay in running bot 1: starts or stops the bot.
+    ''' </summary>
+    Private Sub LayInRunningBot1MenuItem_Click(sender As Object, e As EventArgs) Handles LayInRunningBot1MenuItem.Click
+        layBot1 = If(IsNothing(layBot1), New LayInRunningBot1, Nothing)
+        LayInRunningBot1MenuItem.Checked = Not IsNothing(layBot1)
+    End Sub
+
+    ''' <summary>
+    ''' The test timer runs the check of the minimum stakes of the selected tab once.
+    ''' </summary>
+    Private Sub testTimer_Tick(sender As Object, e As EventArgs) Handles testTimer.Tick
+        testTimer.Stop()
+        If Not IsNothing(selectedTabPage) Then selectedTabPage.testBelowMinStakes()
+    End Sub
+
+#End Region
+
 #Region "Hidden menu items"
 
     ''' <summary>

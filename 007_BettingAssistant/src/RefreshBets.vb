@@ -253,4 +253,11 @@ Public Class RefreshBets
         End SyncLock
     End Sub
 
+    ''' <summary>
+    ''' Writes the replies of the current orders that this refresher polled to the file.
+    ''' </summary>
+    Public Sub exportOrdersHistory(ByVal fName As String)
+        exchAPI.exportBetfairOrdersHistory(fName)
+    End Sub
+
 End Class

@@ -296,6 +296,15 @@ Partial Public Class betfairTabPage
         fieldBetEnableFillOrKill = New MyCheckBox With {.Text = "Fill or kill"}
         addOptionsPage("Field bets", fieldBetEnableTickOffset, fieldBetEnableStopLoss, fieldBetEnableFillOrKill)
 
+        dutchBackRadio = New MyRadioButton With {.Text = "Back", .Checked = True, .AutoSize = True}
+        dutchLayRadio = New MyRadioButton With {.Text = "Lay", .AutoSize = True}
+        dutchProfit = True
+        dutchLabel = New Label With {.Text = "Profit", .AutoSize = True, .Margin = New Padding(3, 6, 0, 0)}
+        dutchProfitInput = New MyTextBox
+        PlaceDutchBetButton = New MyButton With {.Text = "Place dutch bets", .AutoSize = True}
+        dutchWarningLabel = New Label With {.AutoSize = True, .ForeColor = Color.Red, .Margin = New Padding(3, 6, 0, 0)}
+        addOptionsPage("Dutching", dutchBackRadio, dutchLayRadio, dutchLabel, dutchProfitInput, PlaceDutchBetButton, dutchWarningLabel)
+
         stopLossOptionsPanel = New StopLossOptionsPanel
         stopLossOptionsPanel.tb_ = Me
         addOptionsPage("Stop loss", stopLossOptionsPanel)

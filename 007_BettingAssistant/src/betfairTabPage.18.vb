@@ -469,6 +469,328 @@ Partial Public Class betfairTabPage
 
 #End Region
 
+#Region "Options handed on to the coupon"
+
+    ''' <summary>
+    ''' The betting options that the top tab of a coupon hands on to the markets of its coupon,
+    ''' as the stop loss panel does with its own: the same control of each coupon tab stands at
+    ''' the same place.
+    ''' </summary>
+    Private Function couponOptionControls() As Control()
+        Return {AutoGreenCB, calcTicksAsPercCB, cancelAfterMatchCheckBox, dontWaitOffsetMatchCB, fieldBetEnableFillOrKill, fieldBetEnableStopLoss,
+                fieldBetEnableTickOffset, offsetRequestRightClickCB, verifyBetsCheckBox, fillKillDelay, backOffsetUpDown, layOffsetUpDown, tickOffset,
+                tickOffsetFillPerc, backOddsInput, oddsInput, stakeInput, overrideBackOddsTB, overrideLayOddsTB, dutchProfitInput}
+    End Function
+
+    Private Sub couponOption_Changed(sender As Object, e As EventArgs) Handles AutoGreenCB.CheckedChanged, calcTicksAsPercCB.CheckedChanged,
+            cancelAfterMatchCheckBox.CheckedChanged, dontWaitOffsetMatchCB.CheckedChanged, fieldBetEnableFillOrKill.CheckedChanged,
+            fieldBetEnableStopLoss.CheckedChanged, fieldBetEnableTickOffset.CheckedChanged, offsetRequestRightClickCB.CheckedChanged,
+            verifyBetsCheckBox.CheckedChanged, fillKillDelay.OnValueChanged, backOffsetUpDown.OnValueChanged, layOffsetUpDown.OnValueChanged,
+            tickOffset.OnValueChanged, tickOffsetFillPerc.OnValueChanged, backOddsInput.TextChanged, oddsInput.TextChanged, stakeInput.TextChanged,
+            overrideBackOddsTB.TextChanged, overrideLayOddsTB.TextChanged
+        If beingCreated OrElse Not IsNothing(parentTabPage) OrElse IsNothing(TabControl2) Then Exit Sub
+        Dim i As Integer = Array.IndexOf(couponOptionControls(), sender)
+        If i = -1 Then Exit Sub
+        For Each sub_ As betfairTabPage In TabControl2.TabPages
+            Dim target As Control = sub_.couponOptionControls()(i)
+            If IsNothing(target) Then Continue For
+            If TypeOf sender Is CheckBox Then
+                CType(target, CheckBox).Checked = CType(sender, CheckBox).Checked
+            ElseIf TypeOf sender Is NumericUpDown Then
+                CType(target, NumericUpDown).Value = CType(sender, NumericUpDown).Value
+            Else
+                target.Text = CType(sender, Control).Text
+            End If
+        Next
+    End Sub
+
+#End Region
+
+#Region "Dutching"
+
+    ''' <summary>
+    ''' Works out the dutch of the runners ticked in the "Dutch" column, at their best back
+    ''' prices (dutchBackRadio) or best lay prices. dutchProfitInput is the profit wanted on a
+    ''' winning dutched runner (back) or on none of them winning (lay) while dutchProfit is set,
+    ''' else the total stake. Fills dutchStakes, and for each runner dutchPL (what the dutch makes
+    ''' if it wins) and dutchHedge (part of the dutch); dutchOK tells whether the bets can be placed,
+    ''' and dutchWarningLabel says why not.
+    ''' </summary>
+    Public Sub calcDutch()
+        Dim n As Integer = BetsData.Rows.Count
+        Dim pl(Math.Max(n - 1, 0)) As Decimal
+        Dim hedge(Math.Max(n - 1, 0)) As Boolean
+        Dim stakes(Math.Max(n - 1, 0)) As Decimal
+        Dim odds(Math.Max(n - 1, 0)) As Decimal
+        Dim back As Boolean = IsNothing(dutchBackRadio) OrElse dutchBackRadio.Checked
+        Dim amount As Decimal = If(IsNothing(dutchProfitInput), 0D, getVal(dutchProfitInput.Text))
+        Dim k As Decimal = 0
+        Dim warning As String = ""
+        dutchTicked = False
+        For r As Integer = 0 To n - 1
+            Dim ticked As Boolean
+            Boolean.TryParse(BetsData.Rows(r)("Dutch").ToString, ticked)
+            If Not ticked Then Continue For
+            dutchTicked = True
+            hedge(r) = True
+            odds(r) = getOdds(BetsData.Rows(r)(If(back, "Back Odds 1", "Lay Odds 1")).ToString)
+            If odds(r) <= 1 Then
+                warning = "No price for " & BetsData.Rows(r)("Selection").ToString
+            Else
+                k += 1D / odds(r)
+            End If
+        Next
+        If Not dutchTicked Then warning = "No runners ticked to dutch"
+        If warning = "" And amount <= 0 Then warning = "Enter the dutch " & If(dutchProfit, "profit", "stake")
+        If warning = "" And back And k >= 1 Then warning = "The back prices add up to 100% or more"
+        If warning = "" Then
+            ' Back: each stake returns the same amount C; lay: each bet's payout stake * odds is C.
+            Dim c As Decimal
+            If back Then
+                c = If(dutchProfit, amount / (1 - k), amount / k)
+            Else
+                c = amount / k
+            End If
+            Dim total As Decimal = 0
+            For r As Integer = 0 To n - 1
+                If hedge(r) Then
+                    stakes(r) = Math.Round(c / odds(r), 2)
+                    total += stakes(r)
+                End If
+            Next
+            For r As Integer = 0 To n - 1
+                If back Then
+                    pl(r) = If(hedge(r), stakes(r) * odds(r), 0) - total
+                Else
+                    pl(r) = total - If(hedge(r), stakes(r) * odds(r), 0)
+                End If
+            Next
+        End If
+        dutchPL = pl
+        dutchHedge = hedge
+        dutchStakes = stakes
+        dutchOK = (warning = "")
+        dutchWarning = warning
+        If Not IsNothing(dutchWarningLabel) Then dutchWarningLabel.Text = warning
+    End Sub
+
+    Private dutchWarning As String = ""
+
+    ''' <summary>
+    ''' The stakes of the dutch calcDutch worked out last, by row of BetsData.
+    ''' </summary>
+    Public dutchStakes() As Decimal
+
+    ''' <summary>
+    ''' Places the dutch: one bet on each ticked runner at its best price, in one request. With
+    ''' Verify bets ticked the user is asked first. Returns the results, or Nothing when nothing
+    ''' was sent or the bets went in the background.
+    ''' </summary>
+    Public Function placeDutchBets(ByVal runInBackground As Boolean) As MultiBetResults
+        calcDutch()
+        If Not dutchOK Then
+            MsgBox("Cannot place the dutch: " & dutchWarning, MsgBoxStyle.SystemModal)
+            Return Nothing
+        End If
+        Dim back As Boolean = IsNothing(dutchBackRadio) OrElse dutchBackRadio.Checked
+        Dim rows As New List(Of Integer)
+        For r As Integer = 0 To BetsData.Rows.Count - 1
+            If dutchHedge(r) Then rows.Add(r)
+        Next
+        Dim n As Integer = rows.Count
+        Dim reasons(n - 1), marketIds(n - 1), subMarkets(n - 1), selecIds(n - 1), names(n - 1), types(n - 1), oddsArr(n - 1), stakes(n - 1) As String
+        Dim summary As String = ""
+        For i As Integer = 0 To n - 1
+            Dim row As DataRow = BetsData.Rows(rows(i))
+            reasons(i) = "Dutch"
+            marketIds(i) = row("MarketId").ToString
+            subMarkets(i) = row("SubMarket").ToString
+            selecIds(i) = row("SelectionId").ToString
+            names(i) = row("Selection").ToString
+            types(i) = If(back, "B", "L")
+            oddsArr(i) = getOdds(row(If(back, "Back Odds 1", "Lay Odds 1")).ToString).ToString(Globalization.CultureInfo.InvariantCulture)
+            stakes(i) = dutchStakes(rows(i)).ToString("0.00", Globalization.CultureInfo.InvariantCulture)
+            summary &= names(i) & " " & currencySymbol & stakes(i) & " @ " & oddsArr(i) & ControlChars.Lf
+        Next
+        If verifyBetsCheckBox.Checked Then
+            If MsgBox(summary & "Place bets?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal, If(back, "Back dutch", "Lay dutch")) <> MsgBoxResult.Yes Then Return Nothing
+        End If
+        dutchBetPlaced = True
+        Return multiBet(reasons, marketIds, subMarkets, selecIds, names, types, oddsArr, stakes, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
+                        "Last action: " & If(back, "Backed", "Layed") & " dutch of " & n & " runners", False, Nothing, Nothing, runInBackground)
+    End Function
+
+    Private Sub PlaceDutchBetButton_Click(sender As Object, e As EventArgs) Handles PlaceDutchBetButton.Click
+        placeDutchBets(True)
+    End Sub
+
+    ''' <summary>
+    ''' A change of side or amount shows the dutch worked out again on the grid.
+    ''' </summary>
+    Private Sub dutchOption_Changed(sender As Object, e As EventArgs) Handles dutchBackRadio.CheckedChanged, dutchProfitInput.TextChanged
+        If beingCreated Then Exit Sub
+        calcDutch()
+        If Not IsNothing(gridInterface) Then gridInterface.refreshCells()
+    End Sub
+
+    ''' <summary>
+    ''' The amount of the dutch is the profit wanted or the total stake: a click on its label
+    ''' switches between them.
+    ''' </summary>
+    Private Sub dutchLabel_Click(sender As Object, e As EventArgs) Handles dutchLabel.Click
+        dutchProfit = Not dutchProfit
+        dutchLabel.Text = If(dutchProfit, "Profit", "Stake")
+        dutchOption_Changed(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Bookmaking: every runner with a lay price ticked to lay as a dutch, shown on the dutching
+    ''' page of the options.
+    ''' </summary>
+    Public Sub startBookmaking()
+        For Each row As DataRow In BetsData.Rows
+            row("Dutch") = (getOdds(row("Lay Odds 1").ToString) > 1).ToString
+        Next
+        dutchLayRadio.Checked = True
+        For Each page As TabPage In masterTopRightPanel.TabPages
+            If page.Text = "Dutching" Then masterTopRightPanel.SelectedTab = page
+        Next
+        mainTopPanel.Visible = True
+        dutchOption_Changed(Nothing, Nothing)
+    End Sub
+
+#End Region
+
+#Region "Field bets, favourites and the bets manager"
+
+    ''' <summary>
+    ''' The "Cancel after match" option of the field bets.
+    ''' </summary>
+    Public Property cancelAfterMatch As Boolean
+        Get
+            Return cancelAfterMatchCheckBox.Checked
+        End Get
+        Set(value As Boolean)
+            cancelAfterMatchCheckBox.Checked = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Sets the request throttle of all tabs, as their throttle boxes do.
+    ''' </summary>
+    Public Shared Sub setThrottleLimit(ByVal limit As Integer)
+        My.Settings.throttleLimit = Math.Max(0, limit)
+        RaiseEvent throttleLimitChanged()
+    End Sub
+
+    ''' <summary>
+    ''' The price charts of all the market's runners, as the ladder's charts button shows them.
+    ''' </summary>
+    Public Sub showMarketCharts()
+        ladderChartsButton_Click(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Lays the field at the lay odds and stake of the options, as the back field button backs it.
+    ''' </summary>
+    Private Sub button1_Click(sender As Object, e As EventArgs) Handles button1.Click
+        layField(oddsInput.Text, stakeInput.Text, verifyBetsCheckBox.Checked, 0, If(fieldBetEnableTickOffset.Checked, CInt(tickOffset.Value), 0),
+                 If(fieldBetEnableFillOrKill.Checked, -1D, -2D), True)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the market's favourites first: the grid sorted by best back price.
+    ''' </summary>
+    Private Sub marketFavsButton_Click(sender As Object, e As EventArgs) Handles marketFavsButton.Click
+        gridSortOrder.SelectedIndex = 1
+    End Sub
+
+    ''' <summary>
+    ''' The bet of the bets manager's row at the pointer: its ref, status and selection.
+    ''' </summary>
+    Private Function betsManGridRowAt(ByVal e As MouseEventArgs, ByRef ref As String, ByRef status As String, ByRef selection As String) As Boolean
+        Dim hit As DataGridView.HitTestInfo = betsManGrid.HitTest(e.X, e.Y)
+        If hit.RowIndex < 0 Then Return False
+        Dim row As DataGridViewRow = betsManGrid.Rows(hit.RowIndex)
+        Dim cell As Func(Of String, String) = Function(col) If(betsManGrid.Columns.Contains(col), Convert.ToString(row.Cells(col).Value), "")
+        ref = cell("BetRef")
+        status = cell("Status")
+        selection = cell("Selection")
+        Return ref <> ""
+    End Function
+
+    ''' <summary>
+    ''' A right click on an unmatched bet of the bets manager cancels it.
+    ''' </summary>
+    Private Sub betsManGrid_MouseDown(sender As Object, e As MouseEventArgs) Handles betsManGrid.MouseDown
+        If e.Button <> MouseButtons.Right Then Exit Sub
+        Dim ref As String = "", status As String = "", selection As String = ""
+        If Not betsManGridRowAt(e, ref, status, selection) OrElse status <> "U" Then Exit Sub
+        cancelBetByRef(ref, "Bets manager", False, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' A click on an unmatched bet of the bets manager opens the unmatched bets of its
+    ''' selection, where their odds and stakes can be changed.
+    ''' </summary>
+    Private Sub betsManGrid_MouseClick(sender As Object, e As MouseEventArgs) Handles betsManGrid.MouseClick
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        Dim ref As String = "", status As String = "", selection As String = ""
+        If Not betsManGridRowAt(e, ref, status, selection) OrElse status <> "U" Then Exit Sub
+        Dim f As New UnmatchedBets(Me)
+        f.selecName = selection
+        f.Location = Cursor.Position
+        f.Show()
+    End Sub
+
+#End Region
+
+#Region "Drawing of the panels"
+
+    ''' <summary>
+    ''' A click on the header of a coupon's market selects that market of the coupon.
+    ''' </summary>
+    Private Sub pricesHeaderPanel_Click(sender As Object, e As EventArgs) Handles pricesHeaderPanel.Click
+        If Not IsNothing(gridInterface) And betfairInterfaceType = 0 Then gridInterface.selectCouponMarket(False)
+    End Sub
+
+    ''' <summary>
+    ''' The space about the grids takes the grid interface's back colour.
+    ''' </summary>
+    Private Sub pricesPanelTableLayoutPanel_Paint(sender As Object, e As PaintEventArgs) Handles pricesPanelTableLayoutPanel.Paint
+        e.Graphics.Clear(My.Settings.gridInterfaceBackColor)
+    End Sub
+
+    ''' <summary>
+    ''' The caption of the quick pick list in the quick pick colours.
+    ''' </summary>
+    Private Sub quickPickPanel_Paint(sender As Object, e As PaintEventArgs) Handles quickPickPanel.Paint
+        Dim size As SizeF = e.Graphics.MeasureString(quickPickPanel.Text, quickPickPanel.Font)
+        Using backBrush As New SolidBrush(My.Settings.quickPickBackColor), foreBrush As New SolidBrush(My.Settings.quickPickForeColor)
+            e.Graphics.FillRectangle(backBrush, 6, 0, size.Width + 2, size.Height)
+            e.Graphics.DrawString(quickPickPanel.Text, quickPickPanel.Font, foreBrush, 7, 0)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A tab of the betting options in the betting options colours, the selected one plain and
+    ''' the others lighter, as the tab control draws its own.
+    ''' </summary>
+    Private Sub masterTopRightPanel_DrawItem(sender As Object, e As DrawItemEventArgs) Handles masterTopRightPanel.DrawItem
+        Dim back As Color = My.Settings.bettingOptionsBackColor
+        If masterTopRightPanel.SelectedIndex <> e.Index Then back = ControlPaint.Light(back, 0.8)
+        Using backBrush As New SolidBrush(back), foreBrush As New SolidBrush(My.Settings.bettingOptionsForeColor)
+            e.Graphics.FillRectangle(backBrush, e.Bounds)
+            e.Graphics.DrawString(masterTopRightPanel.TabPages(e.Index).Text, e.Font, foreBrush, e.Bounds)
+        End Using
+    End Sub
+
+    Private Sub selectMarketBottomPanel2_Resize(sender As Object, e As EventArgs) Handles selectMarketBottomPanel2.Resize
+        selectMarketBottomPanel2.Invalidate()
+    End Sub
+
+#End Region
+
 #Region "Silks and web view"
 
     ''' <summary>

@@ -223,6 +223,9 @@ Partial Public Class exchAPI
                          """recordCount"":" & recCount & ", ""includeItemDescription"":""true""}"
                     End If
 
+                ElseIf settledOnly Then
+                    postData = "{""betStatus"":""SETTLED"",""fromRecord"":" & fromRecord & "," &
+                     """recordCount"":" & recCount & ", ""includeItemDescription"":""true""}"
                 Else
                     If matchedOnly Then
                         postData = "{""orderProjection"":""EXECUTION_COMPLETE"",""sortDir"":""LATEST_TO_EARLIEST"",""fromRecord"":" & fromRecord & "," &
