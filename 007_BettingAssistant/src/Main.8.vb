@@ -1018,39 +1018,33 @@ Partial Public Class Main
     ''' <summary>
     ''' Opens the preferences at the page given.
     ''' </summary>
-    Private Sub showPreferencesPage(ByVal page As TabPage)
+    Private Sub showPreferencesPage(ByVal page As Func(Of Preferences, TabPage))
         Dim f As New Preferences
         f.tb = selectedTabPage
         f.Owner = Me
-        f.TabControl1.SelectedTab = page
         f.Show()
+        f.TabControl1.SelectedTab = page(f)
     End Sub
 
     ''' <summary>
     ''' Chart Preferences: the page of the preferences that holds the chart options.
     ''' </summary>
     Private Sub MenuItem114_Click(sender As Object, e As EventArgs) Handles MenuItem114.Click
-        Dim f As New Preferences
-        showPreferencesPage(f.TabPage9)
-        f.Dispose()
+        showPreferencesPage(Function(f) f.TabPage9)
     End Sub
 
     ''' <summary>
     ''' Performance Options: the throttling page of the preferences (request limits and refresh).
     ''' </summary>
     Private Sub MenuItem62_Click(sender As Object, e As EventArgs) Handles MenuItem62.Click
-        Dim f As New Preferences
-        showPreferencesPage(f.TabPage6)
-        f.Dispose()
+        showPreferencesPage(Function(f) f.TabPage6)
     End Sub
 
     ''' <summary>
     ''' Custom Columns: the grid interface page of the preferences, with its display columns.
     ''' </summary>
     Private Sub MenuItem80_Click(sender As Object, e As EventArgs) Handles MenuItem80.Click
-        Dim f As New Preferences
-        showPreferencesPage(f.TabPage2)
-        f.Dispose()
+        showPreferencesPage(Function(f) f.TabPage2)
     End Sub
 
     ''' <summary>
