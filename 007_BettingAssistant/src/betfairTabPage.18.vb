@@ -479,7 +479,7 @@ Partial Public Class betfairTabPage
     Private Function couponOptionControls() As Control()
         Return {AutoGreenCB, calcTicksAsPercCB, cancelAfterMatchCheckBox, dontWaitOffsetMatchCB, fieldBetEnableFillOrKill, fieldBetEnableStopLoss,
                 fieldBetEnableTickOffset, offsetRequestRightClickCB, verifyBetsCheckBox, fillKillDelay, backOffsetUpDown, layOffsetUpDown, tickOffset,
-                tickOffsetFillPerc, backOddsInput, oddsInput, stakeInput, overrideBackOddsTB, overrideLayOddsTB, dutchProfitInput}
+                tickOffsetFillPerc, backOddsInput, oddsInput, stakeInput, overrideBackOddsTB, overrideLayOddsTB}
     End Function
 
     Private Sub couponOption_Changed(sender As Object, e As EventArgs) Handles AutoGreenCB.CheckedChanged, calcTicksAsPercCB.CheckedChanged,
