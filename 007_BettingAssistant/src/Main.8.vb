@@ -1447,7 +1447,10 @@ Partial Public Class Main
     ''' </summary>
     Private Sub layRunners(ByVal tb As betfairTabPage, ByVal rows As List(Of DataRow), ByVal stake As Decimal, ByVal keep As Byte, ByVal stopLoss As Integer, ByVal desc As String)
         Dim n As Integer = rows.Count
-        If n = 0 Or stake <= 0 Then Exit Sub
+        If n = 0 Then
+            MsgBox("No lay prices to bet at.", MsgBoxStyle.SystemModal)
+            Exit Sub
+        End If
         Dim reasons(n - 1), marketIds(n - 1), subMarkets(n - 1), selecIds(n - 1), names(n - 1), types(n - 1), oddsArr(n - 1), stakes(n - 1) As String
         Dim keeps(n - 1) As Byte
         Dim stops(n - 1) As Integer
