@@ -63,7 +63,7 @@ Public Class MenuAndTabHandlerTests
     ' A back dutch of Alpha (3.1) and Bravo (4.5) for a profit of 10 stakes 7.09 and 4.88: either
     ' winning returns 21.98 on 11.97 staked. Charlie is not ticked and gets no bet.
     <Fact>
-    Public Sub dutching_button_places_a_bet_on_each_ticked_runner()
+    Public Sub dutch_places_a_bet_on_each_ticked_runner_at_its_stake()
         Dim tb As betfairTabPage = openMarketTab()
         Dim page As TabPage = tb.masterTopRightPanel.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Dutching")
         page.Controls(0).Controls.OfType(Of MyTextBox).First.Text = "10"
