@@ -87,8 +87,8 @@ Public Class PipeRequestClient : Implements IDisposable
         instanceCount += 1
         sw.Stop()
         ComClass.logDiagnostic($"New PipeRequestClient instance #{instanceCount} created in {sw.ElapsedMilliseconds} ms", thisInstance, Nothing)
-        initRequestClient()
-        initEventsClient()
+        initRequestClient(serverPort)
+        initEventsClient(serverPort)
     End Sub
 
     Public Sub initRequestClient(Optional port As String = "9000")
@@ -219,8 +219,8 @@ Public Class PipeRequestClient : Implements IDisposable
         SyncLock requestSync
             ' Restarts either pipe thread if it has ended, so a dropped connection is retried on
             ' the next call.
-            initRequestClient()
-            initEventsClient()
+            initRequestClient(serverPort)
+            initEventsClient(serverPort)
             If Not initialised.WaitOne(500) Then Return Nothing
             ' Cleared before publishing so a Set left by an earlier request or a thread exit
             ' doesn't end this wait early.

@@ -92,7 +92,7 @@ Public Class BetfairAPI
         sw.Stop()
         logDiagnostic(String.Format("New ComClass instance #{0} created in {1} ms", instanceCount, sw.ElapsedMilliseconds), thisInstance)
         logDiagnostic(String.Format("Initialising port:{0}.", serverPort), thisInstance)
-        init()
+        init(serverPort)
         logDiagnostic("Initialisation complete.", thisInstance)
     End Sub
 
@@ -110,7 +110,7 @@ Public Class BetfairAPI
         Try
 
             If Not pipeClients.ContainsKey(port) Then
-                pipeClients.Add(port, New PipeRequestClient(thisInstance))
+                pipeClients.Add(port, New PipeRequestClient(thisInstance, port))
             End If
             serverPort = port
         Catch ex As Exception

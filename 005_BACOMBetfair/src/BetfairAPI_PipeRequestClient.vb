@@ -154,16 +154,20 @@ Public Class PipeRequestClient
     'The Listener thread is shutdown if shutdown = True
     Private shutdown As Boolean = False
 
-    Sub New(thisInstance_ As Integer)
+    ''' <summary>
+    ''' The port is the given one, else the one of ServerPort.config.
+    ''' </summary>
+    Sub New(thisInstance_ As Integer, Optional port As String = Nothing)
         thisInstance = thisInstance_
         Dim sw As Stopwatch = Stopwatch.StartNew()
         getServerPort()
+        If Not IsNothing(port) Then serverPort = port
         instanceCount += 1
         sw.Stop()
         BetfairAPI.logDiagnostic(String.Format("New PipeRequestClient instance #{0} created in {1} ms", instanceCount, sw.ElapsedMilliseconds), thisInstance, Nothing)
 
-        initRequestClient()
-        initEventsClient()
+        initRequestClient(serverPort)
+        initEventsClient(serverPort)
 
     End Sub
 
@@ -327,8 +331,8 @@ Public Class PipeRequestClient
         'cause the Excel add-in to crash.
 
         SyncLock requestSync
-            initRequestClient()
-            initEventsClient()
+            initRequestClient(serverPort)
+            initEventsClient(serverPort)
 
             'Only a short wait as otherwise, if the event client subscription has timed out, Excel appears to hang.
             If initialised.WaitOne(500) = False Then

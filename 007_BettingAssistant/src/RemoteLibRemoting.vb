@@ -353,8 +353,8 @@ Partial Public Class RemoteLibRemoting
     ''' unchanged.
     ''' </summary>
     Public Function goMarket1(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal tabIndex As Integer) As String
-        Dim tP As betfairTabPage, ete2 As eventTreeNode, ret As String
-        tP = MainForm.TabControl1.TabPages(tabIndex)
+        Dim tP As betfairTabPage = Nothing, ete2 As eventTreeNode, ret As String
+        If tabIndex >= 0 And tabIndex < MainForm.TabControl1.TabCount Then tP = MainForm.TabControl1.TabPages(tabIndex)
         If Not IsNothing(tP) Then
             ete2 = MainForm.selectMarketTreeFrm.selectMarketTree.getNodeByMarketId(nde.bfEvent.eventId, True)
             'Need to map from the event node provided on the function call to a node in the market tree, as this has all the other information needed.

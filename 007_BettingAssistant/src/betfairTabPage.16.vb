@@ -512,31 +512,41 @@ Partial Public Class betfairTabPage
         Public callBack As PlaceBets.multiBetCallBackDeleg
     End Class
 
+    ''' <summary>
+    ''' The results hold one slot per bet in the order of the request's filled slots (callers
+    ''' leave slot 0 of their arrays empty), with keys(k) the caller's key of bet k.
+    ''' </summary>
     Private Function placeMultiBetRequest(ByVal req As MultiBetRequest) As MultiBetResults
         Dim n As Integer = req.selec.Length
         Dim res As New MultiBetResults
         res.tabIndex = thisTabIndex
-        ReDim res.bets(n - 1)
-        ReDim res.updateBets(n - 1)
-        ReDim res.selecId(n - 1)
-        ReDim res.key(n - 1)
+        Dim betSlots As New List(Of Integer)
+        For i = 0 To n - 1
+            If String.IsNullOrEmpty(req.selec(i)) OrElse IsNothing(req.market) OrElse String.IsNullOrEmpty(req.market(i)) Then Continue For
+            betSlots.Add(i)
+        Next
+        ReDim res.bets(betSlots.Count - 1)
+        ReDim res.updateBets(betSlots.Count - 1)
+        ReDim res.selecId(betSlots.Count - 1)
+        ReDim res.key(betSlots.Count - 1)
         Try
             Dim markets As New List(Of String)
-            For i = 0 To n - 1
-                If Not IsNothing(req.keys) AndAlso i < req.keys.Length Then res.key(i) = req.keys(i)
-                If String.IsNullOrEmpty(req.selec(i)) OrElse IsNothing(req.market) OrElse String.IsNullOrEmpty(req.market(i)) Then Continue For
-                res.selecId(i) = CInt(getVal(req.selec(i)))
+            For k = 0 To betSlots.Count - 1
+                Dim i As Integer = betSlots(k)
+                If Not IsNothing(req.keys) AndAlso k < req.keys.Length Then res.key(k) = req.keys(k)
+                res.selecId(k) = CInt(getVal(req.selec(i)))
                 If Not markets.Contains(req.market(i)) Then markets.Add(req.market(i))
             Next
             Dim api As New BetfairAPI(False)
             For Each mkt As String In markets
                 Dim slots As New List(Of Integer)
                 Dim bets As New List(Of PlaceExchBets)
-                For i = 0 To n - 1
-                    If String.IsNullOrEmpty(req.selec(i)) OrElse req.market(i) <> mkt Then Continue For
+                For k = 0 To betSlots.Count - 1
+                    Dim i As Integer = betSlots(k)
+                    If req.market(i) <> mkt Then Continue For
                     Dim b As New PlaceExchBets
                     b.marketId = CInt(getVal(mkt))
-                    b.selectionId = res.selecId(i)
+                    b.selectionId = res.selecId(k)
                     If Not IsNothing(req.subMarket) AndAlso i < req.subMarket.Length Then b.handicap = CDbl(getVal(req.subMarket(i)))
                     If req.betType(i) = "B" Then b.betType = BetTypeEnum.B Else b.betType = BetTypeEnum.L
                     b.betCategoryType = BetCategoryTypeEnum.E
@@ -552,7 +562,7 @@ Partial Public Class betfairTabPage
                     b.size = CDbl(Math.Round(getVal(req.betStake(i)), 2))
                     If Not IsNothing(req.fillKillAPI) AndAlso i < req.fillKillAPI.Length Then b.fillOrKill = req.fillKillAPI(i)
                     bets.Add(b)
-                    slots.Add(i)
+                    slots.Add(k)
                 Next
                 Dim resp As PlaceBetsResp = api.placeBets(bets.ToArray, False, 0, ausMarket, Me, 30000)
                 res.errorCode = resp.errorCode
@@ -564,7 +574,7 @@ Partial Public Class betfairTabPage
                                 If IsNothing(recordedBetRefs) Then recordedBetRefs = New Collection
                                 recordedBetRefs.Add(resp.betResults(k).betId.ToString)
                             End If
-                            startBetFollowUp(req, slots(k), resp.betResults(k).betId)
+                            startBetFollowUp(req, betSlots(slots(k)), resp.betResults(k).betId)
                         End If
                     Next
                 End If

@@ -1000,8 +1000,8 @@ Partial Public Class exchAPI
 
     ''' <summary>
     ''' Reads up to 100 bets (or customer order refs) of listCurrentOrders/; those not current are
-    ''' read from listClearedOrders/ (settled), and those in neither come back cancelled. Nothing
-    ''' when the exchange does not answer.
+    ''' read from listClearedOrders/ (settled, then cancelled, lapsed and voided), and those in
+    ''' neither come back with API_ERROR. Nothing when the exchange does not answer.
     ''' </summary>
     Private Function getBetsBatch(ByVal betIds() As String, ByVal ausMarket As Boolean, ByVal logJson As Boolean, ByVal betIdsAreCustomerRefs As Boolean,
                                   ByVal getSelecName As Boolean, ByVal settledMarket As Boolean) As GetBetResp()
@@ -1033,36 +1033,42 @@ Partial Public Class exchAPI
                 If Not found.ContainsKey(id) Then missing.Add(id)
             Next
             If missing.Count > 0 And (settledMarket Or Not betIdsAreCustomerRefs) Then
-                Dim clearedReq As String = "{""" & key & """:[" & makeJsonList(missing.ToArray, True) & "],""betStatus"":""SETTLED"",""includeItemDescription"":""true""}"
-                If historic Then
-                    reply = bfOrderTestStream.listClearedOrdersHistoric(clearedReq)
-                Else
-                    reply = doPostData(apiURL & "listClearedOrders/", clearedReq, 30000)
-                End If
-                If logJson Then logDiagnostic(Nothing, "listClearedOrders: " & reply, Nothing)
-                Dim cleared As Hashtable = TryCast(JSON.JSON.JsonDecode(reply), Hashtable)
-                If Not IsNothing(cleared) AndAlso Not IsNothing(cleared("clearedOrders")) Then
-                    For Each o As Hashtable In cleared("clearedOrders")
-                        Dim b As Bet = betFromClearedOrder(o)
-                        found(If(betIdsAreCustomerRefs, CStr(o("customerOrderRef")), b.betId.ToString)) = b
-                    Next
-                End If
+                For Each clearedStatus As String In {"SETTLED", "CANCELLED", "LAPSED", "VOIDED"}
+                    Dim ask() As String = (From id In missing Where Not found.ContainsKey(id)).ToArray
+                    If ask.Length = 0 Then Exit For
+                    Dim clearedReq As String = "{""" & key & """:[" & makeJsonList(ask, True) & "],""betStatus"":""" & clearedStatus & """,""includeItemDescription"":""true""}"
+                    If historic Then
+                        reply = bfOrderTestStream.listClearedOrdersHistoric(clearedReq)
+                    Else
+                        reply = doPostData(apiURL & "listClearedOrders/", clearedReq, 30000)
+                    End If
+                    If logJson Then logDiagnostic(Nothing, "listClearedOrders: " & reply, Nothing)
+                    Dim cleared As Hashtable = TryCast(JSON.JSON.JsonDecode(reply), Hashtable)
+                    If Not IsNothing(cleared) AndAlso Not IsNothing(cleared("clearedOrders")) Then
+                        For Each o As Hashtable In cleared("clearedOrders")
+                            Dim b As Bet = betFromClearedOrder(o)
+                            If clearedStatus = "VOIDED" Then b.betStatus = BetStatusEnum.V
+                            If clearedStatus = "CANCELLED" Or clearedStatus = "LAPSED" Then b.betStatus = BetStatusEnum.C
+                            found(If(betIdsAreCustomerRefs, CStr(o("customerOrderRef")), b.betId.ToString)) = b
+                        Next
+                    End If
+                Next
             End If
 
             Dim result(betIds.Length - 1) As GetBetResp
             For i As Integer = 0 To betIds.Length - 1
                 result(i) = New GetBetResp
+                result(i).errorCode = GetBetErrorEnum.OK
                 Dim b As Bet = found(betIds(i))
                 If IsNothing(b) Then
                     b = New Bet
                     b.betId = CLng(Val(betIds(i)))
-                    b.betStatus = BetStatusEnum.C
                     If betIdsAreCustomerRefs Then b.customerOrderRef = betIds(i)
+                    result(i).errorCode = GetBetErrorEnum.API_ERROR
                 ElseIf getSelecName And String.IsNullOrEmpty(b.selectionName) Then
                     b.selectionName = getNameBySelecId(b.marketId, b.selectionId, ausMarket)
                 End If
                 result(i).bet = b
-                result(i).errorCode = GetBetErrorEnum.OK
             Next
             Return result
         Catch ex As Exception

@@ -638,18 +638,23 @@ Public Class StandInExchange
     End Function
 
     ''' <summary>
-    ''' Settled bets (betStatus SETTLED, the only status kept here) with something matched,
-    ''' filtered like listCurrentOrders; includeItemDescription adds the runner's name.
+    ''' By betStatus: SETTLED, settled bets with something matched; CANCELLED and LAPSED, limit
+    ''' bets that ended with nothing matched, by whether a cancel or the market's end took what
+    ''' was left. Filtered like listCurrentOrders; includeItemDescription adds the runner's name.
     ''' </summary>
     Private Function listClearedOrders(ByVal req As Dictionary(Of String, Object)) As Object
         Dim betIds As List(Of String) = strings(req, "betIds")
         Dim refs As List(Of String) = strings(req, "customerOrderRefs")
         Dim marketIds As List(Of String) = strings(req, "marketIds")
         Dim withDescription As Boolean = CStr(field(req, "includeItemDescription")).ToLower = "true"
+        Dim betStatus As String = CStr(field(req, "betStatus"))
         Dim result As New List(Of Object)
-        If CStr(field(req, "betStatus")) = "SETTLED" Then
+        If betStatus = "SETTLED" Or betStatus = "CANCELLED" Or betStatus = "LAPSED" Then
             For Each o As StandInOrder In orders
-                If Not o.settled Or o.sizeMatched = 0 Then Continue For
+                If betStatus = "SETTLED" And (Not o.settled Or o.sizeMatched = 0) Then Continue For
+                If betStatus <> "SETTLED" And (o.sizeMatched <> 0 Or o.sizeRemaining <> 0 Or o.orderType <> "LIMIT") Then Continue For
+                If betStatus = "CANCELLED" And o.sizeCancelled = 0 Then Continue For
+                If betStatus = "LAPSED" And o.sizeCancelled <> 0 Then Continue For
                 If betIds IsNot Nothing AndAlso Not betIds.Contains(CStr(o.betId)) Then Continue For
                 If refs IsNot Nothing AndAlso Not refs.Contains(o.customerOrderRef) Then Continue For
                 If marketIds IsNot Nothing AndAlso Not marketIds.Contains(o.marketId) Then Continue For
