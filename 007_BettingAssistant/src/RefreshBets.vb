@@ -163,6 +163,7 @@ Public Class RefreshBets
 
                 calcGreenUpBets()
                 lastUpdateTime = Now
+                If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishBets(tb, all)
             Catch ex As Exception
                 logDiagnostic(tb, "Bets refresh error" & vbCrLf & ex.ToString)
             End Try

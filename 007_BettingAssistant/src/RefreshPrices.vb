@@ -37,6 +37,7 @@ Public Class RefreshPrices
                         decomp.decompressMarketPrices(prices, tb, tb.asianMarket)
                         tb.marketPricesDecomp = decomp
                         currentMarketId = marketId
+                        If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishPrices(tb)
                     Else
                         logDiagnostic(tb, "Prices refresh of market " & marketId & " failed: " & apiMsg)
                     End If

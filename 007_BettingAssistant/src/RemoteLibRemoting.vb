@@ -448,10 +448,10 @@ Partial Public Class RemoteLibRemoting
     Private Delegate Function backLaySelectionDeleg(ByVal desc As String, ByVal id() As String, ByVal subMarket() As String, ByVal bidType() As String, ByVal odds() As String, ByVal Stake() As String, fillKillDelay As Decimal, ByVal closeTrade As Boolean, ByVal silent As Boolean, ByVal tickTrade As Boolean, ByVal ignoreMaxLiability As Boolean, ByVal tabIndex As Integer, waitForResult As Boolean, token() As String, ByVal keepBetType As Byte()) As String()
     Private Function backLaySelection(ByVal desc As String, ByVal id() As String, ByVal subMarket() As String, ByVal bidType() As String, ByVal odds() As String, ByVal Stake() As String, ByVal fillKillDelay As Decimal, ByVal closeTrade As Boolean, ByVal silent As Boolean, ByVal tickTrade As Boolean, ByVal ignoreMaxLiability As Boolean, ByVal tabIndex As Integer, waitForResult As Boolean, token() As String, ByVal keepBetType As Byte()) As String()
         ' The per-bet arrays follow the caller's layout: slot 0 is unused and the bets sit at 1 to
-        ' id.Length - 1. renamedArray differs, with one slot per bet starting at 0. With three
-        ' bets id.Length is 4, so renamedArray has three entries (0 to 2) and the other arrays
-        ' have four.
-        Dim tP As betfairTabPage = Nothing, ret(id.Length - 1) As String, fAsync As Boolean, renamedArray(id.Length - 2) As String, subArray(id.Length - 1) As String, prArray(id.Length - 1) As String, fillKillDelayArray(id.Length - 1) As Decimal, cancelIfNotFullyFilled(id.Length - 1) As Boolean, idx As Integer
+        ' id.Length - 1. renamedArray and the returned refs differ, with one slot per bet starting
+        ' at 0, as multiBet's results. With three bets id.Length is 4, so renamedArray and ret have
+        ' three entries (0 to 2) and the other arrays have four.
+        Dim tP As betfairTabPage = Nothing, ret(id.Length - 2) As String, fAsync As Boolean, renamedArray(id.Length - 2) As String, subArray(id.Length - 1) As String, prArray(id.Length - 1) As String, fillKillDelayArray(id.Length - 1) As Decimal, cancelIfNotFullyFilled(id.Length - 1) As Boolean, idx As Integer
 
         If waitForResult Then
             fAsync = False
