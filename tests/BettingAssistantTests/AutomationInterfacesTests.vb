@@ -8,10 +8,15 @@ Imports Xunit
 ''' The program's Main window on its own UI thread, behind the subscription check: Main_Load is
 ''' taken off the window's Load event and the steps of the start that follow the check (the
 ''' automation servers, the market tree, the first tab) run once it shows, against the exchange
-''' stand-in. The servers listen on a port of this test run's own.
+''' stand-in. The servers listen on a port of this test run's own. While it runs, this window is
+''' the program's MainForm, whatever window another test opened before.
 ''' </summary>
 Public Class ProgramBehindTheCheck
+    Implements IDisposable
+
     Public Const marketId As Integer = 170000001
+    Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
+    Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
     Public ReadOnly exchange As New StandInExchange(1000)
     Public ReadOnly port As String = CStr(20000 + Process.GetCurrentProcess.Id Mod 10000)
     Public main As Main
@@ -49,7 +54,18 @@ Public Class ProgramBehindTheCheck
         Assert.True(waitFor(Function() main.selectMarketTreeFrm.selectMarketTree.getNodeByMarketId(marketId, True) IsNot Nothing), "the market tree did not list the market")
     End Sub
 
+    ''' <summary>
+    ''' Closes the window without saving the settings, and gives MainForm back.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GetType(Main).GetField("closeSilently", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, True)
+        main.Invoke(Sub() main.Close())
+        mainFormField.SetValue(Nothing, previousMainForm)
+        exchange.stop()
+    End Sub
+
     Private Sub startBehindTheCheck()
+        mainFormField.SetValue(Nothing, main)
         main.MyScale = Module1.GetScaleFactorFor1080p()
         callPrivate("createLogFiles")
         GetType(Main).GetField("lastAPIRequestUpdateSW", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, Stopwatch.StartNew)
