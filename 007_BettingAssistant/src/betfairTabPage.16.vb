@@ -476,7 +476,7 @@ Partial Public Class betfairTabPage
     ''' go in one request. With runInBackground the call returns Nothing at once and callBack gets
     ''' the results; otherwise the results are returned (and passed to callBack when one is given).
     ''' betPlacedMessage goes to the last-action line unless silent; recordBets keeps the new bet
-    ''' refs in recordedBetRefs; keys(i) is returned with slot i.
+    ''' refs in recordedBetRefs. The results hold one slot per bet placed, with keys(k) for bet k.
     ''' </summary>
     Public Function multiBet(ByVal desc() As String, ByVal market() As String, ByVal subMarket() As String, ByVal selec() As String, ByVal selecName() As String, ByVal betType() As String, ByVal betOdds() As String, ByVal betStake() As String,
                              ByVal tickOffSetOriginRef() As String, ByVal keepBets() As Byte, ByVal tickOffsets() As Integer, ByVal stopLosses() As Integer, ByVal stopLossOdds() As Decimal, ByVal fillKill() As Decimal, ByVal fillKillAPI() As Boolean, ByVal allowInPlay() As Boolean,
