@@ -159,12 +159,17 @@ Partial Public Class RemoteLibRemoting
     End Function
 
     ''' <summary>
-    ''' The Liability column of the selection's row in the tab's grid; 0 without one.
+    ''' The Liability column of the selection's row in the tab's grid; 0 without one, or while the
+    ''' grid changes.
     ''' </summary>
     Private Shared Function runnerLiability(ByVal tb As betfairTabPage, ByVal selecId As Integer) As Decimal
-        For Each row As DataRow In tb.BetsData.Rows
-            If row("SelectionId").ToString = CStr(selecId) Then Return getVal(row("Liability").ToString)
-        Next
+        Try
+            For Each row As DataRow In tb.BetsData.Rows
+                If row("SelectionId").ToString = CStr(selecId) Then Return getVal(row("Liability").ToString)
+            Next
+        Catch ex As Exception
+            ' The grid is being rebuilt on the UI thread.
+        End Try
         Return 0
     End Function
 
