@@ -179,5 +179,7 @@ Public Class AutomationInterfacesTests
         Assert.Equal(1.5, Val(cancelled(7)))
         Assert.Equal("OK", cancelled(14))
         Assert.Equal("API_ERROR", Split(records(1), "|").Last)
+        ' An id of the replay's test bets, with no replay running.
+        Assert.Equal("||||||||||||API_ERROR", CType(program.main.server, IRemoteLib.IRemoteLib).getBetStatus("", {"5"}, False))
     End Sub
 End Class
