@@ -7,8 +7,8 @@
 Public Class RefreshBets
 
     ''' <summary>
-    ''' The green-up (hedge) bet of one selection, in greenUpBets; betfairTabPage.marketProfitAndLoss
-    ''' holds an array of them. betType is "B" or "L"; stake 0 means nothing to hedge.
+    ''' The green-up (hedge) bet of one selection; betfairTabPage.marketProfitAndLoss holds an array
+    ''' of them. betType is "B" or "L"; stake 0 means nothing to hedge.
     ''' </summary>
     Public Class ProfitAndLoss
         Public selecId As Integer
@@ -33,7 +33,7 @@ Public Class RefreshBets
     Public matchedBets As New Hashtable
     Public cancelledBets As New Hashtable
     ''' <summary>
-    ''' ProfitAndLoss by "selectionId_handicap"; read under profitAndLossSync.
+    ''' GreenUpBet by "selectionId_handicap"; read under profitAndLossSync.
     ''' </summary>
     Public greenUpBets As New Hashtable
     Public profitAndLossSync As New Object
@@ -107,6 +107,7 @@ Public Class RefreshBets
     Public Sub requestRefreshWait(ByVal requestedBy As String, ByVal detail As String)
         If disposed Then Exit Sub
         Dim newlyCancelled As New Hashtable
+        Dim shown As List(Of MUBet) = Nothing
         SyncLock refreshSync
             Try
                 If verboseDiagnostic Then logDiagnostic(tb, "Bets refresh " & requestedBy & " " & detail)
@@ -162,11 +163,13 @@ Public Class RefreshBets
                 Next
 
                 calcGreenUpBets()
+                shown = all
                 lastUpdateTime = Now
             Catch ex As Exception
                 logDiagnostic(tb, "Bets refresh error" & vbCrLf & ex.ToString)
             End Try
         End SyncLock
+        If Not IsNothing(shown) Then showInTab(shown)
         If newlyCancelled.Count > 0 Then
             Dim tabIndex As Integer = -1
             If Not IsNothing(MainForm) Then tabIndex = MainForm.TabControl1.TabPages.IndexOf(tb)
@@ -205,7 +208,7 @@ Public Class RefreshBets
             Dim w As Decimal = win(key)
             Dim l As Decimal = lose(key)
             Dim parts() As String = key.Split("_")
-            Dim pl As New ProfitAndLoss
+            Dim pl As New GreenUpBet
             pl.selecId = CInt(parts(0))
             pl.handicap = getVal(parts(1))
             pl.selecName = selectionName(pl.selecId)
@@ -231,6 +234,40 @@ Public Class RefreshBets
             marketHedgeAmount = Math.Round(total, 2)
             marketCanHedge = canHedge
         End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Writes the bets to the tab, on its thread: each runner's profit if it wins, over the matched
+    ''' bets, to the Liability column; the bets to BetsManData, one row a bet and state ("U"
+    ''' unmatched, "F" matched); and the level profit stakes that calcGreenUp works out from them.
+    ''' </summary>
+    Private Sub showInTab(ByVal bets As List(Of MUBet))
+        Try
+            If tb.InvokeRequired Then
+                If tb.IsHandleCreated Then tb.Invoke(New Action(Of List(Of MUBet))(AddressOf showInTab), bets)
+                Exit Sub
+            End If
+            For Each row As DataRow In tb.BetsData.Rows
+                Dim profit As Decimal = 0
+                For Each bet As MUBet In bets
+                    If bet.betStatus <> BetStatusEnum.M Then Continue For
+                    Dim won As Decimal = If(row("SelectionId").ToString = bet.selectionId.ToString And getVal(row("SubMarket").ToString) = CDec(bet.handicap), CDec(bet.size * (bet.price - 1)), CDec(-bet.size))
+                    profit += If(bet.betType = BetTypeEnum.B, won, -won)
+                Next
+                row("Liability") = Format(profit, "0.00")
+            Next
+            tb.BetsManData.BeginLoadData()
+            tb.BetsManData.Rows.Clear()
+            For Each bet As MUBet In bets
+                tb.BetsManData.LoadDataRow(New Object() {bet.betId.ToString, If(bet.betStatus = BetStatusEnum.M, "F", "U"), tb.currentMarketId, bet.selectionId.ToString,
+                                                         selectionName(bet.selectionId), bet.handicap.ToString, bet.betType.ToString, bet.price.ToString, bet.size.ToString}, True)
+            Next
+            tb.BetsManData.EndLoadData()
+            tb.calcGreenUp()
+            If tb.gridInterface.grid.Columns.Count > 0 Then tb.gridInterface.refreshCells()
+        Catch ex As Exception
+            logDiagnostic(tb, "Bets into the tab:" & ex.ToString)
+        End Try
     End Sub
 
     Private Function selectionName(ByVal selecId As Integer) As String

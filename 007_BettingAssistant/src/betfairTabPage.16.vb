@@ -1085,14 +1085,15 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' The smallest liability in the ascending liabilities that is above the reference; the
+    ''' The largest liability in the ascending liabilities that is below the reference; the
     ''' reference itself when there is none.
     ''' </summary>
     Private Function getNextLowest(ByVal reference As Decimal, ByVal sortedLiabs() As Decimal) As Decimal
+        Dim lower As Decimal = reference
         For Each l As Decimal In sortedLiabs
-            If l > reference Then Return l
+            If l < reference Then lower = l
         Next
-        Return reference
+        Return lower
     End Function
 
     ''' <summary>
@@ -1192,6 +1193,7 @@ Partial Public Class betfairTabPage
                 For Each rn As Runner In marketDetails.runners
                     Dim row As DataRow = BetsData.NewRow
                     setColumnIfPresent(row, "MarketId", currentMarketId)
+                    setColumnIfPresent(row, "MarketType", marketDetails.marketType.ToString)
                     setColumnIfPresent(row, "SelectionId", rn.selectionId.ToString)
                     setColumnIfPresent(row, "Selection", rn.name)
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)

@@ -73,6 +73,11 @@ Partial Public Class betfairTabPage
                                    "BetRef", "projectedSP", "layToBackOdds", "POM", "POMDirection"}
             BetsData.Columns.Add(col, GetType(String))
         Next
+        ' Two ticks a runner, read as Booleans: in no dutch and not reversed until the user ticks them.
+        For Each col As String In {"Dutch", "Reverse bet"}
+            BetsData.Columns(col).DataType = GetType(Boolean)
+            BetsData.Columns(col).DefaultValue = False
+        Next
         BetsData.Columns.Add("index", GetType(Integer))
         BetsData.Columns.Add("sortKey", GetType(Decimal))
 

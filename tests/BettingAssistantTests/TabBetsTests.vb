@@ -1,0 +1,129 @@
+Imports System.Threading
+Imports Betting_Assistant
+Imports ExchangeStandIn
+Imports Xunit
+
+''' <summary>
+''' Bets placed from a market tab (price clicks, the field, close all positions) and the tab's
+''' bets and profit columns, through the tab's own code against the exchange stand-in.
+''' </summary>
+Public Class TabBetsTests
+    Implements IDisposable
+
+    Private Const marketId As String = "1.170000001"
+    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly oldApiURL As String = exchAPI.apiURL
+    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly tab As betfairTabPage
+
+    Public Sub New()
+        exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
+        exchange.addRunner(marketId, 101, "Alpha")
+        exchange.addRunner(marketId, 102, "Bravo")
+        exchange.addOffer(marketId, 101, "BACK", 3.0, 100)
+        exchange.addOffer(marketId, 101, "LAY", 3.2, 100)
+        exchange.addOffer(marketId, 102, "BACK", 2.0, 100)
+        exchange.addOffer(marketId, 102, "LAY", 2.1, 100)
+        exchange.start()
+        exchAPI.whichProxy = exchAPI.Proxies.betfair
+        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
+        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        If IsNothing(MainForm) Then showMainBehindTheCheck()
+        tab = New betfairTabPage(False, Nothing, 0, 0)
+        MainForm.TabControl1.TabPages.Add(tab)
+        Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase"}, "Horse Racing\Newbury")
+        Assert.Equal("", tab.goMarket(node, False, False, False, Nothing))
+    End Sub
+
+    ''' <summary>
+    ''' Shows the main window with its Load handler (the sign-in and the licence check) taken off,
+    ''' so the tab has its host window; the check itself is neither run nor passed.
+    ''' </summary>
+    Private Shared Sub showMainBehindTheCheck()
+        Dim main As New Main
+        RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load", False), EventHandler)
+        main.MyScale = GetScaleFactorFor1080p()
+        main.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        tab.refreshBetsObj.dispose()
+        exchange.stop()
+        exchAPI.apiURL = oldApiURL
+        exchAPI.accountURL = oldAccountURL
+    End Sub
+
+    ''' <summary>The prices the tab's table shows for a runner, as the price refresh writes them.</summary>
+    Private Sub showPrices(ByVal row As Integer, ByVal back As String, ByVal lay As String)
+        tab.BetsData.Rows(row)("Back Odds 1") = back
+        tab.BetsData.Rows(row)("Lay Odds 1") = lay
+    End Sub
+
+    Private Sub clickPresetStake(ByVal side As String, ByVal stake As String)
+        tab.stdPresetStakesClick(New MyButton With {.Name = "Preset" & side & "Stake0", .Text = stake}, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>The account's bets on the market, read back from the stand-in, once count are there.</summary>
+    Private Function betsOnStandIn(ByVal count As Integer) As MUBet()
+        Dim bets() As MUBet = Nothing
+        For i As Integer = 1 To 50
+            bets = New exchAPI().getCurrentBets("170000001", Nothing, Nothing, False, Nothing, 10000, "")
+            If Not IsNothing(bets) AndAlso bets.Length >= count Then Exit For
+            Thread.Sleep(100)
+        Next
+        Return If(bets, New MUBet() {})
+    End Function
+
+    <Fact>
+    Public Sub a_click_on_a_back_price_places_a_back_bet_of_the_tabs_stake_at_that_price()
+        showPrices(0, "3", "3.2")
+        clickPresetStake("Back", "7")
+
+        tab.ClickPrices("back odds 1", 0, False)
+
+        Dim bets() As MUBet = betsOnStandIn(1)
+        Assert.Single(bets)
+        Assert.Equal(101, bets(0).selectionId)
+        Assert.Equal(BetTypeEnum.B, bets(0).betType)
+        Assert.Equal(3.0, bets(0).price)
+        Assert.Equal(7.0, bets(0).size)
+    End Sub
+
+    ' Lays of 10 at 3.2 on Alpha and at 2.1 on Bravo: Alpha winning loses 22 and gains 10, Bravo
+    ' winning loses 11 and gains 10. Closing lays Bravo (-1 + 12) / 2.1 = 5.23, which leaves
+    ' about -6.76 on both.
+    <Fact>
+    Public Sub matched_bets_give_the_profit_columns_and_close_all_positions_levels_them()
+        showPrices(0, "3", "3.2")
+        showPrices(1, "2", "2.1")
+        clickPresetStake("Lay", "10")
+        tab.ClickPrices("lay odds 1", 0, False)
+        tab.ClickPrices("lay odds 1", 1, False)
+        betsOnStandIn(2)
+
+        tab.refreshBetsObj.requestRefreshWait("test", "")
+        Assert.Equal("-12.00", tab.BetsData.Rows(0)("Liability"))
+        Assert.Equal("-1.00", tab.BetsData.Rows(1)("Liability"))
+        Assert.Equal(2, tab.BetsManData.Select("Status = 'F'").Length)
+
+        tab.placeMultiGreenUpBets(False)
+        betsOnStandIn(3)
+        tab.refreshBetsObj.requestRefreshWait("test", "")
+
+        Dim alpha As Decimal = getVal(tab.BetsData.Rows(0)("Liability").ToString)
+        Dim bravo As Decimal = getVal(tab.BetsData.Rows(1)("Liability").ToString)
+        Assert.InRange(alpha, -6.8D, -6.7D)
+        Assert.InRange(bravo - alpha, -0.05D, 0.05D)
+    End Sub
+
+    <Fact>
+    Public Sub an_empty_stake_places_nothing()
+        showPrices(0, "3", "3.2")
+        clickPresetStake("Lay", "")
+
+        tab.ClickPrices("lay odds 1", 0, False)
+
+        Thread.Sleep(1000)
+        Assert.Empty(betsOnStandIn(0))
+    End Sub
+End Class
