@@ -238,8 +238,9 @@ Public Class RefreshBets
 
     ''' <summary>
     ''' Writes the bets to the tab, on its thread: each runner's profit if it wins, over the matched
-    ''' bets, to the Liability column; the bets to BetsManData, one row a bet and state ("U"
-    ''' unmatched, "F" matched); and the level profit stakes that calcGreenUp works out from them.
+    ''' bets, to the Liability column; whether it has unmatched bets, and what its own bets make if
+    ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to BetsManData, one row a bet and state ("U"
+    ''' unmatched, "F" matched) and the bets manager; and the level profit stakes that calcGreenUp works out from them.
     ''' </summary>
     Private Sub showInTab(ByVal bets As List(Of MUBet))
         Try
@@ -247,15 +248,29 @@ Public Class RefreshBets
                 If tb.IsHandleCreated Then tb.Invoke(New Action(Of List(Of MUBet))(AddressOf showInTab), bets)
                 Exit Sub
             End If
-            For Each row As DataRow In tb.BetsData.Rows
+            Dim n As Integer = tb.BetsData.Rows.Count
+            Dim unmatched(n - 1) As Boolean
+            Dim ifWins(n - 1), ifLoses(n - 1) As Decimal
+            For r As Integer = 0 To n - 1
+                Dim row As DataRow = tb.BetsData.Rows(r)
                 Dim profit As Decimal = 0
                 For Each bet As MUBet In bets
+                    Dim onRow As Boolean = row("SelectionId").ToString = bet.selectionId.ToString And getVal(row("SubMarket").ToString) = CDec(bet.handicap)
+                    If bet.betStatus = BetStatusEnum.U Then unmatched(r) = unmatched(r) Or onRow
                     If bet.betStatus <> BetStatusEnum.M Then Continue For
-                    Dim won As Decimal = If(row("SelectionId").ToString = bet.selectionId.ToString And getVal(row("SubMarket").ToString) = CDec(bet.handicap), CDec(bet.size * (bet.price - 1)), CDec(-bet.size))
-                    profit += If(bet.betType = BetTypeEnum.B, won, -won)
+                    Dim sign As Integer = If(bet.betType = BetTypeEnum.B, 1, -1)
+                    Dim won As Decimal = sign * CDec(bet.size * (bet.price - 1))
+                    profit += If(onRow, won, -sign * CDec(bet.size))
+                    If onRow Then
+                        ifWins(r) += won
+                        ifLoses(r) -= sign * CDec(bet.size)
+                    End If
                 Next
                 row("Liability") = Format(profit, "0.00")
             Next
+            tb.gridUnmatched = unmatched
+            tb.gridProfit = ifWins
+            tb.gridLiability = ifLoses
             tb.BetsManData.BeginLoadData()
             tb.BetsManData.Rows.Clear()
             For Each bet As MUBet In bets
@@ -263,6 +278,7 @@ Public Class RefreshBets
                                                          selectionName(bet.selectionId), bet.handicap.ToString, bet.betType.ToString, bet.price.ToString, bet.size.ToString}, True)
             Next
             tb.BetsManData.EndLoadData()
+            tb.showBetsManData()
             tb.calcGreenUp()
             If tb.gridInterface.grid.Columns.Count > 0 Then tb.gridInterface.refreshCells()
         Catch ex As Exception

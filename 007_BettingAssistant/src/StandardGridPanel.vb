@@ -198,6 +198,13 @@ Public Class StandardGridPanel
         editStakeBox.SelectAll()
     End Sub
 
+    ''' <summary>
+    ''' Enter and Escape go to the box's KeyDown, not to the grid around it.
+    ''' </summary>
+    Private Sub editStakeBox_PreviewKeyDown(sender As Object, e As PreviewKeyDownEventArgs) Handles editStakeBox.PreviewKeyDown
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Escape Then e.IsInputKey = True
+    End Sub
+
     Private Sub editStakeBox_KeyDown(sender As Object, e As KeyEventArgs) Handles editStakeBox.KeyDown
         If e.KeyCode = Keys.Enter Then
             tb.BetsData.Rows(editStakeRow)(editStakeColumn) = getVal(editStakeBox.Text).ToString

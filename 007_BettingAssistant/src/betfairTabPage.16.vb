@@ -998,10 +998,58 @@ Partial Public Class betfairTabPage
         betsManagerDisplayed = Not betsManagerDisplayed
         Try
             If Not IsNothing(mainBetsManagerPanel) Then mainBetsManagerPanel.Visible = betsManagerDisplayed
+            If Not IsNothing(betsManagerMasterPanel) Then betsManagerMasterPanel.Width = If(betsManagerDisplayed, 460, 25)
             If Not IsNothing(myBetsToolStripButton) Then myBetsToolStripButton.Checked = betsManagerDisplayed
         Catch ex As Exception
         End Try
         RaiseEvent betsManagerResized()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the bets manager in its master panel, beside the My bets tool strip: the market's
+    ''' bets, matched and unmatched, with their refresh and cancel actions, above the new bets.
+    ''' The controls are made once; each market moves the new bets back into place.
+    ''' </summary>
+    Private Sub createBetsManagerControls()
+        If IsNothing(mainBetsManagerPanel) Then
+            mainBetsManagerPanel = New Panel With {.Dock = DockStyle.Fill, .Visible = betsManagerDisplayed}
+            refreshBetsButton = New MyButton With {.Text = "Refresh bets", .Width = 90, .Height = 24, .BackColor = Color.LightGray}
+            cancelBetsButton = New MyButton With {.Text = "Cancel unmatched", .Width = 110, .Height = 24, .BackColor = Color.LightGray}
+            filterUnmatchedBetsManager = New MyCheckBox With {.Text = "Unmatched only", .AutoSize = True}
+            Dim actions As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 30}
+            actions.Controls.AddRange({refreshBetsButton, cancelBetsButton, filterUnmatchedBetsManager})
+            betsManGrid.Dock = DockStyle.Top
+            betsManGrid.Height = 250
+            betsManGrid.AllowUserToAddRows = False
+            betsManGrid.ReadOnly = True
+            betsManGrid.RowHeadersVisible = False
+            betsManGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            For Each col As String In {"Status", "Selection", "BetType", "Odds", "Stake", "BetRef", "SelectionId", "MarketId", "Persistence"}
+                betsManGrid.Columns(betsManGrid.Columns.Add(col, If(col = "BetType", "Type", col))).Visible = Array.IndexOf({"SelectionId", "MarketId", "Persistence"}, col) < 0
+            Next
+            mainBetsManagerPanel.Controls.AddRange({betsManGrid, actions})
+        End If
+        mainBetsManagerPanel.Controls.Add(betsManagerPanel)
+        betsManagerPanel.BringToFront()
+        betsManagerMasterPanel.Controls.Add(mainBetsManagerPanel)
+    End Sub
+
+    ''' <summary>
+    ''' Shows BetsManData, as its view filters it, in the bets manager's grid, below the rows of
+    ''' bets still being placed.
+    ''' </summary>
+    Public Sub showBetsManData()
+        If IsNothing(betsManGrid) OrElse betsManGrid.Columns.Count = 0 Then Exit Sub
+        For i As Integer = betsManGrid.Rows.Count - 1 To 0 Step -1
+            If Not Equals(betsManGrid.Rows(i).Tag, BetsManagerGrid.pendingTag) Then betsManGrid.Rows.RemoveAt(i)
+        Next
+        For Each v As DataRowView In BetsManData.DefaultView
+            Dim r As DataGridViewRow = betsManGrid.Rows(betsManGrid.Rows.Add())
+            For Each c As DataGridViewColumn In betsManGrid.Columns
+                Dim col As String = If(c.Name = "BetType", "Type", c.Name)
+                If BetsManData.Columns.Contains(col) Then r.Cells(c.Index).Value = v(col)
+            Next
+        Next
     End Sub
 
     ''' <summary>

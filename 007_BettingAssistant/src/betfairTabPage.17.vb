@@ -299,7 +299,9 @@ Partial Public Class betfairTabPage
         fieldBetEnableTickOffset = New MyCheckBox With {.Text = "Tick offset"}
         fieldBetEnableStopLoss = New MyCheckBox With {.Text = "Stop loss"}
         fieldBetEnableFillOrKill = New MyCheckBox With {.Text = "Fill or kill"}
-        addOptionsPage("Field bets", fieldBetEnableTickOffset, fieldBetEnableStopLoss, fieldBetEnableFillOrKill)
+        stakeInput = New MyTextBox
+        backFieldButton = New MyButton With {.Text = "Back field", .Width = 90, .BackColor = My.Settings.backOddsColor}
+        addOptionsPage("Field bets", optionLabel("Stake"), stakeInput, backFieldButton, fieldBetEnableTickOffset, fieldBetEnableStopLoss, fieldBetEnableFillOrKill)
 
         stopLossOptionsPanel = New StopLossOptionsPanel
         stopLossOptionsPanel.tb_ = Me

@@ -216,6 +216,7 @@ Partial Public Class betfairTabPage
     ''' </summary>
     Private Sub filterUnmatchedBetsManager_CheckedChanged(sender As Object, e As EventArgs) Handles filterUnmatchedBetsManager.CheckedChanged
         BetsManData.DefaultView.RowFilter = If(filterUnmatchedBetsManager.Checked, "Status = 'U'", "")
+        showBetsManData()
     End Sub
 
     Private Sub testButton_Click(sender As Object, e As EventArgs) Handles testButton.Click

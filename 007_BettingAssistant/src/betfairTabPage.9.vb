@@ -42,6 +42,7 @@ Partial Class betfairTabPage
             betsManagerPanel.BorderStyle = BorderStyle.Fixed3D
             betsManagerMasterPanel.Name = "BetsManager"
             betsManagerMasterPanel.Controls.Add(betsManagerPanel)
+            createBetsManagerControls()
 
             toolStrp.Dock = DockStyle.Right
             betsManagerMasterPanel.Controls.Add(toolStrp)

@@ -117,6 +117,19 @@ Public Class TabBetsTests
     End Sub
 
     <Fact>
+    Public Sub backing_the_field_places_one_bet_a_runner()
+        tab.backField(False, False, 50D, 2D)
+
+        Dim bets() As MUBet = betsOnStandIn(2)
+        Assert.Equal({101, 102}, bets.Select(Function(b) b.selectionId).OrderBy(Function(id) id).ToArray)
+        Assert.All(bets, Sub(b)
+                             Assert.Equal(BetTypeEnum.B, b.betType)
+                             Assert.Equal(50.0, b.price)
+                             Assert.Equal(2.0, b.size)
+                         End Sub)
+    End Sub
+
+    <Fact>
     Public Sub an_empty_stake_places_nothing()
         showPrices(0, "3", "3.2")
         clickPresetStake("Lay", "")
