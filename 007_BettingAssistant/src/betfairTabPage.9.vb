@@ -96,6 +96,9 @@ Partial Class betfairTabPage
             closeAllButton.fixedForeColor = Color.Black
             closeAllToolTip.SetToolTip(closeAllButton, "Place bets to realise the profit displayed in the level profit column")
             pricesHeaderRightPanel.Controls.Add(closeAllButton)
+            ' Set up while out of its panel, the button can come back hidden when a second market
+            ' opens in the tab, so it is shown again.
+            closeAllButton.Visible = True
 
 
             autoCloseCountDown.AutoSize = True
