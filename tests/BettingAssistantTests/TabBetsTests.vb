@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 Imports Betting_Assistant
 Imports ExchangeStandIn
@@ -5,7 +6,9 @@ Imports Xunit
 
 ''' <summary>
 ''' Bets placed from a market tab (price clicks, the field, close all positions) and the tab's
-''' bets and profit columns, through the tab's own code against the exchange stand-in.
+''' bets and profit columns, through the tab's own code against the exchange stand-in. The tab
+''' sits in a main window of its own, the program's MainForm while a test runs, shown with its
+''' Load handler (the sign-in and the subscription check) taken off.
 ''' </summary>
 Public Class TabBetsTests
     Implements IDisposable
@@ -14,6 +17,9 @@ Public Class TabBetsTests
     Private ReadOnly exchange As New StandInExchange(1000)
     Private ReadOnly oldApiURL As String = exchAPI.apiURL
     Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
+    Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
+    Private ReadOnly main As Main
     Private ReadOnly tab As betfairTabPage
 
     Public Sub New()
@@ -28,26 +34,21 @@ Public Class TabBetsTests
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        If IsNothing(MainForm) Then showMainBehindTheCheck()
+        main = New Main
+        RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load", False), EventHandler)
+        main.MyScale = GetScaleFactorFor1080p()
+        main.Show()
+        mainFormField.SetValue(Nothing, main)
         tab = New betfairTabPage(False, Nothing, 0, 0)
-        MainForm.TabControl1.TabPages.Add(tab)
+        main.TabControl1.TabPages.Add(tab)
         Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase"}, "Horse Racing\Newbury")
         Assert.Equal("", tab.goMarket(node, False, False, False, Nothing))
     End Sub
 
-    ''' <summary>
-    ''' Shows the main window with its Load handler (the sign-in and the licence check) taken off,
-    ''' so the tab has its host window; the check itself is neither run nor passed.
-    ''' </summary>
-    Private Shared Sub showMainBehindTheCheck()
-        Dim main As New Main
-        RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load", False), EventHandler)
-        main.MyScale = GetScaleFactorFor1080p()
-        main.Show()
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
         tab.refreshBetsObj.dispose()
+        main.Dispose()
+        mainFormField.SetValue(Nothing, previousMainForm)
         exchange.stop()
         exchAPI.apiURL = oldApiURL
         exchAPI.accountURL = oldAccountURL
