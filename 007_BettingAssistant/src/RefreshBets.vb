@@ -240,8 +240,9 @@ Public Class RefreshBets
     ''' <summary>
     ''' Writes the bets to the tab, on its thread: each runner's profit if it wins, over the matched
     ''' bets, to the Liability column; whether it has unmatched bets, and what its own bets make if
-    ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to BetsManData, one row a bet and state ("U"
-    ''' unmatched, "F" matched) and the bets manager; and the level profit stakes that calcGreenUp works out from them.
+    ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
+    ''' BetsManData, one row a bet and state ("U" unmatched, "F" matched), and to the bets manager;
+    ''' and the level profit stakes that calcGreenUp works out from them.
     ''' </summary>
     Private Sub showInTab(ByVal bets As List(Of MUBet))
         Try

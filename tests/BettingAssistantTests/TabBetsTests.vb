@@ -117,6 +117,28 @@ Public Class TabBetsTests
         Assert.InRange(bravo - alpha, -0.05D, 0.05D)
     End Sub
 
+    ' A back of 10 at 3.0 on Alpha makes 20 if it wins and loses 10 if not; the ladder's hedge all
+    ' lays (20 + 10) / 3.2 = 9.38 at Alpha's best lay price, which leaves about -0.6 on both.
+    <Fact>
+    Public Sub the_ladders_hedge_all_greens_up_each_selection_at_its_price()
+        showPrices(0, "3", "3.2")
+        clickPresetStake("Back", "10")
+        tab.ClickPrices("back odds 1", 0, False)
+        betsOnStandIn(1)
+        tab.refreshPricesObj.requestRefreshWait()
+        tab.refreshBetsObj.requestRefreshWait("test", "")
+
+        tab.placeLadderHedgeAllBets()
+        betsOnStandIn(2)
+        tab.refreshBetsObj.requestRefreshWait("test", "")
+
+        Assert.Single(tab.BetsManData.Select("Status = 'F' And Type = 'L' And Odds = '3.2' And Stake = '9.38'"))
+        Dim alpha As Decimal = getVal(tab.BetsData.Rows(0)("Liability").ToString)
+        Dim bravo As Decimal = getVal(tab.BetsData.Rows(1)("Liability").ToString)
+        Assert.InRange(alpha, -0.7D, -0.6D)
+        Assert.InRange(bravo - alpha, -0.05D, 0.05D)
+    End Sub
+
     <Fact>
     Public Sub backing_the_field_places_one_bet_a_runner()
         tab.backField(False, False, 50D, 2D)
