@@ -53,11 +53,13 @@ Public Class LadderPanel
 
         runnerLabel = New LadderRunnerLabel With {.Dock = DockStyle.Top, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 20}
         stakeLabel = New Label With {.Dock = DockStyle.Bottom, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 18}
+        ' Sized from the ladder's own width before the ladder is docked into the panel, which
+        ' would give it the panel's width.
+        Width = grid.Width + 2
         grid.Dock = DockStyle.Fill
         Controls.Add(grid)
         Controls.Add(runnerLabel)
         Controls.Add(stakeLabel)
-        Width = grid.Width + 2
         Height = height_
         Left = left_
         Top = top_

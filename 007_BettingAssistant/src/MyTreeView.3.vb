@@ -240,6 +240,28 @@ Partial Public Class MyTreeView
     End Sub
 #End Region
 #Region "context menu"
+    ''' <summary>
+    ''' Builds the tree's right-click menu: a market opens in a new tab or joins the selected
+    ''' tab's coupon; an event with place markets adds its win or its place markets to the coupon.
+    ''' contextMenu_popUp shows the items that fit the node and adds the custom coupons.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+        customMenuItems = New ArrayList
+        newTabMenuItem = New MenuItem("Open in new tab", AddressOf newTabMenuItem_Click)
+        addWinMarketsMenuItem = New MenuItem("Add win markets to coupon", AddressOf addEventMarketsMenuItem_Click)
+        addPlaceMarketsMenuItem = New MenuItem("Add place markets to coupon", AddressOf addEventMarketsMenuItem_Click)
+        ContextMenu = New ContextMenu({newTabMenuItem, New MenuItem("Add to coupon", AddressOf AddMarketMenuItem_Click), addWinMarketsMenuItem, addPlaceMarketsMenuItem})
+        AddHandler ContextMenu.Popup, Sub() contextMenu_popUp()
+    End Sub
+    Private Sub addEventMarketsMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim place As Boolean = sender Is addPlaceMarketsMenuItem
+        Dim markets As New List(Of eventTreeNode)
+        For Each nde As eventTreeNode In MainForm.newTabNode.Nodes
+            If (InStr(nde.bfEvent.eventName.ToUpper, "PLACE") <> 0) = place Then markets.Add(nde)
+        Next
+        If markets.Count > 0 Then loadCoupon(MainForm.TabControl1.SelectedTab, markets.ToArray)
+    End Sub
     Private Sub AddMarketMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         MainForm.addCouponMarket(MainForm.newTabNode, Nothing)
     End Sub

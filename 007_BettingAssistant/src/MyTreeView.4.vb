@@ -162,8 +162,6 @@ Partial Public Class MyTreeView
         Dim ev As New BetfairEvent With {.eventId = id, .exchangeId = exchangeId, .eventName = name, .startTime = startTime}
         Dim nde As New eventTreeNode(ev, path)
         nde.Text = name
-        ' The node draws itself from its Tag (MyTreeView_DrawNode).
-        nde.Tag = nde
         Return nde
     End Function
 #End Region

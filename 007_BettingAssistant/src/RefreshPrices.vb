@@ -37,6 +37,7 @@ Public Class RefreshPrices
                         decomp.decompressMarketPrices(prices, tb, tb.asianMarket)
                         tb.marketPricesDecomp = decomp
                         currentMarketId = marketId
+                        showPrices(decomp)
                     Else
                         logDiagnostic(tb, "Prices refresh of market " & marketId & " failed: " & apiMsg)
                     End If
@@ -51,6 +52,58 @@ Public Class RefreshPrices
             Next
         End SyncLock
     End Sub
+
+    ''' <summary>
+    ''' Joins the decoded prices to the tab's table (BetsData), on the tab's thread: each runner's
+    ''' row, found by selection id and handicap, gets its best three back and lay prices as "odds"
+    ''' &amp; vbLf &amp; "money available" ("" where there is no offer), its last price matched and
+    ''' its total matched; gridLastTradedPrice and gridLastTradedIncrease follow the last price
+    ''' matched and the book percentages the best prices. Then the tab shows them.
+    ''' </summary>
+    Private Sub showPrices(ByVal decomp As DecompressedMarketPrices)
+        If tb.InvokeRequired Then
+            tb.Invoke(New Action(Of DecompressedMarketPrices)(AddressOf showPrices), decomp)
+            Return
+        End If
+        If IsNothing(tb.BetsData) Or decomp.marketId <> tb.currentMarketId Then Return
+        Dim useXRunners As Boolean = My.Settings.crossMatching And tb.isCrossMatched
+        Dim runners As Hashtable = If(useXRunners, decomp.runnerVTable, decomp.runnerTable)
+        Dim n As Integer = tb.BetsData.Rows.Count
+        If IsNothing(tb.gridLastTradedPrice) OrElse tb.gridLastTradedPrice.Length <> n Then
+            ReDim Preserve tb.gridLastTradedPrice(Math.Max(n - 1, 0))
+            ReDim Preserve tb.gridLastTradedIncrease(Math.Max(n - 1, 0))
+        End If
+        Dim backBook As Decimal = 0
+        Dim layBook As Decimal = 0
+        Dim marketMatched As Decimal = 0
+        For r As Integer = 0 To n - 1
+            Dim row As DataRow = tb.BetsData.Rows(r)
+            Dim sp As SelectionPrices = runners(row("SelectionId").ToString & "_" & getVal(row("SubMarket").ToString))
+            If IsNothing(sp) Then Continue For
+            For i As Integer = 0 To 2
+                row("Back Odds " & (i + 1)) = priceCell(sp.backOdds(i), sp.backAmounts(i))
+                row("Lay Odds " & (i + 1)) = priceCell(sp.layOdds(i), sp.layAmounts(i))
+            Next
+            If sp.backOdds(0) <> 0 Then backBook += 100 / sp.backOdds(0)
+            If sp.layOdds(0) <> 0 Then layBook += 100 / sp.layOdds(0)
+            If useXRunners Then row("virtualBet") = sp.virtualBet
+            If sp.lastPriceMatched <> 0 And sp.lastPriceMatched <> tb.gridLastTradedPrice(r) Then
+                tb.gridLastTradedIncrease(r) = sp.lastPriceMatched > tb.gridLastTradedPrice(r)
+                tb.gridLastTradedPrice(r) = sp.lastPriceMatched
+            End If
+            row("lastMatched") = sp.lastPriceMatched.ToString
+            row("totalMatched") = sp.totalMatched.ToString
+            marketMatched += sp.totalMatched
+        Next
+        tb.backBookPerc = backBook
+        tb.layBookPerc = layBook
+        tb.pricesShown(marketMatched)
+    End Sub
+
+    Private Shared Function priceCell(ByVal odds As Decimal, ByVal amount As Decimal) As String
+        If odds = 0 Then Return ""
+        Return CStr(odds) & vbLf & CStr(amount)
+    End Function
 
     ''' <summary>
     ''' Returns an unset event that the end of the next refresh sets. The caller hands it back to

@@ -123,8 +123,16 @@ Public Class StandardGridPanel
         Me.Height = h
     End Sub
 
+    ''' <summary>
+    ''' Width of the visible columns, summed column by column (Mono's GetColumnsWidth gives 0),
+    ''' with the row headers when shown and the padding.
+    ''' </summary>
     Public Function getWidth() As Integer
-        Return Padding.Horizontal + grid.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) + If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0)
+        Dim w As Integer = 0
+        For Each col As DataGridViewColumn In grid.Columns
+            If col.Visible Then w += col.Width
+        Next
+        Return Padding.Horizontal + w + If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0)
     End Function
 
     Public Sub toggleColumnHeadersVisible()

@@ -1196,11 +1196,14 @@ Partial Public Class betfairTabPage
                     setColumnIfPresent(row, "Selection", rn.name)
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)
                     setColumnIfPresent(row, "index", BetsData.Rows.Count)
+                    setColumnIfPresent(row, "Reverse bet", False.ToString)
                     BetsData.Rows.Add(row)
                 Next
+                gridLastTradedPrice = Nothing
             End If
             Text = nde.Text
             createGridControls(marketDetails.runners.Length)
+            buildInterface()
             checkQuickPickList(currentMarketId)
             RaiseEvent marketLoaded()
             If Not IsNothing(marketLoadedFlag) Then marketLoadedFlag.Set()
@@ -1214,6 +1217,59 @@ Partial Public Class betfairTabPage
             marketLoading = False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Builds the market's view in the interface shown: the grid's columns and rows, sized
+    ''' into the table layout, or one ladder a runner.
+    ''' </summary>
+    Private Sub buildInterface()
+        If betfairInterfaceType = 1 Then
+            createLadders()
+        Else
+            gridInterface.initGrid()
+            resizeTableLayout()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills the ladder interface with one ladder a runner of the market, side by side; each
+    ''' ladder follows the tab's prices.
+    ''' </summary>
+    Private Sub createLadders()
+        If IsNothing(marketDetails) Then Exit Sub
+        laddersBeingCreated = True
+        While laddersContainer.Panel1.Controls.Count > 0
+            Dim old As Control = laddersContainer.Panel1.Controls(0)
+            laddersContainer.Panel1.Controls.Remove(old)
+            old.Dispose()
+        End While
+        laddersContainer.Panel2Collapsed = True
+        laddersContainer.Panel1.AutoScroll = True
+        Dim left As Integer = 0
+        For i As Integer = 0 To marketDetails.runners.Length - 1
+            Dim l As New myLadderGrid(Me, False)
+            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height, left, 0, False, False)
+            lp.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left
+            l.parentPanel = lp
+            laddersContainer.Panel1.Controls.Add(lp)
+            left += lp.Width
+        Next
+        laddersBeingCreated = False
+        For Each lp As LadderPanel In laddersContainer.Panel1.Controls
+            lp.lGrid.centerLadder = True
+            lp.lGrid.pricesUpdated(Me)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the prices RefreshPrices has just joined to BetsData: the grid redraws its cells,
+    ''' the header the market's total matched, and the ladders and other listeners are told.
+    ''' </summary>
+    Public Sub pricesShown(ByVal marketMatched As Decimal)
+        gridInterface.refreshCells()
+        updateTotalMatched(marketMatched)
+        RaiseEvent pricesDisplayUpdated(Me)
+    End Sub
 
     Private Sub setColumnIfPresent(ByVal row As DataRow, ByVal col As String, ByVal v As Object)
         If row.Table.Columns.Contains(col) Then row(col) = v
@@ -1307,6 +1363,9 @@ Partial Public Class betfairTabPage
             If betfairInterfaceType = 0 Then betfairInterfaceType = 1 Else betfairInterfaceType = 0
             If Not IsNothing(gridInterface) Then gridInterface.Visible = (betfairInterfaceType = 0)
             If Not IsNothing(laddersContainer) Then laddersContainer.Visible = (betfairInterfaceType = 1)
+            ' The ladders and the prices panel share the space below the header; the one shown lies on top.
+            If betfairInterfaceType = 1 Then laddersContainer.BringToFront() Else pricesPanel.BringToFront()
+            If currentMarketId <> "" Then buildInterface()
             If remoteRequest Then logDiagnostic(Me, "Interface switched by remote request to " & betfairInterfaceType.ToString)
             requestRefresh()
         Catch ex As Exception

@@ -138,6 +138,8 @@ Partial Public Class betfairTabPage
     Private Sub popupLadderButton_Click(sender As Object, e As EventArgs) Handles popupLadderButton.Click
         Dim lp As New LadderPopup(Me)
         lp.Show()
+        ' The first build, after Load has sized the window, with the rows and columns last asked for.
+        lp.addLadders(CInt(My.Settings.ladderPopUpRows), CInt(My.Settings.ladderPopColumns), False)
     End Sub
 
     Private Sub ladderLiveStreamButton_Click(sender As Object, e As EventArgs) Handles ladderLiveStreamButton.Click

@@ -154,6 +154,26 @@ Partial Class betfairTabPage
             pricesHeaderRightPanel.Controls.Add(countDownLabel)
 
 
+            popupLadderButton = New MyButton
+            popupLadderButton.Text = "Ladder popup"
+            popupLadderButton.Width = 100
+            popupLadderButton.Height = 20
+            popupLadderButton.Top = 40
+            popupLadderButton.Left = 130
+            popupLadderButton.useParentBackground = True
+            popupLadderButton.BackColor = Color.LightGray
+            pricesHeaderRightPanel.Controls.Add(popupLadderButton)
+
+            manualRefreshButton = New MyButton
+            manualRefreshButton.Text = "Refresh"
+            manualRefreshButton.Width = 100
+            manualRefreshButton.Height = 20
+            manualRefreshButton.Top = 62
+            manualRefreshButton.Left = 130
+            manualRefreshButton.useParentBackground = True
+            manualRefreshButton.BackColor = Color.LightGray
+            pricesHeaderRightPanel.Controls.Add(manualRefreshButton)
+
             manualRefreshIcon = New PictureBox
             manualRefreshIcon.Width = 18
             manualRefreshIcon.Height = 18

@@ -23,9 +23,16 @@ Public Class eventTreeNode
     Public loading As Boolean
     Public cancelLoad As Boolean
     Public loadingProgressTimer As Threading.Timer
+    ''' <summary>
+    ''' The kind of node the tree's click reads: "Standard Poker" or "Turbo Poker" for a poker
+    ''' node, "" for an exchange event or market. The TreeNode's own Tag holds the node itself,
+    ''' which the tree's click and drawing read.
+    ''' </summary>
+    Public Shadows Property Tag As String = ""
 
     Public Sub New(bfEvent_ As BetfairEvent, path_ As String)
         bfEvent = bfEvent_
         path = path_
+        MyBase.Tag = Me
     End Sub
 End Class

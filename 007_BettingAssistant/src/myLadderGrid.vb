@@ -143,6 +143,7 @@ Public Class myLadderGrid
 
         AddHandler TickOffset.tickOffsetIndicatorUpdated, AddressOf tickOffsetIndicatorUpdated
         AddHandler TickOffset.stopLossIndicatorUpdated, AddressOf stopLossIndicatorUpdated
+        AddHandler tb.pricesDisplayUpdated, AddressOf pricesUpdated
     End Sub
 
     Private Sub addColumn(ByVal name As String, ByVal template As DataGridViewCell, ByVal width As Integer)
@@ -153,6 +154,7 @@ Public Class myLadderGrid
     Protected Overrides Sub Dispose(disposing As Boolean)
         RemoveHandler TickOffset.tickOffsetIndicatorUpdated, AddressOf tickOffsetIndicatorUpdated
         RemoveHandler TickOffset.stopLossIndicatorUpdated, AddressOf stopLossIndicatorUpdated
+        RemoveHandler tb.pricesDisplayUpdated, AddressOf pricesUpdated
         If disposing Then hiliteTimer.Dispose()
         MyBase.Dispose(disposing)
     End Sub
@@ -303,8 +305,14 @@ Public Class myLadderGrid
         Dim r As Integer = priceRow(centre)
         If r = -1 Then Exit Sub
         Dim visible As Integer = Math.Max(1, DisplayedRowCount(False))
-        Dim first As Integer = r - visible \ 2 + rowOffset
-        FirstDisplayedScrollingRowIndex = Math.Max(0, Math.Min(RowCount - 1, first))
+        Dim first As Integer = Math.Max(0, Math.Min(RowCount - visible, r - visible \ 2 + rowOffset))
+        ' Making a cell current scrolls it into view at the nearer edge, here and under Mono,
+        ' whose FirstDisplayedScrollingRowIndex does not scroll: the last row of the wanted view
+        ' when scrolling down, its first row when scrolling up.
+        Dim edge As Integer = If(first > FirstDisplayedScrollingRowIndex, first + visible - 1, first)
+        CurrentCell = Rows(Math.Min(RowCount - 1, edge)).Cells("price")
+        FirstDisplayedScrollingRowIndex = first
+        ClearSelection()
     End Sub
 #End Region
 
