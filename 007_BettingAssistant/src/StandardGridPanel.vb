@@ -25,6 +25,10 @@ Public Class StandardGridPanel
     Private editStakeRow As Integer
     Private editStakeColumn As String
     Private tb As betfairTabPage
+    ''' <summary>
+    ''' Whether the header strip is shown; its Visible reads False while the tab is not on screen.
+    ''' </summary>
+    Private headerShown As Boolean = True
 
     Public Sub New(ByVal tb_ As betfairTabPage)
         MyBase.New()
@@ -117,7 +121,7 @@ Public Class StandardGridPanel
     ''' </summary>
     Public Sub setSize()
         h = Padding.Vertical + grid.Rows.GetRowsHeight(DataGridViewElementStates.Visible)
-        If headerPanel.Visible Then h += headerPanel.Height
+        If headerShown Then h += headerPanel.Height
         If grid.ColumnHeadersVisible Then h += grid.ColumnHeadersHeight
         Me.Width = getWidth()
         Me.Height = h
@@ -145,9 +149,10 @@ Public Class StandardGridPanel
     ''' </summary>
     Public Property stakeButtonsVisible As Boolean
         Get
-            Return headerPanel.Visible
+            Return headerShown
         End Get
         Set(value As Boolean)
+            headerShown = value
             headerPanel.Visible = value
             setSize()
         End Set
