@@ -26,6 +26,7 @@ Public Class RefreshPrices
     ''' done. Concurrent requests run one after the other.
     ''' </summary>
     Public Sub requestRefreshWait()
+        Dim shown As DecompressedMarketPrices = Nothing
         SyncLock refreshSync
             Dim marketId As String = tb.currentMarketId
             Dim apiMsg As String = ""
@@ -37,7 +38,7 @@ Public Class RefreshPrices
                         decomp.decompressMarketPrices(prices, tb, tb.asianMarket)
                         tb.marketPricesDecomp = decomp
                         currentMarketId = marketId
-                        showPrices(decomp)
+                        shown = decomp
                     Else
                         logDiagnostic(tb, "Prices refresh of market " & marketId & " failed: " & apiMsg)
                     End If
@@ -46,6 +47,14 @@ Public Class RefreshPrices
                 logDiagnostic(tb, "Prices refresh error" & vbCrLf & ex.ToString)
             End Try
         End SyncLock
+        ' Shown outside the lock: the tab's thread may be waiting for the lock itself.
+        If Not IsNothing(shown) Then
+            Try
+                showPrices(shown)
+            Catch ex As Exception
+                logDiagnostic(tb, "Prices display error" & vbCrLf & ex.ToString)
+            End Try
+        End If
         SyncLock waitEvents
             For Each ev As ManualResetEvent In waitEvents
                 ev.Set()

@@ -1,0 +1,134 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Betting_Assistant
+Imports ExchangeStandIn
+Imports Xunit
+
+''' <summary>
+''' A market in a tab, against the exchange stand-in: the tab opens it (goMarket), its refresh
+''' reads the prices (RefreshPrices), and the grid and the ladders show them.
+''' </summary>
+Public Class MarketTabTests
+    Implements IDisposable
+
+    Private Const marketId As String = "1.170000001"
+    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly oldApiURL As String = exchAPI.apiURL
+    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly tb As betfairTabPage
+
+    Public Sub New()
+        exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
+        exchange.addRunner(marketId, 101, "Alpha")
+        exchange.addRunner(marketId, 102, "Bravo")
+        exchange.addRunner(marketId, 103, "Charlie")
+        exchange.addOffer(marketId, 101, "BACK", 3.1, 5)
+        exchange.addOffer(marketId, 101, "BACK", 3.0, 20)
+        exchange.addOffer(marketId, 101, "LAY", 3.2, 30)
+        exchange.addOffer(marketId, 102, "BACK", 4.5, 40)
+        exchange.addOffer(marketId, 102, "LAY", 4.7, 25)
+        exchange.addOffer(marketId, 103, "LAY", 6.4, 8)
+        exchange.start()
+        exchAPI.whichProxy = exchAPI.Proxies.betfair
+        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
+        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        Dim window As Main = mainWindow
+        tb = New betfairTabPage(False, Nothing, 0, 0)
+        window.TabControl1.TabPages.Add(tb)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mainWindow.TabControl1.TabPages.Remove(tb)
+        exchange.stop()
+        exchAPI.apiURL = oldApiURL
+        exchAPI.accountURL = oldAccountURL
+    End Sub
+
+    Private Shared main_ As Main
+
+    ''' <summary>
+    ''' The program's main window, open and behind the licence check: its Load (the sign-in and
+    ''' the subscription check) is taken off before it is shown.
+    ''' </summary>
+    Private Shared ReadOnly Property mainWindow As Main
+        Get
+            If IsNothing(main_) Then
+                main_ = New Main With {.MyScale = New SizeF(1, 1)}
+                GetType(Main).GetEvent("Load").RemoveEventHandler(main_, [Delegate].CreateDelegate(GetType(EventHandler), main_, "Main_Load"))
+                main_.Show()
+            End If
+            Return main_
+        End Get
+    End Property
+
+    Private Sub openMarket()
+        Dim nde As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .startTime = Date.Now.AddHours(1)}, "\Horse Racing\GB\Newbury") With {.Text = "2m Hcap Chase"}
+        Assert.Equal("", tb.goMarket(nde, True, False, False, Nothing))
+        tb.refreshPricesObj.requestRefreshWait()
+    End Sub
+
+    Private Function row(ByVal selectionId As Long) As DataRow
+        Return tb.BetsData.Select("SelectionId = '" & selectionId & "'")(0)
+    End Function
+
+    Private Sub assertCell(ByVal selectionId As Long, ByVal column As String, ByVal odds As Decimal, ByVal money As Decimal)
+        Assert.Equal(odds, tb.getOdds(row(selectionId)(column).ToString))
+        Assert.Equal(money, tb.getMoneyAvailable(row(selectionId)(column).ToString))
+    End Sub
+
+    <Fact>
+    Public Sub an_opened_market_fills_one_grid_row_a_runner_with_the_best_prices()
+        openMarket()
+        Dim grid As StandardGrid = tb.gridInterface.grid
+        Assert.Equal(3, grid.RowCount)
+        Assert.True(tb.gridInterface.getWidth() > 500)
+        assertCell(101, "Back Odds 1", 3.1D, 5D)
+        assertCell(101, "Back Odds 2", 3D, 20D)
+        assertCell(101, "Lay Odds 1", 3.2D, 30D)
+        assertCell(102, "Back Odds 1", 4.5D, 40D)
+        assertCell(102, "Lay Odds 1", 4.7D, 25D)
+        Assert.Equal("", row(103)("Back Odds 1").ToString)
+        assertCell(103, "Lay Odds 1", 6.4D, 8D)
+    End Sub
+
+    <Fact>
+    Public Sub a_changed_offer_shows_after_the_next_refresh()
+        openMarket()
+        exchange.addOffer(marketId, 101, "BACK", 3.15, 7)
+        exchange.addOffer(marketId, 101, "LAY", 3.2, 10)
+        assertCell(101, "Back Odds 1", 3.1D, 5D)
+        tb.refreshPricesObj.requestRefreshWait()
+        assertCell(101, "Back Odds 1", 3.15D, 7D)
+        assertCell(101, "Back Odds 2", 3.1D, 5D)
+        assertCell(101, "Back Odds 3", 3D, 20D)
+        assertCell(101, "Lay Odds 1", 3.2D, 40D)
+    End Sub
+
+    <Fact>
+    Public Sub the_ladder_of_a_runner_shows_the_offered_sizes_at_their_prices()
+        openMarket()
+        tb.switchInterfaceClicked(False)
+        Dim ladders As New List(Of LadderPanel)
+        findLadders(tb, ladders)
+        Assert.Equal(3, ladders.Count)
+        Dim alpha As myLadderGrid = ladders.First(Function(l) l.lGrid.selecId = 101).lGrid
+        Assert.Equal(5D, money(alpha, 3.1D, "backMoneyAvail"))
+        Assert.Equal(20D, money(alpha, 3D, "backMoneyAvail"))
+        Assert.Equal(30D, money(alpha, 3.2D, "layMoneyAvail"))
+        Assert.Equal(0D, money(alpha, 3.15D, "backMoneyAvail"))
+
+        exchange.addOffer(marketId, 101, "BACK", 3.15, 7)
+        tb.refreshPricesObj.requestRefreshWait()
+        Assert.Equal(7D, money(alpha, 3.15D, "backMoneyAvail"))
+    End Sub
+
+    Private Shared Sub findLadders(ByVal parent As Control, ByVal found As List(Of LadderPanel))
+        For Each c As Control In parent.Controls
+            If TypeOf c Is LadderPanel Then found.Add(CType(c, LadderPanel)) Else findLadders(c, found)
+        Next
+    End Sub
+
+    Private Shared Function money(ByVal ladder As myLadderGrid, ByVal price As Decimal, ByVal column As String) As Decimal
+        Return CDec(ladder.ladderData.Select("price = " & price.ToString(Globalization.CultureInfo.InvariantCulture))(0)(column))
+    End Function
+End Class
