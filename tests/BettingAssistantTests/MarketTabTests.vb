@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Betting_Assistant
 Imports ExchangeStandIn
@@ -8,6 +7,7 @@ Imports Xunit
 ''' A market in a tab, against the exchange stand-in: the tab opens it (goMarket), its refresh
 ''' reads the prices (RefreshPrices), and the grid and the ladders show them.
 ''' </summary>
+<Collection("Main window")>
 Public Class MarketTabTests
     Implements IDisposable
 
@@ -15,9 +15,11 @@ Public Class MarketTabTests
     Private ReadOnly exchange As New StandInExchange(1000)
     Private ReadOnly oldApiURL As String = exchAPI.apiURL
     Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly main As Main
     Private ReadOnly tb As betfairTabPage
 
-    Public Sub New()
+    Public Sub New(ByVal fixture As MainWindowFixture)
+        main = fixture.main
         exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
         exchange.addRunner(marketId, 101, "Alpha")
         exchange.addRunner(marketId, 102, "Bravo")
@@ -32,34 +34,16 @@ Public Class MarketTabTests
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        Dim window As Main = mainWindow
         tb = New betfairTabPage(False, Nothing, 0, 0)
-        window.TabControl1.TabPages.Add(tb)
+        main.TabControl1.TabPages.Add(tb)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mainWindow.TabControl1.TabPages.Remove(tb)
+        main.TabControl1.TabPages.Remove(tb)
         exchange.stop()
         exchAPI.apiURL = oldApiURL
         exchAPI.accountURL = oldAccountURL
     End Sub
-
-    Private Shared main_ As Main
-
-    ''' <summary>
-    ''' The program's main window, open and behind the licence check: its Load (the sign-in and
-    ''' the subscription check) is taken off before it is shown.
-    ''' </summary>
-    Private Shared ReadOnly Property mainWindow As Main
-        Get
-            If IsNothing(main_) Then
-                main_ = New Main With {.MyScale = New SizeF(1, 1)}
-                GetType(Main).GetEvent("Load").RemoveEventHandler(main_, [Delegate].CreateDelegate(GetType(EventHandler), main_, "Main_Load"))
-                main_.Show()
-            End If
-            Return main_
-        End Get
-    End Property
 
     Private Sub openMarket()
         Dim nde As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .startTime = Date.Now.AddHours(1)}, "\Horse Racing\GB\Newbury") With {.Text = "2m Hcap Chase"}

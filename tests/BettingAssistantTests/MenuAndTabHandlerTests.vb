@@ -8,8 +8,9 @@ Imports Xunit
 ''' program's main window is shown without its start (the sign-in and the subscription check), and
 ''' a market tab is opened on the stand-in's market as the program opens one.
 ''' </summary>
+<Collection("Main window")>
 Public Class MenuAndTabHandlerTests
-    Implements IDisposable, IClassFixture(Of MainWindowFixture)
+    Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
     Private ReadOnly exchange As New StandInExchange(1000)
@@ -126,7 +127,9 @@ End Class
 Public Class MainWindowFixture
     Implements IDisposable
 
-    Public ReadOnly main As New Main
+    ' The program finds its main window once (Module1.MainForm), so the test classes share one;
+    ' the scale is the one Main_Load sets.
+    Public ReadOnly main As New Main With {.MyScale = New SizeF(1, 1)}
 
     Public Sub New()
         RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load"), EventHandler)
@@ -137,4 +140,9 @@ Public Class MainWindowFixture
         main.Dispose()
     End Sub
 
+End Class
+
+<CollectionDefinition("Main window")>
+Public Class MainWindowCollection
+    Implements ICollectionFixture(Of MainWindowFixture)
 End Class
