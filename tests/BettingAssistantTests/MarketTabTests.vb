@@ -106,6 +106,67 @@ Public Class MarketTabTests
         Assert.Equal(7D, money(alpha, 3.15D, "backMoneyAvail"))
     End Sub
 
+    ' The tree as the market tree window builds it from the stand-in's catalogue: a click on an
+    ' event opens it, a click on a market loads the market into the selected tab.
+    <Fact>
+    Public Sub a_click_on_a_market_in_the_tree_opens_it_in_the_selected_tab()
+        main.TabControl1.SelectedTab = tb
+        Dim form As SelectMarketTreeForm = openTree()
+        Try
+            Dim market As eventTreeNode = form.selectMarketTree.getNodeByMarketId(170000001, True)
+            Dim ev As TreeNode = market.Parent
+            ev.Collapse()
+            click(form.selectMarketTree, ev, MouseButtons.Left)
+            Assert.True(ev.IsExpanded)
+            click(form.selectMarketTree, market, MouseButtons.Left)
+            waitFor(Function() tb.currentMarketId = "170000001")
+            Assert.Equal(3, tb.gridInterface.grid.RowCount)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub the_trees_menu_opens_a_market_in_a_new_tab()
+        Dim form As SelectMarketTreeForm = openTree()
+        Dim tabs As Integer = main.TabControl1.TabCount
+        Try
+            click(form.selectMarketTree, form.selectMarketTree.getNodeByMarketId(170000001, True), MouseButtons.Right)
+            form.selectMarketTree.ContextMenu.MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = "Open in new tab").PerformClick()
+            Assert.Equal(tabs + 1, main.TabControl1.TabCount)
+            Dim opened As betfairTabPage = CType(main.TabControl1.TabPages(tabs), betfairTabPage)
+            Assert.Equal("170000001", opened.currentMarketId)
+            Assert.Equal(3, opened.gridInterface.grid.RowCount)
+            opened.closeMarket()
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    Private Shared Function openTree() As SelectMarketTreeForm
+        Dim form As New SelectMarketTreeForm With {.Size = New Size(400, 600)}
+        form.Show()
+        form.selectMarketTree.listMarkets(True)
+        waitFor(Function() form.selectMarketTree.updateComplete And form.selectMarketTree.allNodes.Count > 0)
+        form.selectMarketTree.getNodeByMarketId(170000001, True).EnsureVisible()
+        Return form
+    End Function
+
+    Private Shared Sub click(ByVal tree As MyTreeView, ByVal nde As TreeNode, ByVal button As MouseButtons)
+        Dim at As New MouseEventArgs(button, 1, nde.Bounds.Left + 5, nde.Bounds.Top + nde.Bounds.Height \ 2, 0)
+        For Each handler As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tree, {at})
+        Next
+    End Sub
+
+    Private Shared Sub waitFor(ByVal done As Func(Of Boolean))
+        Dim sw As Stopwatch = Stopwatch.StartNew
+        Do Until done() Or sw.ElapsedMilliseconds > 10000
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
     Private Shared Sub findLadders(ByVal parent As Control, ByVal found As List(Of LadderPanel))
         For Each c As Control In parent.Controls
             If TypeOf c Is LadderPanel Then found.Add(CType(c, LadderPanel)) Else findLadders(c, found)
