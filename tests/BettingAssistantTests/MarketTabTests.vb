@@ -137,7 +137,7 @@ Public Class MarketTabTests
             Dim opened As betfairTabPage = CType(main.TabControl1.TabPages(tabs), betfairTabPage)
             Assert.Equal("170000001", opened.currentMarketId)
             Assert.Equal(3, opened.gridInterface.grid.RowCount)
-            opened.closeMarket()
+            main.TabControl1.TabPages.Remove(opened)
         Finally
             form.Close()
         End Try
