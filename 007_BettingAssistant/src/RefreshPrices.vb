@@ -70,6 +70,7 @@ Public Class RefreshPrices
     ''' matched and the book percentages the best prices. Then the tab shows them.
     ''' </summary>
     Private Sub showPrices(ByVal decomp As DecompressedMarketPrices)
+        If tb.closing Or tb.IsDisposed Then Return
         If tb.InvokeRequired Then
             tb.Invoke(New Action(Of DecompressedMarketPrices)(AddressOf showPrices), decomp)
             Return

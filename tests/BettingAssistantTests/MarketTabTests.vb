@@ -91,7 +91,11 @@ Public Class MarketTabTests
     <Fact>
     Public Sub the_ladder_of_a_runner_shows_the_offered_sizes_at_their_prices()
         openMarket()
+        ' The switch also asks for a refresh on a worker, which shows its prices on this thread.
+        Dim refreshed As Threading.ManualResetEvent = tb.refreshPricesObj.getPriceRefreshWaitEvent()
         tb.switchInterfaceClicked(False)
+        waitFor(Function() refreshed.WaitOne(0))
+        tb.refreshPricesObj.removePriceRefreshWaitEvent(refreshed)
         Dim ladders As New List(Of LadderPanel)
         findLadders(tb, ladders)
         Assert.Equal(3, ladders.Count)
