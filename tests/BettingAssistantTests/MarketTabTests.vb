@@ -39,6 +39,8 @@ Public Class MarketTabTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' The tab stays undisposed, so its refresh is turned off: later tests pump its timer.
+        stopRefresh(tb)
         main.TabControl1.TabPages.Remove(tb)
         exchange.stop()
         exchAPI.apiURL = oldApiURL
@@ -110,6 +112,59 @@ Public Class MarketTabTests
         Assert.Equal(7D, money(alpha, 3.15D, "backMoneyAvail"))
     End Sub
 
+    <Fact>
+    Public Sub the_ladder_popup_button_opens_the_runners_ladders_with_their_prices()
+        openMarket()
+        click(control(Of Button)("Ladder popup"))
+        Dim popup As LadderPopup = Application.OpenForms.OfType(Of LadderPopup).Single
+        Try
+            Dim ladders As New List(Of LadderPanel)
+            findLadders(popup, ladders)
+            Dim alpha As myLadderGrid = ladders.First(Function(l) l.lGrid.selecId = 101).lGrid
+            Assert.Equal(20D, money(alpha, 3D, "backMoneyAvail"))
+            Assert.Equal(30D, money(alpha, 3.2D, "layMoneyAvail"))
+        Finally
+            popup.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub the_refresh_button_reads_the_prices_once()
+        openMarket()
+        control(Of CheckBox)("Auto refresh").Checked = False
+        exchange.addOffer(marketId, 102, "BACK", 4.6, 9)
+        waitFor(Function() False, 1500)
+        assertCell(102, "Back Odds 1", 4.5D, 40D)
+        Dim refreshed As Threading.ManualResetEvent = tb.refreshPricesObj.getPriceRefreshWaitEvent()
+        click(control(Of Button)("Refresh"))
+        waitFor(Function() refreshed.WaitOne(0))
+        tb.refreshPricesObj.removePriceRefreshWaitEvent(refreshed)
+        assertCell(102, "Back Odds 1", 4.6D, 9D)
+    End Sub
+
+    ''' <summary>
+    ''' The tab's control of type T with that caption, as a user finds it on screen.
+    ''' </summary>
+    Private Function control(Of T As Control)(ByVal caption As String) As T
+        Return control(Of T)(tb, caption)
+    End Function
+
+    Private Shared Function control(Of T As Control)(ByVal page As betfairTabPage, ByVal caption As String) As T
+        Dim found As New List(Of T)
+        findControls(page, caption, found)
+        Return found.Single
+    End Function
+
+    Private Shared Sub stopRefresh(ByVal page As betfairTabPage)
+        control(Of CheckBox)(page, "Auto refresh").Checked = False
+    End Sub
+
+    Private Shared Sub findControls(Of T As Control)(ByVal parent As Control, ByVal caption As String, ByVal found As List(Of T))
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T AndAlso c.Text = caption Then found.Add(CType(c, T)) Else findControls(c, caption, found)
+        Next
+    End Sub
+
     ' The tree as the market tree window builds it from the stand-in's catalogue: a click on an
     ' event opens it, a click on a market loads the market into the selected tab.
     <Fact>
@@ -141,6 +196,7 @@ Public Class MarketTabTests
             Dim opened As betfairTabPage = CType(main.TabControl1.TabPages(tabs), betfairTabPage)
             Assert.Equal("170000001", opened.currentMarketId)
             Assert.Equal(3, opened.gridInterface.grid.RowCount)
+            stopRefresh(opened)
             main.TabControl1.TabPages.Remove(opened)
         Finally
             form.Close()
@@ -156,6 +212,10 @@ Public Class MarketTabTests
         Return form
     End Function
 
+    Private Shared Sub click(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     Private Shared Sub click(ByVal tree As MyTreeView, ByVal nde As TreeNode, ByVal button As MouseButtons)
         Dim at As New MouseEventArgs(button, 1, nde.Bounds.Left + 5, nde.Bounds.Top + nde.Bounds.Height \ 2, 0)
         For Each handler As String In {"OnMouseDown", "OnMouseUp"}
@@ -163,9 +223,9 @@ Public Class MarketTabTests
         Next
     End Sub
 
-    Private Shared Sub waitFor(ByVal done As Func(Of Boolean))
+    Private Shared Sub waitFor(ByVal done As Func(Of Boolean), Optional ByVal timeout As Integer = 10000)
         Dim sw As Stopwatch = Stopwatch.StartNew
-        Do Until done() Or sw.ElapsedMilliseconds > 10000
+        Do Until done() Or sw.ElapsedMilliseconds > timeout
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         Loop
