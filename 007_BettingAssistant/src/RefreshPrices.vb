@@ -39,6 +39,7 @@ Public Class RefreshPrices
                         tb.marketPricesDecomp = decomp
                         currentMarketId = marketId
                         shown = decomp
+                        If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishPrices(tb)
                     Else
                         logDiagnostic(tb, "Prices refresh of market " & marketId & " failed: " & apiMsg)
                     End If

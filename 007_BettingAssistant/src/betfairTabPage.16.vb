@@ -476,7 +476,7 @@ Partial Public Class betfairTabPage
     ''' go in one request. With runInBackground the call returns Nothing at once and callBack gets
     ''' the results; otherwise the results are returned (and passed to callBack when one is given).
     ''' betPlacedMessage goes to the last-action line unless silent; recordBets keeps the new bet
-    ''' refs in recordedBetRefs; keys(i) is returned with slot i.
+    ''' refs in recordedBetRefs. The results hold one slot per bet placed, with keys(k) for bet k.
     ''' </summary>
     Public Function multiBet(ByVal desc() As String, ByVal market() As String, ByVal subMarket() As String, ByVal selec() As String, ByVal selecName() As String, ByVal betType() As String, ByVal betOdds() As String, ByVal betStake() As String,
                              ByVal tickOffSetOriginRef() As String, ByVal keepBets() As Byte, ByVal tickOffsets() As Integer, ByVal stopLosses() As Integer, ByVal stopLossOdds() As Decimal, ByVal fillKill() As Decimal, ByVal fillKillAPI() As Boolean, ByVal allowInPlay() As Boolean,
@@ -512,31 +512,41 @@ Partial Public Class betfairTabPage
         Public callBack As PlaceBets.multiBetCallBackDeleg
     End Class
 
+    ''' <summary>
+    ''' The results hold one slot per bet in the order of the request's filled slots (callers
+    ''' leave slot 0 of their arrays empty), with keys(k) the caller's key of bet k.
+    ''' </summary>
     Private Function placeMultiBetRequest(ByVal req As MultiBetRequest) As MultiBetResults
         Dim n As Integer = req.selec.Length
         Dim res As New MultiBetResults
         res.tabIndex = thisTabIndex
-        ReDim res.bets(n - 1)
-        ReDim res.updateBets(n - 1)
-        ReDim res.selecId(n - 1)
-        ReDim res.key(n - 1)
+        Dim betSlots As New List(Of Integer)
+        For i = 0 To n - 1
+            If String.IsNullOrEmpty(req.selec(i)) OrElse IsNothing(req.market) OrElse String.IsNullOrEmpty(req.market(i)) Then Continue For
+            betSlots.Add(i)
+        Next
+        ReDim res.bets(betSlots.Count - 1)
+        ReDim res.updateBets(betSlots.Count - 1)
+        ReDim res.selecId(betSlots.Count - 1)
+        ReDim res.key(betSlots.Count - 1)
         Try
             Dim markets As New List(Of String)
-            For i = 0 To n - 1
-                If Not IsNothing(req.keys) AndAlso i < req.keys.Length Then res.key(i) = req.keys(i)
-                If String.IsNullOrEmpty(req.selec(i)) OrElse IsNothing(req.market) OrElse String.IsNullOrEmpty(req.market(i)) Then Continue For
-                res.selecId(i) = CInt(getVal(req.selec(i)))
+            For k = 0 To betSlots.Count - 1
+                Dim i As Integer = betSlots(k)
+                If Not IsNothing(req.keys) AndAlso k < req.keys.Length Then res.key(k) = req.keys(k)
+                res.selecId(k) = CInt(getVal(req.selec(i)))
                 If Not markets.Contains(req.market(i)) Then markets.Add(req.market(i))
             Next
             Dim api As New BetfairAPI(False)
             For Each mkt As String In markets
                 Dim slots As New List(Of Integer)
                 Dim bets As New List(Of PlaceExchBets)
-                For i = 0 To n - 1
-                    If String.IsNullOrEmpty(req.selec(i)) OrElse req.market(i) <> mkt Then Continue For
+                For k = 0 To betSlots.Count - 1
+                    Dim i As Integer = betSlots(k)
+                    If req.market(i) <> mkt Then Continue For
                     Dim b As New PlaceExchBets
                     b.marketId = CInt(getVal(mkt))
-                    b.selectionId = res.selecId(i)
+                    b.selectionId = res.selecId(k)
                     If Not IsNothing(req.subMarket) AndAlso i < req.subMarket.Length Then b.handicap = CDbl(getVal(req.subMarket(i)))
                     If req.betType(i) = "B" Then b.betType = BetTypeEnum.B Else b.betType = BetTypeEnum.L
                     b.betCategoryType = BetCategoryTypeEnum.E
@@ -552,7 +562,7 @@ Partial Public Class betfairTabPage
                     b.size = CDbl(Math.Round(getVal(req.betStake(i)), 2))
                     If Not IsNothing(req.fillKillAPI) AndAlso i < req.fillKillAPI.Length Then b.fillOrKill = req.fillKillAPI(i)
                     bets.Add(b)
-                    slots.Add(i)
+                    slots.Add(k)
                 Next
                 Dim resp As PlaceBetsResp = api.placeBets(bets.ToArray, False, 0, ausMarket, Me, 30000)
                 res.errorCode = resp.errorCode
@@ -564,7 +574,7 @@ Partial Public Class betfairTabPage
                                 If IsNothing(recordedBetRefs) Then recordedBetRefs = New Collection
                                 recordedBetRefs.Add(resp.betResults(k).betId.ToString)
                             End If
-                            startBetFollowUp(req, slots(k), resp.betResults(k).betId)
+                            startBetFollowUp(req, betSlots(slots(k)), resp.betResults(k).betId)
                         End If
                     Next
                 End If
@@ -998,10 +1008,58 @@ Partial Public Class betfairTabPage
         betsManagerDisplayed = Not betsManagerDisplayed
         Try
             If Not IsNothing(mainBetsManagerPanel) Then mainBetsManagerPanel.Visible = betsManagerDisplayed
+            If Not IsNothing(betsManagerMasterPanel) Then betsManagerMasterPanel.Width = If(betsManagerDisplayed, 460, 25)
             If Not IsNothing(myBetsToolStripButton) Then myBetsToolStripButton.Checked = betsManagerDisplayed
         Catch ex As Exception
         End Try
         RaiseEvent betsManagerResized()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the bets manager in its master panel, beside the My bets tool strip: the market's
+    ''' bets, matched and unmatched, with their refresh and cancel actions, above the new bets.
+    ''' The controls are made once; each market moves the new bets back into place.
+    ''' </summary>
+    Private Sub createBetsManagerControls()
+        If IsNothing(mainBetsManagerPanel) Then
+            mainBetsManagerPanel = New Panel With {.Dock = DockStyle.Fill, .Visible = betsManagerDisplayed}
+            refreshBetsButton = New MyButton With {.Text = "Refresh bets", .Width = 90, .Height = 24, .BackColor = Color.LightGray}
+            cancelBetsButton = New MyButton With {.Text = "Cancel unmatched", .Width = 110, .Height = 24, .BackColor = Color.LightGray}
+            filterUnmatchedBetsManager = New MyCheckBox With {.Text = "Unmatched only", .AutoSize = True}
+            Dim actions As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 30}
+            actions.Controls.AddRange({refreshBetsButton, cancelBetsButton, filterUnmatchedBetsManager})
+            betsManGrid.Dock = DockStyle.Top
+            betsManGrid.Height = 250
+            betsManGrid.AllowUserToAddRows = False
+            betsManGrid.ReadOnly = True
+            betsManGrid.RowHeadersVisible = False
+            betsManGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            For Each col As String In {"Status", "Selection", "BetType", "Odds", "Stake", "BetRef", "SelectionId", "MarketId", "Persistence"}
+                betsManGrid.Columns(betsManGrid.Columns.Add(col, If(col = "BetType", "Type", col))).Visible = Array.IndexOf({"SelectionId", "MarketId", "Persistence"}, col) < 0
+            Next
+            mainBetsManagerPanel.Controls.AddRange({betsManGrid, actions})
+        End If
+        mainBetsManagerPanel.Controls.Add(betsManagerPanel)
+        betsManagerPanel.BringToFront()
+        betsManagerMasterPanel.Controls.Add(mainBetsManagerPanel)
+    End Sub
+
+    ''' <summary>
+    ''' Shows BetsManData, as its view filters it, in the bets manager's grid, below the rows of
+    ''' bets still being placed.
+    ''' </summary>
+    Public Sub showBetsManData()
+        If IsNothing(betsManGrid) OrElse betsManGrid.Columns.Count = 0 Then Exit Sub
+        For i As Integer = betsManGrid.Rows.Count - 1 To 0 Step -1
+            If Not Equals(betsManGrid.Rows(i).Tag, BetsManagerGrid.pendingTag) Then betsManGrid.Rows.RemoveAt(i)
+        Next
+        For Each v As DataRowView In BetsManData.DefaultView
+            Dim r As DataGridViewRow = betsManGrid.Rows(betsManGrid.Rows.Add())
+            For Each c As DataGridViewColumn In betsManGrid.Columns
+                Dim col As String = If(c.Name = "BetType", "Type", c.Name)
+                If BetsManData.Columns.Contains(col) Then r.Cells(c.Index).Value = v(col)
+            Next
+        Next
     End Sub
 
     ''' <summary>
@@ -1085,14 +1143,15 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' The smallest liability in the ascending liabilities that is above the reference; the
+    ''' The largest liability in the ascending liabilities that is below the reference; the
     ''' reference itself when there is none.
     ''' </summary>
     Private Function getNextLowest(ByVal reference As Decimal, ByVal sortedLiabs() As Decimal) As Decimal
+        Dim lower As Decimal = reference
         For Each l As Decimal In sortedLiabs
-            If l > reference Then Return l
+            If l < reference Then lower = l
         Next
-        Return reference
+        Return lower
     End Function
 
     ''' <summary>
@@ -1193,6 +1252,7 @@ Partial Public Class betfairTabPage
                 For Each rn As Runner In marketDetails.runners
                     Dim row As DataRow = BetsData.NewRow
                     setColumnIfPresent(row, "MarketId", currentMarketId)
+                    setColumnIfPresent(row, "MarketType", marketDetails.marketType.ToString)
                     setColumnIfPresent(row, "SelectionId", rn.selectionId.ToString)
                     setColumnIfPresent(row, "Selection", rn.name)
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)
