@@ -25,6 +25,10 @@ Public Class StandardGridPanel
     Private editStakeRow As Integer
     Private editStakeColumn As String
     Private tb As betfairTabPage
+    ''' <summary>
+    ''' Whether the header strip is shown; its Visible reads False while the tab is not on screen.
+    ''' </summary>
+    Private headerShown As Boolean = True
 
     Public Sub New(ByVal tb_ As betfairTabPage)
         MyBase.New()
@@ -117,14 +121,22 @@ Public Class StandardGridPanel
     ''' </summary>
     Public Sub setSize()
         h = Padding.Vertical + grid.Rows.GetRowsHeight(DataGridViewElementStates.Visible)
-        If headerPanel.Visible Then h += headerPanel.Height
+        If headerShown Then h += headerPanel.Height
         If grid.ColumnHeadersVisible Then h += grid.ColumnHeadersHeight
         Me.Width = getWidth()
         Me.Height = h
     End Sub
 
+    ''' <summary>
+    ''' Width of the visible columns, summed column by column (Mono's GetColumnsWidth gives 0),
+    ''' with the row headers when shown and the padding.
+    ''' </summary>
     Public Function getWidth() As Integer
-        Return Padding.Horizontal + grid.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) + If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0)
+        Dim w As Integer = 0
+        For Each col As DataGridViewColumn In grid.Columns
+            If col.Visible Then w += col.Width
+        Next
+        Return Padding.Horizontal + w + If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0)
     End Function
 
     Public Sub toggleColumnHeadersVisible()
@@ -137,9 +149,10 @@ Public Class StandardGridPanel
     ''' </summary>
     Public Property stakeButtonsVisible As Boolean
         Get
-            Return headerPanel.Visible
+            Return headerShown
         End Get
         Set(value As Boolean)
+            headerShown = value
             headerPanel.Visible = value
             setSize()
         End Set
