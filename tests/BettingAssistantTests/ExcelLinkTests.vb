@@ -1,5 +1,5 @@
 Imports System.IO
-Imports System.Reflection
+Imports System.Windows.Forms
 Imports Betting_Assistant
 Imports ExchangeStandIn
 Imports Xunit
@@ -9,6 +9,7 @@ Imports Xunit
 ''' exchange stand-in and is linked to a sheet of a workbook of the spreadsheet stand-in, whose
 ''' sheets are text files beside the workbook's file.
 ''' </summary>
+<Collection("Main window")>
 Public Class ExcelLinkTests
     Implements IDisposable
 
@@ -21,8 +22,11 @@ Public Class ExcelLinkTests
     ' that earlier tests opened, and the link finds its workbook by name.
     Private ReadOnly bookName As String = "Prices_" & Guid.NewGuid.ToString("N") & ".xlsx"
     Private ReadOnly book As String = Path.Combine(folder, bookName)
+    Private ReadOnly main As Main
+    Private tb As betfairTabPage
 
-    Public Sub New()
+    Public Sub New(ByVal fixture As MainWindowFixture)
+        main = fixture.main
         exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
         exchange.addRunner(marketId, 101, "Alpha")
         exchange.addRunner(marketId, 102, "Bravo")
@@ -35,12 +39,16 @@ Public Class ExcelLinkTests
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
         Directory.CreateDirectory(folder)
         File.WriteAllText(book, "Sheet1" & vbLf)
-        ' The link answers to the program's one Main window.
-        Dim mainField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.NonPublic Or BindingFlags.Static)
-        If IsNothing(mainField.GetValue(Nothing)) Then mainField.SetValue(Nothing, New Main)
+        AddHandler Application.ThreadException, AddressOf windowError
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If Not IsNothing(tb) Then
+            tb.closeMarket()
+            ' The closed tab's controls handle the messages still queued for them here.
+            Application.DoEvents()
+        End If
+        RemoveHandler Application.ThreadException, AddressOf windowError
         exchange.stop()
         exchAPI.apiURL = oldApiURL
         exchAPI.accountURL = oldAccountURL
@@ -50,17 +58,30 @@ Public Class ExcelLinkTests
     ''' <summary>A tab on the market, linked to Sheet1 from its cell A1 as Log Current Prices
     ''' links it.</summary>
     Private Function linkedTab() As betfairTabPage
-        Dim tb As New betfairTabPage(False, Nothing, 0, 0)
+        tb = New betfairTabPage(False, Nothing, 0, 0)
+        main.TabControl1.TabPages.Add(tb)
         Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .isWinMarket = True}, "\Horse Racing\Newbury")
         Assert.Equal("", tb.goMarket(node, False, False, False, Nothing))
         tb.connectExcel(New betfairTabPage.excelConnectionInfo With {.excelFileName = book, .excelWorkBook = bookName, .excelSheet = "Sheet1", .excelCell = "A1"})
         Return tb
     End Function
 
+    ''' <summary>An error of a control's drawing while the window's messages are handled is
+    ''' written out, and does not end the window.</summary>
+    Private Sub windowError(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Console.WriteLine("Window error: " & e.Exception.Message)
+    End Sub
+
+    ''' <summary>A refresh of the tab's prices, which then go to its sheet; the window's
+    ''' messages are handled meanwhile, as the prices are shown on its thread.</summary>
     Private Sub refresh(ByVal tb As betfairTabPage)
         tb.xl.excelUpdateComplete.Reset()
-        tb.excelUpdate()
-        Assert.True(tb.xl.excelUpdateComplete.WaitOne(30000))
+        tb.requestRefresh()
+        Dim deadline As Date = Now.AddSeconds(30)
+        Do Until tb.xl.excelUpdateComplete.WaitOne(20)
+            Application.DoEvents()
+            Assert.True(Now < deadline)
+        Loop
     End Sub
 
     ''' <summary>The sheet's file as a user reads it: its rows and their cells.</summary>
@@ -69,15 +90,18 @@ Public Class ExcelLinkTests
     End Function
 
     <Fact>
-    Public Sub logging_a_market_writes_its_runners_into_the_sheet()
-        Dim tb As betfairTabPage = linkedTab()
+    Public Sub logging_a_market_writes_its_runners_and_prices_into_the_sheet()
+        linkedTab()
         refresh(tb)
         Dim rows = sheetRows()
         Assert.Equal("Total matched:", rows(2)(0))
         Assert.Equal("Selection name", rows(3)(0))
-        Assert.Equal("Back Odds 1", rows(3)(5))
-        Assert.Equal("Alpha", rows(4)(0))
-        Assert.Equal("Bravo", rows(5)(0))
+        Assert.Equal({"Back Odds 1", "", "Lay Odds 1"}, rows(3).Skip(5).Take(3))
+        ' Back odds 1, its money, lay odds 1, its money.
+        Assert.Equal({"Alpha"}, rows(4).Take(1))
+        Assert.Equal({"3.1", "5", "3.2", "30"}, rows(4).Skip(5).Take(4))
+        Assert.Equal({"Bravo"}, rows(5).Take(1))
+        Assert.Equal({"4.5", "40", "0", "0"}, rows(5).Skip(5).Take(4))
         Assert.Equal(6, rows.Count)
     End Sub
 
@@ -85,7 +109,7 @@ Public Class ExcelLinkTests
     ' exchange, and its ref comes back into the bet ref cell (T5).
     <Fact>
     Public Sub a_back_trigger_typed_into_the_sheet_places_its_bet()
-        Dim tb As betfairTabPage = linkedTab()
+        linkedTab()
         tb.enableTriggeredBetting = True
         refresh(tb)
         Dim rows = sheetRows()
@@ -111,7 +135,7 @@ Public Class ExcelLinkTests
         Dim lay As New PlaceExchBets With {.selectionId = 102, .betType = BetTypeEnum.L, .betCategoryType = BetCategoryTypeEnum.E,
                                            .betPersistenceType = BetPersistenceTypeEnum.NONE, .price = 4.0, .size = 6}
         Dim placed As PlaceBetsResp = New exchAPI().placeOrders("170000001", False, {lay}, 10000, Nothing, Nothing, True, False)
-        Dim tb As betfairTabPage = linkedTab()
+        linkedTab()
         tb.excelLogMyBets = True
         refresh(tb)
         Dim rows = File.ReadAllLines(book & ".Sheet1_MyBets.txt").Select(Function(l) l.Split(CChar(vbTab))).ToList
@@ -125,7 +149,7 @@ Public Class ExcelLinkTests
     ' the workbook and the sheets that the link does reach.
     <Fact>
     Public Sub the_connection_diagnosis_names_a_sheet_the_workbook_lacks()
-        Dim tb As betfairTabPage = linkedTab()
+        linkedTab()
         tb.excelSheet = "Race9"
         Dim report As String = tb.xl.connectionDiagnosis()
         Assert.Contains("Open workbook: " & bookName, report)
