@@ -507,6 +507,105 @@ Public Class BetfairOrderStream
         Return JsonConvert.SerializeObject(resp)
     End Function
 
+#Region "Live stream"
+
+    ''' <summary>
+    ''' The connection of the live account's order stream.
+    ''' </summary>
+    Private WithEvents connection As ExchangeStreamConnection
+
+    ''' <summary>
+    ''' Connects to the stream service and subscribes to the account's orders when the orders
+    ''' stream setting is on, and disconnects when it is off.
+    ''' </summary>
+    Public Sub start()
+        If IsNothing(connection) Then connection = New ExchangeStreamConnection("Order stream")
+        If My.Settings.streamOrders Then
+            connection.subscribe(New Hashtable From {{"op", "orderSubscription"}, {"heartbeatMs", ExchangeStreamConnection.heartbeatMs},
+                                                     {"orderFilter", New Hashtable From {{"includeOverallPosition", True}}}})
+            connection.start()
+        Else
+            connection.stop()
+        End If
+    End Sub
+
+    Public Sub [stop]()
+        If Not IsNothing(connection) Then connection.stop()
+    End Sub
+
+    Private Sub connection_connectedChanged(ByVal connected As Boolean) Handles connection.connectedChanged
+        orderStreamConnected = connected
+        PricesStream.refreshStatusBar()
+    End Sub
+
+    ''' <summary>
+    ''' Applies an order change message: each unmatched-order entry (uo) of a market's runner
+    ''' replaces the order of its id. A full image of the subscription, a market or a runner first
+    ''' drops the orders it covers.
+    ''' </summary>
+    Private Sub connection_changeReceived(ByVal message As Hashtable) Handles connection.changeReceived
+        If CStr(message("op")) <> "ocm" OrElse IsNothing(message("oc")) Then Exit Sub
+        SyncLock ordersSync
+            If CStr(message("ct")) = "SUB_IMAGE" Then orders.Clear()
+            For Each oc As Hashtable In message("oc")
+                Dim marketId As String = oc("id")
+                If oc("fullImage") = True Then dropOrders(marketId, Nothing)
+                If IsNothing(oc("orc")) Then Continue For
+                For Each orc As Hashtable In oc("orc")
+                    Dim handicap As Double = getVal(orc("hc"))
+                    If orc("fullImage") = True Then dropOrders(marketId, CLng(orc("id")))
+                    If IsNothing(orc("uo")) Then Continue For
+                    For Each uo As Hashtable In orc("uo")
+                        orders(CLng(uo("id"))) = streamOrder(marketId, CLng(orc("id")), handicap, uo)
+                    Next
+                Next
+            Next
+        End SyncLock
+        RaiseEvent ordersUpdated()
+    End Sub
+
+    Private Sub dropOrders(ByVal marketId As String, ByVal selectionId As Object)
+        For Each betId As Long In New ArrayList(orders.Keys)
+            Dim order As Hashtable = orders(betId)
+            If order("marketId") = marketId AndAlso (IsNothing(selectionId) OrElse order("selectionId") = selectionId) Then orders.Remove(betId)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' An order of the stream (short field names, dates in ms since 1970) in the exchange's
+    ''' currentOrder shape.
+    ''' </summary>
+    Private Shared Function streamOrder(ByVal marketId As String, ByVal selectionId As Long, ByVal handicap As Double, ByVal uo As Hashtable) As Hashtable
+        Dim order As New Hashtable
+        order("betId") = CStr(uo("id"))
+        order("marketId") = marketId
+        order("selectionId") = selectionId
+        order("handicap") = handicap
+        order("priceSize") = New Hashtable From {{"price", getVal(uo("p"))}, {"size", getVal(uo("s"))}}
+        order("bspLiability") = getVal(uo("bsp"))
+        order("side") = If(CStr(uo("side")) = "B", "BACK", "LAY")
+        order("status") = If(CStr(uo("status")) = "E", "EXECUTABLE", "EXECUTION_COMPLETE")
+        order("persistenceType") = If(CStr(uo("pt")) = "P", "PERSIST", If(CStr(uo("pt")) = "MOC", "MARKET_ON_CLOSE", "LAPSE"))
+        order("orderType") = If(CStr(uo("ot")) = "LOC", "LIMIT_ON_CLOSE", If(CStr(uo("ot")) = "MOC", "MARKET_ON_CLOSE", "LIMIT"))
+        order("placedDate") = isoDate(epochDate(uo("pd")))
+        If Not IsNothing(uo("md")) Then order("matchedDate") = isoDate(epochDate(uo("md")))
+        order("averagePriceMatched") = getVal(uo("avp"))
+        order("sizeMatched") = getVal(uo("sm"))
+        order("sizeRemaining") = getVal(uo("sr"))
+        order("sizeLapsed") = getVal(uo("sl"))
+        order("sizeCancelled") = getVal(uo("sc"))
+        order("sizeVoided") = getVal(uo("sv"))
+        If Not IsNothing(uo("rfo")) Then order("customerOrderRef") = uo("rfo")
+        If Not IsNothing(uo("rfs")) Then order("customerStrategyRef") = uo("rfs")
+        Return order
+    End Function
+
+    Private Shared Function epochDate(ByVal ms As Object) As Date
+        Return New Date(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc).AddMilliseconds(getVal(ms))
+    End Function
+
+#End Region
+
     Private Shared Function isoDate(ByVal d As Date) As String
         Return d.ToUniversalTime.ToString("yyyy-MM-dd'T'HH:mm:ss.fff'Z'", CultureInfo.InvariantCulture)
     End Function

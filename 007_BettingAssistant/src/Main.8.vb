@@ -124,6 +124,10 @@ Partial Public Class Main
             exchAPI.bfStream = New PricesStream
             exchAPI.bfOrderStream = New BetfairOrderStream
             exchAPI.bfOrderTestStream = New BetfairOrderStream
+            exchAPI.bfStream.start()
+            exchAPI.bfOrderStream.start()
+            AddHandler Preferences.preferencesChanged, AddressOf exchAPI.bfStream.start
+            AddHandler Preferences.preferencesChanged, AddressOf exchAPI.bfOrderStream.start
             server = New RemoteLibRemoting
             serverRemoting = server
             newServer = New RemoteLibNew

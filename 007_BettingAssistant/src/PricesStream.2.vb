@@ -46,13 +46,16 @@ Partial Public Class PricesStream
 
     ''' <summary>
     ''' The streamed price string of a market (see exchAPI.getPrices), or "" when the stream does
-    ''' not hold the market. tradedVolStr gets the market's traded volume string ("" when there is
-    ''' none).
+    ''' not hold the market, which is then added to the subscription. tradedVolStr gets the
+    ''' market's traded volume string ("" when there is none).
     ''' </summary>
     Public Function getPricesString(ByVal marketId As String, ByRef tradedVolStr As String) As String
         tradedVolStr = ""
         Dim market As Hashtable = getMarket(marketId)
-        If IsNothing(market) Then Return ""
+        If IsNothing(market) Then
+            If connection.isRunning Then addMarket(marketId)
+            Return ""
+        End If
         Dim inPlay As Boolean, suspended As Boolean
         SyncLock settledSelecIds
             Return getPricesStringForHistoric(market, marketId, tradedVolStr, settledSelecIds, inPlay, suspended)
@@ -163,7 +166,8 @@ Partial Public Class PricesStream
     ''' <summary>
     ''' Works out whether the open windows need the full depth of the streamed markets: a ladder
     ''' popup or a chart open on a live (not replayed) tab does. A change is kept in
-    ''' fullDepthRequired and logged, as the market subscription must then be made again.
+    ''' fullDepthRequired and logged. The subscription is then made again for that depth and the
+    ''' markets of the open tabs.
     ''' </summary>
     Public Sub checkResubRequired()
         Dim needed As Boolean = False
@@ -176,6 +180,8 @@ Partial Public Class PricesStream
             fullDepthRequired = needed
             logDiagnostic(Nothing, "Price stream: resubscription required, full depth " & needed.ToString, Nothing)
         End If
+        keepTabMarkets()
+        resubscribe()
     End Sub
 
 End Class

@@ -857,10 +857,11 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Handler of the price stream: a change to this market's prices is shown on the UI thread.
+    ''' Handler of the price stream: with Full stream on, a change to this market's prices is shown
+    ''' on the UI thread (with it off the refresh timer polls the streamed prices).
     ''' </summary>
     Private Sub pricesStreamUpdated(ByVal marketId As Integer)
-        If closing Or pricesStreamrefreshInProgress Or marketId.ToString <> currentMarketId Then Exit Sub
+        If closing Or Not fullStreamingEnabled Or pricesStreamrefreshInProgress Or marketId.ToString <> currentMarketId Then Exit Sub
         pricesStreamrefreshInProgress = True
         Try
             BeginInvoke(New pricesStreamUpdatedMainThreadDeleg(AddressOf pricesStreamUpdatedMainThread), marketId)

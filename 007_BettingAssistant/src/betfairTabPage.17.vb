@@ -243,7 +243,8 @@ Partial Public Class betfairTabPage
         refreshRate = New CustomNumericUpDown With {.DecimalPlaces = 2, .Minimum = 0.05D, .Maximum = 600D, .Increment = 0.5D, .Value = 1D}
         autoRefreshTickBox = New MyCheckBox With {.Text = "Auto refresh", .Checked = True}
         autoRefresh = autoRefreshTickBox.Checked
-        fullStreamCheckBox = New MyCheckBox With {.Text = "Full stream"}
+        fullStreamCheckBox = New MyCheckBox With {.Text = "Full stream", .Checked = My.Settings.fullStreamByDefault, .Visible = My.Settings.streamPrices}
+        fullStreamingEnabled = fullStreamCheckBox.Checked
         throttleUpDown = New NumericUpDown With {.Minimum = 0, .Maximum = 1000}
         throttleChanged()
         verifyBetsCheckBox = New MyCheckBox With {.Text = "Verify bets"}

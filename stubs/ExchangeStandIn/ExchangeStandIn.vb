@@ -13,7 +13,7 @@ Imports System.Text
 Imports System.Threading
 Imports System.Web.Script.Serialization
 
-Public Class StandInExchange
+Partial Public Class StandInExchange
     Implements IDisposable
 
     Private ReadOnly markets As New List(Of StandInMarket)
@@ -170,9 +170,11 @@ Public Class StandInExchange
         listener.Start()
         worker = New Thread(AddressOf serve) With {.IsBackground = True}
         worker.Start()
+        startStream(If(port = 0, 0, port + 1))
     End Sub
 
     Public Sub [stop]()
+        stopStream()
         If IsNothing(listener) Then Return
         listener.Close()
         listener = Nothing
