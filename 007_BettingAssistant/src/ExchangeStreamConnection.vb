@@ -10,8 +10,8 @@ Imports Newtonsoft.Json
 ''' text). A background thread connects, authenticates with the application key and the session
 ''' token, sends the subscription and reads the line-delimited JSON messages; the change messages
 ''' (op "mcm" or "ocm") are handed to changeReceived. A heartbeat of the service is answered with a
-''' heartbeat. When the connection fails or nothing arrives for three heartbeat intervals it is
-''' made again after reconnectDelayMs, and the subscription sent again.
+''' heartbeat. When the connection fails, or nothing arrives for three heartbeat intervals after
+''' the subscription, it is made again after reconnectDelayMs, and the subscription sent again.
 ''' </summary>
 Public Class ExchangeStreamConnection
 
@@ -81,7 +81,7 @@ Public Class ExchangeStreamConnection
 
     Private Sub readConnection()
         Dim address As New Uri(My.Settings.streamServiceAddress)
-        client = New TcpClient(address.Host, address.Port) With {.ReceiveTimeout = heartbeatMs * 3}
+        client = New TcpClient(address.Host, address.Port)
         Dim stream As Stream = client.GetStream
         If address.Scheme = "tls" Then
             Dim ssl As New SslStream(stream)
@@ -125,11 +125,13 @@ Public Class ExchangeStreamConnection
     End Sub
 
     ''' <summary>
-    ''' Sends a message with the next id, which it returns. Called under sendSync.
+    ''' Sends a message with the next id, which it returns; once a subscription is sent, the
+    ''' service's heartbeats are awaited. Called under sendSync.
     ''' </summary>
     Private Function send(ByVal message As Hashtable) As Integer
         nextId += 1
         message("id") = nextId
+        If message Is subscription And Not IsNothing(client) Then client.ReceiveTimeout = heartbeatMs * 3
         If Not IsNothing(writer) Then writer.WriteLine(JsonConvert.SerializeObject(message))
         Return nextId
     End Function

@@ -180,7 +180,7 @@ Partial Public Class PricesStream
             fullDepthRequired = needed
             logDiagnostic(Nothing, "Price stream: resubscription required, full depth " & needed.ToString, Nothing)
         End If
-        keepTabMarkets()
+        subscribeTabMarkets()
         resubscribe()
     End Sub
 

@@ -42,9 +42,9 @@ Partial Public Class PricesStream
     End Sub
 
     ''' <summary>
-    ''' Keeps only the markets of the open live tabs (and of their coupon tabs) in the subscription.
+    ''' Makes the subscription's markets those of the open live tabs and of their coupon tabs.
     ''' </summary>
-    Private Sub keepTabMarkets()
+    Private Sub subscribeTabMarkets()
         If IsNothing(MainForm) Then Exit Sub
         Dim ids As New List(Of String)
         For Each page As Object In MainForm.TabControl1.TabPages
@@ -54,11 +54,12 @@ Partial Public Class PricesStream
             If IsNothing(tb.TabControl2) Then Continue For
             For Each coupon As Object In tb.TabControl2.TabPages
                 Dim ct As betfairTabPage = TryCast(coupon, betfairTabPage)
-                If Not IsNothing(ct) AndAlso ct.currentMarketId <> "" Then ids.Add("1." & ct.currentMarketId)
+                If Not IsNothing(ct) AndAlso ct.currentMarketId <> "" AndAlso Not ids.Contains("1." & ct.currentMarketId) Then ids.Add("1." & ct.currentMarketId)
             Next
         Next
         SyncLock wantedMarkets
-            wantedMarkets.RemoveAll(Function(id) Not ids.Contains(id))
+            wantedMarkets.Clear()
+            wantedMarkets.AddRange(ids)
         End SyncLock
     End Sub
 

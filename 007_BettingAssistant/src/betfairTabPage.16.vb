@@ -1160,8 +1160,9 @@ Partial Public Class betfairTabPage
 
     ''' <summary>
     ''' Opens a market of the tree in this tab: reads it from the exchange (or takes marketResp),
-    ''' sets the tab's market fields, fills the grid's rows and raises marketLoaded. Returns "" on
-    ''' success, else the reason; "COM goMarket node not found" when there is no node.
+    ''' sets the tab's market fields, fills the grid's rows, raises marketLoaded and has the price
+    ''' stream subscribe to it (a live market). Returns "" on success, else the reason; "COM
+    ''' goMarket node not found" when there is no node.
     ''' </summary>
     Public Function goMarket(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
         If IsNothing(nde) OrElse IsNothing(nde.bfEvent) Then Return "COM goMarket node not found"
@@ -1206,6 +1207,7 @@ Partial Public Class betfairTabPage
             RaiseEvent marketLoaded()
             If Not IsNothing(marketLoadedFlag) Then marketLoadedFlag.Set()
             refreshBetsActive = True
+            If Not IsNothing(exchAPI.bfStream) And Not historicMarket Then exchAPI.bfStream.checkResubRequired()
             Return ""
         Catch ex As Exception
             logDiagnostic(Me, "goMarket:" & ex.ToString)
