@@ -68,22 +68,21 @@ Partial Public Class PricesStream
     ''' changed: the full offers of each market when fullDepthRequired, else the best three levels.
     ''' </summary>
     Private Sub resubscribe()
-        Dim ids As String()
         SyncLock wantedMarkets
-            ids = wantedMarkets.ToArray
+            Dim ids As String() = wantedMarkets.ToArray
+            Dim key As String = String.Join(",", ids)
+            If key = subscribedMarkets And fullDepthRequired = subscribedFullDepth And My.Settings.conflateStreamMs = subscribedConflateMs Then Exit Sub
+            subscribedMarkets = key
+            subscribedFullDepth = fullDepthRequired
+            subscribedConflateMs = My.Settings.conflateStreamMs
+            If ids.Length = 0 Then Exit Sub
+            Dim fields As New ArrayList From {"EX_MARKET_DEF", "EX_TRADED", "EX_TRADED_VOL", "EX_LTP", "SP_TRADED", "SP_PROJECTED"}
+            fields.Add(If(fullDepthRequired, "EX_ALL_OFFERS", "EX_BEST_OFFERS_DISP"))
+            connection.subscribe(New Hashtable From {
+                {"op", "marketSubscription"}, {"heartbeatMs", ExchangeStreamConnection.heartbeatMs}, {"conflateMs", subscribedConflateMs},
+                {"marketFilter", New Hashtable From {{"marketIds", ids}}},
+                {"marketDataFilter", New Hashtable From {{"fields", fields}, {"ladderLevels", 3}}}})
         End SyncLock
-        Dim key As String = String.Join(",", ids)
-        If key = subscribedMarkets And fullDepthRequired = subscribedFullDepth And My.Settings.conflateStreamMs = subscribedConflateMs Then Exit Sub
-        subscribedMarkets = key
-        subscribedFullDepth = fullDepthRequired
-        subscribedConflateMs = My.Settings.conflateStreamMs
-        If ids.Length = 0 Then Exit Sub
-        Dim fields As New ArrayList From {"EX_MARKET_DEF", "EX_TRADED", "EX_TRADED_VOL", "EX_LTP", "SP_TRADED", "SP_PROJECTED"}
-        fields.Add(If(fullDepthRequired, "EX_ALL_OFFERS", "EX_BEST_OFFERS_DISP"))
-        connection.subscribe(New Hashtable From {
-            {"op", "marketSubscription"}, {"heartbeatMs", ExchangeStreamConnection.heartbeatMs}, {"conflateMs", subscribedConflateMs},
-            {"marketFilter", New Hashtable From {{"marketIds", ids}}},
-            {"marketDataFilter", New Hashtable From {{"fields", fields}, {"ladderLevels", 3}}}})
     End Sub
 
     Private Sub connection_connectedChanged(ByVal connected As Boolean) Handles connection.connectedChanged

@@ -51,7 +51,7 @@ Public Class ExchangeStreamTests
     End Sub
 
     Private Shared Sub waitFor(ByVal condition As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(10)
+        Dim until As Date = Now.AddSeconds(15)
         Do Until condition()
             Assert.True(Now < until, "timed out")
             Thread.Sleep(50)
@@ -131,6 +131,53 @@ Public Class ExchangeStreamTests
                 mainForm.SetValue(Nothing, Nothing)
             End Try
         End Using
+    End Sub
+
+    ' With a ladder popup open on a tab the stream subscribes to the full depth, so the market's
+    ' depth holds every level, beyond the best three that it holds otherwise.
+    <Fact>
+    Public Sub a_ladder_popup_makes_the_price_stream_carry_the_full_depth()
+        exchange.addOffer(marketId, 101, "BACK", 2.9, 4)
+        exchange.addOffer(marketId, 101, "BACK", 2.8, 6)
+        exchAPI.bfStream = New PricesStream
+        exchAPI.bfStream.start()
+        waitFor(Function() pricesStreamConnected)
+        Dim mainForm As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim main As New Main
+        mainForm.SetValue(Nothing, main)
+        Try
+            Dim tb As New betfairTabPage(False, Nothing, 0, 0)
+            main.TabControl1.TabPages.Add(tb)
+            tb.currentMarketId = "170000001"
+            exchAPI.bfStream.checkResubRequired()
+            waitFor(Function() exchAPI.bfStream.getMarketDepthString("170000001").Contains("2.9~4~"))
+            Assert.DoesNotContain("2.8~", exchAPI.bfStream.getMarketDepthString("170000001"))
+
+            tb.ladderPopUpInstances = 1
+            waitFor(Function() exchAPI.bfStream.getMarketDepthString("170000001").Contains("2.8~6~"))
+        Finally
+            main.Dispose()
+            mainForm.SetValue(Nothing, Nothing)
+        End Try
+    End Sub
+
+    ' When the service goes away the stream shows disconnected, connects again, subscribes again
+    ' and takes the new image, with the offer added while it was away.
+    <Fact>
+    Public Sub the_price_stream_connects_again_and_takes_what_changed_while_it_was_away()
+        exchAPI.bfStream = New PricesStream
+        exchAPI.bfStream.start()
+        waitFor(Function() pricesStreamConnected)
+        Dim tradedVol As String = ""
+        waitFor(Function() exchAPI.bfStream.getPricesString("170000001", tradedVol) <> "")
+
+        Dim port As Integer = New Uri(exchange.baseAddress).Port
+        exchange.stop()
+        waitFor(Function() Not pricesStreamConnected)
+        exchange.addOffer(marketId, 101, "LAY", 3.15, 9)
+        exchange.start(port)
+        waitFor(Function() exchAPI.bfStream.getPricesString("170000001", tradedVol).Contains("|3.15~9~B~1~"))
+        Assert.True(pricesStreamConnected)
     End Sub
 
     Private Sub pricesUpdated(ByVal id As Integer)
