@@ -115,9 +115,10 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' The automation servers: the remoting object on its IPC channel, and the pipe servers of
-    ''' the COM-style clients (raldador_com_server_{port}) and of the API clients
-    ''' (raldador_api_server_{port}).
+    ''' The exchange's price and order streams, which follow the stream settings again when the
+    ''' preferences change; and the automation servers: the remoting object on its IPC channel,
+    ''' and the pipe servers of the COM-style clients (raldador_com_server_{port}) and of the API
+    ''' clients (raldador_api_server_{port}).
     ''' </summary>
     Private Sub startServers()
         Try

@@ -155,9 +155,11 @@ Partial Public Class StandInExchange
 #Region "Listener"
 
     ''' <summary>
-    ''' Starts listening on a free loopback port (port 0) or on the given one.
+    ''' Starts listening on a free loopback port (port 0) or on the given one, and starts the stream
+    ''' service on the next port (on a free one with port 0).
     ''' </summary>
     Public Sub start(Optional ByVal port As Integer = 0)
+        Dim streamPortWanted As Integer = If(port = 0, 0, port + 1)
         If port = 0 Then
             Dim probe As New TcpListener(IPAddress.Loopback, 0)
             probe.Start()
@@ -170,7 +172,7 @@ Partial Public Class StandInExchange
         listener.Start()
         worker = New Thread(AddressOf serve) With {.IsBackground = True}
         worker.Start()
-        startStream(If(port = 0, 0, port + 1))
+        startStream(streamPortWanted)
     End Sub
 
     Public Sub [stop]()

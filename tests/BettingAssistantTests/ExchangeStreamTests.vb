@@ -161,8 +161,9 @@ Public Class ExchangeStreamTests
         End Try
     End Sub
 
-    ' When the service goes away the stream shows disconnected, connects again, subscribes again
-    ' and takes the new image, with the offer added while it was away.
+    ' When the service goes away the stream shows disconnected, connects again (to the address
+    ' the setting then gives), subscribes again and takes the new image, with the offer added
+    ' while it was away.
     <Fact>
     Public Sub the_price_stream_connects_again_and_takes_what_changed_while_it_was_away()
         exchAPI.bfStream = New PricesStream
@@ -176,6 +177,7 @@ Public Class ExchangeStreamTests
         waitFor(Function() Not pricesStreamConnected)
         exchange.addOffer(marketId, 101, "LAY", 3.15, 9)
         exchange.start(port)
+        settings("streamServiceAddress") = exchange.streamAddress
         waitFor(Function() exchAPI.bfStream.getPricesString("170000001", tradedVol).Contains("|3.15~9~B~1~"))
         Assert.True(pricesStreamConnected)
     End Sub
