@@ -33,7 +33,7 @@ Partial Public Class PricesStream
     ''' <summary>
     ''' Adds a market to the subscription; nothing when it is in already.
     ''' </summary>
-    Public Sub addMarket(ByVal marketId As String)
+    Private Sub addMarket(ByVal marketId As String)
         SyncLock wantedMarkets
             If wantedMarkets.Contains("1." & marketId) Then Exit Sub
             wantedMarkets.Add("1." & marketId)
