@@ -163,6 +163,7 @@ Public Class RefreshBets
 
                 calcGreenUpBets()
                 lastUpdateTime = Now
+                If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishBets(tb, all)
             Catch ex As Exception
                 logDiagnostic(tb, "Bets refresh error" & vbCrLf & ex.ToString)
             End Try
@@ -251,6 +252,13 @@ Public Class RefreshBets
             fakeAvgPrices.Clear()
             unmatchedBets.Clear()
         End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Writes the replies of the current orders that this refresher polled to the file.
+    ''' </summary>
+    Public Sub exportOrdersHistory(ByVal fName As String)
+        exchAPI.exportBetfairOrdersHistory(fName)
     End Sub
 
 End Class
