@@ -149,7 +149,7 @@ Partial Public Class Main
 
     ''' <summary>
     ''' Saves the settings and the quick pick tab count, and stops the timers, the tabs, the
-    ''' cash out monitor and the remoting channel.
+    ''' cash out monitor, the price and order streams and the remoting channel.
     ''' </summary>
     Private Sub Main_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -161,6 +161,8 @@ Partial Public Class Main
             raldadorRecordTimer.Stop()
             If Not closeSilently Then quickPickItemsDeleted()
             CashoutMonitor.stopMonitor()
+            If Not IsNothing(exchAPI.bfStream) Then exchAPI.bfStream.stop()
+            If Not IsNothing(exchAPI.bfOrderStream) Then exchAPI.bfOrderStream.stop()
             For Each tp As betfairTabPage In TabControl1.TabPages.OfType(Of betfairTabPage).ToArray
                 tp.closeMarket()
             Next

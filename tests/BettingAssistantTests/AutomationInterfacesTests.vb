@@ -36,6 +36,7 @@ Public Class ProgramBehindTheCheck
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
         exchAPI.exchSessionToken = "test-session"
         Betting_Assistant.My.MySettings.Default.comPort = port
+        Betting_Assistant.My.MySettings.Default("streamServiceAddress") = exchange.streamAddress
 
         Dim started As New ManualResetEvent(False)
         Dim ui As New Thread(Sub()
