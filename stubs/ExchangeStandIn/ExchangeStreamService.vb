@@ -200,14 +200,23 @@ Partial Public Class StandInExchange
             Loop
         End Sub
 
-        Private Function changeMessage(ByVal op As String, ByVal id As Integer, ByVal image As Boolean, ByVal listName As String, ByVal list As List(Of Object)) As Dictionary(Of String, Object)
+        ''' <summary>
+        ''' The change message (op "mcm" or "ocm") of subscription id with the changes of list under
+        ''' listName when there are any or it is an image; else a heartbeat once nothing was sent
+        ''' for heartbeatMs, else Nothing. lastSend is when the subscription's last message went.
+        ''' </summary>
+        Private Function changeMessage(ByVal op As String, ByVal id As Integer, ByVal image As Boolean, ByVal listName As String, ByVal list As List(Of Object),
+                                       ByRef lastSend As Date, ByVal heartbeatMs As Integer) As Dictionary(Of String, Object)
+            Dim heartbeat As Boolean = list.Count = 0 And Not image
+            If heartbeat AndAlso (Date.UtcNow - lastSend).TotalMilliseconds < heartbeatMs Then Return Nothing
+            lastSend = Date.UtcNow
             clock += 1
             Dim m As Dictionary(Of String, Object) = obj("op", op, "id", id, "clk", CStr(clock), "pt", epochMs(Date.UtcNow))
             If image Then
                 m("ct") = "SUB_IMAGE"
                 m("initialClk") = CStr(clock)
             End If
-            If IsNothing(list) Then
+            If heartbeat Then
                 m("ct") = "HEARTBEAT"
             Else
                 m(listName) = list
@@ -252,13 +261,7 @@ Partial Public Class StandInExchange
                 sentMarkets(m.marketId) = now_
                 If mc.Count > 1 Then mcs.Add(mc)
             Next
-            If mcs.Count > 0 Or image Then
-                lastMarketSend = Date.UtcNow
-                Return changeMessage("mcm", marketSubId, image, "mc", mcs)
-            End If
-            If (Date.UtcNow - lastMarketSend).TotalMilliseconds < marketHeartbeatMs Then Return Nothing
-            lastMarketSend = Date.UtcNow
-            Return changeMessage("mcm", marketSubId, False, "mc", Nothing)
+            Return changeMessage("mcm", marketSubId, image, "mc", mcs, lastMarketSend, marketHeartbeatMs)
         End Function
 
         ''' <summary>
@@ -360,25 +363,19 @@ Partial Public Class StandInExchange
                 If Not byMarket(o.marketId).ContainsKey(runnerKey) Then byMarket(o.marketId)(runnerKey) = New List(Of Object)
                 byMarket(o.marketId)(runnerKey).Add(uo)
             Next
-            If byMarket.Count > 0 Or image Then
-                Dim ocs As New List(Of Object)
-                For Each market In byMarket
-                    Dim orcs As New List(Of Object)
-                    For Each runner In market.Value
-                        Dim parts() As String = runner.Key.Split("|"c)
-                        Dim orc As Dictionary(Of String, Object) = obj("id", CLng(parts(0)), "uo", runner.Value)
-                        Dim hc As Double = Double.Parse(parts(1), CultureInfo.InvariantCulture)
-                        If hc <> 0 Then orc("hc") = hc
-                        orcs.Add(orc)
-                    Next
-                    ocs.Add(obj("id", market.Key, "orc", orcs))
+            Dim ocs As New List(Of Object)
+            For Each market In byMarket
+                Dim orcs As New List(Of Object)
+                For Each runner In market.Value
+                    Dim parts() As String = runner.Key.Split("|"c)
+                    Dim orc As Dictionary(Of String, Object) = obj("id", CLng(parts(0)), "uo", runner.Value)
+                    Dim hc As Double = Double.Parse(parts(1), CultureInfo.InvariantCulture)
+                    If hc <> 0 Then orc("hc") = hc
+                    orcs.Add(orc)
                 Next
-                lastOrderSend = Date.UtcNow
-                Return changeMessage("ocm", orderSubId, image, "oc", ocs)
-            End If
-            If (Date.UtcNow - lastOrderSend).TotalMilliseconds < orderHeartbeatMs Then Return Nothing
-            lastOrderSend = Date.UtcNow
-            Return changeMessage("ocm", orderSubId, False, "oc", Nothing)
+                ocs.Add(obj("id", market.Key, "orc", orcs))
+            Next
+            Return changeMessage("ocm", orderSubId, image, "oc", ocs, lastOrderSend, orderHeartbeatMs)
         End Function
 
         ''' <summary>
