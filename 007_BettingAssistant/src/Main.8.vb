@@ -115,15 +115,20 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' The automation servers: the remoting object on its IPC channel, and the pipe servers of
-    ''' the COM-style clients (raldador_com_server_{port}) and of the API clients
-    ''' (raldador_api_server_{port}).
+    ''' The exchange's price and order streams, which follow the stream settings again when the
+    ''' preferences change; and the automation servers: the remoting object on its IPC channel,
+    ''' and the pipe servers of the COM-style clients (raldador_com_server_{port}) and of the API
+    ''' clients (raldador_api_server_{port}).
     ''' </summary>
     Private Sub startServers()
         Try
             exchAPI.bfStream = New PricesStream
             exchAPI.bfOrderStream = New BetfairOrderStream
             exchAPI.bfOrderTestStream = New BetfairOrderStream
+            exchAPI.bfStream.start()
+            exchAPI.bfOrderStream.start()
+            AddHandler Preferences.preferencesChanged, AddressOf exchAPI.bfStream.start
+            AddHandler Preferences.preferencesChanged, AddressOf exchAPI.bfOrderStream.start
             server = New RemoteLibRemoting
             serverRemoting = server
             newServer = New RemoteLibNew
@@ -144,7 +149,7 @@ Partial Public Class Main
 
     ''' <summary>
     ''' Saves the settings and the quick pick tab count, and stops the timers, the tabs, the
-    ''' cash out monitor and the remoting channel.
+    ''' cash out monitor, the price and order streams and the remoting channel.
     ''' </summary>
     Private Sub Main_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -156,6 +161,8 @@ Partial Public Class Main
             raldadorRecordTimer.Stop()
             If Not closeSilently Then quickPickItemsDeleted()
             CashoutMonitor.stopMonitor()
+            If Not IsNothing(exchAPI.bfStream) Then exchAPI.bfStream.stop()
+            If Not IsNothing(exchAPI.bfOrderStream) Then exchAPI.bfOrderStream.stop()
             For Each tp As betfairTabPage In TabControl1.TabPages.OfType(Of betfairTabPage).ToArray
                 tp.closeMarket()
             Next

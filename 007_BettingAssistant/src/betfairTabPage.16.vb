@@ -868,10 +868,11 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Handler of the price stream: a change to this market's prices is shown on the UI thread.
+    ''' Handler of the price stream: with Full stream on, a change to this market's prices is shown
+    ''' on the UI thread (with it off the refresh timer polls the streamed prices).
     ''' </summary>
     Private Sub pricesStreamUpdated(ByVal marketId As Integer)
-        If closing Or pricesStreamrefreshInProgress Or marketId.ToString <> currentMarketId Then Exit Sub
+        If closing Or Not fullStreamingEnabled Or pricesStreamrefreshInProgress Or marketId.ToString <> currentMarketId Then Exit Sub
         pricesStreamrefreshInProgress = True
         Try
             BeginInvoke(New pricesStreamUpdatedMainThreadDeleg(AddressOf pricesStreamUpdatedMainThread), marketId)
@@ -1219,9 +1220,9 @@ Partial Public Class betfairTabPage
 
     ''' <summary>
     ''' Opens a market of the tree in this tab: reads it from the exchange (or takes marketResp),
-    ''' sets the tab's market fields, fills the table's rows, builds the grid or the ladders and
-    ''' raises marketLoaded. Returns "" on success, else the reason; "COM goMarket node not
-    ''' found" when there is no node.
+    ''' sets the tab's market fields, fills the table's rows, builds the grid or the ladders,
+    ''' raises marketLoaded and has the price stream subscribe to it (a live market). Returns ""
+    ''' on success, else the reason; "COM goMarket node not found" when there is no node.
     ''' </summary>
     Public Function goMarket(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
         If IsNothing(nde) OrElse IsNothing(nde.bfEvent) Then Return "COM goMarket node not found"
@@ -1272,6 +1273,7 @@ Partial Public Class betfairTabPage
             RaiseEvent marketLoaded()
             If Not IsNothing(marketLoadedFlag) Then marketLoadedFlag.Set()
             refreshBetsActive = True
+            If Not IsNothing(exchAPI.bfStream) And Not historicMarket Then exchAPI.bfStream.checkResubRequired()
             Return ""
         Catch ex As Exception
             logDiagnostic(Me, "goMarket:" & ex.ToString)
