@@ -1038,8 +1038,8 @@ Partial Public Class Main
         Dim f As New Preferences
         f.tb = selectedTabPage
         f.Owner = Me
-        f.Show()
         f.TabControl1.SelectedTab = page(f)
+        f.ShowDialog()
     End Sub
 
     ''' <summary>
