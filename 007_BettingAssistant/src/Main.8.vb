@@ -14,9 +14,11 @@ Partial Public Class Main
     ''' <summary>
     ''' The program's start after the splash: the logs, the sign-in, the subscription check, the
     ''' automation servers, the market tree, the first tab and the timers. Without a sign-in, or
-    ''' with a subscription that is not in force, the window closes again.
+    ''' with a subscription that is not in force, the window closes again; so it does when the
+    ''' start fails before the subscription check has passed.
     ''' </summary>
     Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim checkPassed As Boolean = False
         Try
             MyScale = GetScaleFactorFor1080p()
             appIcon = Me.Icon
@@ -25,23 +27,36 @@ Partial Public Class Main
             logDiagnostic(Nothing, "Program started. Version " & programVersion, Nothing)
 
             AddHandler Application.ThreadException, AddressOf Application_ThreadException
-            Dim login As New BetfairLoginForm
-            login.autoProfile = autoProfile
-            login.ShowDialog()
-            If Not login.loginSuccess Then
-                logDiagnostic(Nothing, "Sign-in cancelled.", Nothing)
-                closeProgram()
-                Exit Sub
-            End If
-            If Trim(login.ProfileCombo.Text) <> "" AndAlso login.ProfileCombo.Text <> currentProfile Then
-                currentProfile = login.ProfileCombo.Text
-                My.Settings.Reload()
-            End If
+            ' A refused direct sign-in shows its error and the sign-in form again.
+            Dim login As BetfairLoginForm
+            Dim loginResp As LoginResp = Nothing
+            Do
+                login = New BetfairLoginForm
+                login.autoProfile = autoProfile
+                login.ShowDialog()
+                If Not login.loginSuccess Then
+                    logDiagnostic(Nothing, "Sign-in cancelled.", Nothing)
+                    closeProgram()
+                    Exit Sub
+                End If
+                If Trim(login.ProfileCombo.Text) <> "" AndAlso login.ProfileCombo.Text <> currentProfile Then
+                    currentProfile = login.ProfileCombo.Text
+                    My.Settings.Reload()
+                End If
+                exchAPI.enableNewZealandAPI()
+                If Not login.directLogin Then
+                    ' The page sign-in hands over the session's token.
+                    exchAPI.exchSessionToken = If(login.productToken, "")
+                    Exit Do
+                End If
+                loginResp = bfExch.login(login.username, login.password)
+                If loginResp.errorCode = LoginErrorEnum.OK Then Exit Do
+                logDiagnostic(Nothing, "Sign-in refused: " & loginResp.errorString, Nothing)
+                MsgBox("Login failed: " & loginResp.errorString, MsgBoxStyle.Exclamation Or MsgBoxStyle.SystemModal)
+                login.Dispose()
+            Loop
             appMutex = New Threading.Mutex(False, "Local\" & mutexName & "_" & currentProfile)
             userName = login.username
-            ' The page sign-in hands over the session's token; a direct sign-in brings none.
-            exchAPI.exchSessionToken = If(login.productToken, "")
-            exchAPI.enableNewZealandAPI()
             login.Dispose()
 
             Dim vendorClientId As String = "GRUSSBA" & bfExch.getVendorClientId
@@ -53,7 +68,10 @@ Partial Public Class Main
                 closeProgram()
                 Exit Sub
             End If
+            checkPassed = True
 
+            applyPreferenceValues()
+            setSessionCurrency(If(IsNothing(loginResp), bfExch.getAccountCurrency(), loginResp.currency), exchAPI.getCurrencyRates())
             HistoricalCharts.loginToken = exchAPI.exchSessionToken
             HistoricalCharts.vendorClientId = vendorClientId
             startServers()
@@ -89,6 +107,7 @@ Partial Public Class Main
             autoStartUpOperationsRan = True
         Catch ex As Exception
             logDiagnostic(Nothing, "Error starting the main window:" & ex.ToString, Nothing)
+            If Not checkPassed Then closeProgram()
         End Try
     End Sub
 

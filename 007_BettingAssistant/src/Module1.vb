@@ -286,6 +286,41 @@ Public Module Module1
     ''' </summary>
     Public fastestRefreshRate As Integer
 
+    ''' <summary>
+    ''' Copies the preferences that the bet paths and the displays read into their globals; the
+    ''' start runs it, and so does the Preferences' OK.
+    ''' </summary>
+    Public Sub applyPreferenceValues()
+        maximumLiability = My.Settings.maxLiability
+        layAt1000Stake = My.Settings.layAt1000Stake
+        Module1.stakingMode = My.Settings.stakingMode
+        nettProfitAndLoss = My.Settings.nettProfitAndLoss
+        showSilksPref = My.Settings.showSilksOnLadder
+        enableGreyhoundInfo = My.Settings.showGreyhoundInfo
+    End Sub
+
+    ''' <summary>
+    ''' The exchange's limits in GBP: the minimum stake, the payout that lets a smaller stake
+    ''' through, and the minimum liability of a lay at the starting price.
+    ''' </summary>
+    Private Const minStakeGBP As Decimal = 1D
+    Private Const minPayoutGBP As Decimal = 10D
+    Private Const minSPLayLiabilityGBP As Decimal = 10D
+
+    ''' <summary>
+    ''' Sets the account's currency and the session's limits in it, converted from GBP at the
+    ''' exchange's rates (rates by currency code, as exchAPI.getCurrencyRates reads them); an
+    ''' unknown currency or missing rates leave the GBP amounts.
+    ''' </summary>
+    Public Sub setSessionCurrency(ByVal currency As String, ByVal rates As Hashtable)
+        sessionCurrency = If(currency, "")
+        Dim rate As Decimal = 1D
+        If Not IsNothing(rates) AndAlso sessionCurrency <> "" AndAlso rates.ContainsKey(sessionCurrency) Then rate = CDec(rates(sessionCurrency))
+        sessMinStake = Math.Round(minStakeGBP * rate, 2)
+        sessMinPayout = Math.Round(minPayoutGBP * rate, 2)
+        sessMinSPLayStake = Math.Round(minSPLayLiabilityGBP * rate, 2)
+    End Sub
+
     Public orderStreamConnected As Boolean
     Public pricesStreamConnected As Boolean
 

@@ -336,12 +336,7 @@ Partial Public Class Preferences
             .tpdBadColor = TPDBadColor.BackColor
             .Save()
         End With
-        maximumLiability = My.Settings.maxLiability
-        layAt1000Stake = My.Settings.layAt1000Stake
-        Module1.stakingMode = My.Settings.stakingMode
-        nettProfitAndLoss = My.Settings.nettProfitAndLoss
-        showSilksPref = My.Settings.showSilksOnLadder
-        enableGreyhoundInfo = My.Settings.showGreyhoundInfo
+        applyPreferenceValues()
         streamPricesChanged = StreamPricesCB.Checked <> streamPricesInitial Or StreamConflationMs.Value <> streamConflateMsInitial
         streamOrdersChanged = StreamOrdersCB.Checked <> streamOrdersInitial
     End Sub

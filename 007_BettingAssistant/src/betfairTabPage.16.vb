@@ -476,7 +476,9 @@ Partial Public Class betfairTabPage
     ''' go in one request. With runInBackground the call returns Nothing at once and callBack gets
     ''' the results; otherwise the results are returned (and passed to callBack when one is given).
     ''' betPlacedMessage goes to the last-action line unless silent; recordBets keeps the new bet
-    ''' refs in recordedBetRefs; keys(i) is returned with slot i.
+    ''' refs in recordedBetRefs; keys(i) is returned with slot i. desc(i) is the bet's reason in
+    ''' the transaction log. Unless ignoreMaxLiability, bets whose worst loss together passes the
+    ''' maximum liability are all refused, as a single bet is.
     ''' </summary>
     Public Function multiBet(ByVal desc() As String, ByVal market() As String, ByVal subMarket() As String, ByVal selec() As String, ByVal selecName() As String, ByVal betType() As String, ByVal betOdds() As String, ByVal betStake() As String,
                              ByVal tickOffSetOriginRef() As String, ByVal keepBets() As Byte, ByVal tickOffsets() As Integer, ByVal stopLosses() As Integer, ByVal stopLossOdds() As Decimal, ByVal fillKill() As Decimal, ByVal fillKillAPI() As Boolean, ByVal allowInPlay() As Boolean,
@@ -487,6 +489,13 @@ Partial Public Class betfairTabPage
         If IsNothing(selec) Then Return Nothing
         Dim req As New MultiBetRequest With {.desc = desc, .market = market, .subMarket = subMarket, .selec = selec, .betType = betType, .betOdds = betOdds, .betStake = betStake,
             .keepBets = keepBets, .fillKillAPI = fillKillAPI, .selecName = selecName, .tickOffsets = tickOffsets, .stopLosses = stopLosses, .stopLossOdds = stopLossOdds, .fillKill = fillKill, .allowInPlay = allowInPlay, .betPlacedMessage = betPlacedMessage, .recordBets = recordBets, .keys = keys, .silent = silent, .callBack = callBack}
+        If Not ignoreMaxLiability And maximumLiability <> 0 Then
+            Dim maxLiability As Decimal = getMultiBetMaxLiability(req)
+            If maxLiability > maximumLiability Then
+                req.refused = True
+                reportMaxLiabilityRefusal(maxLiability)
+            End If
+        End If
         refreshBetsActive = True
         If runInBackground Then
             Dim t As New Thread(Sub() placeMultiBetRequest(req))
@@ -510,7 +519,43 @@ Partial Public Class betfairTabPage
         Public betPlacedMessage As String
         Public recordBets, silent As Boolean
         Public callBack As PlaceBets.multiBetCallBackDeleg
+        ''' <summary>
+        ''' Refused for the maximum liability: nothing is placed.
+        ''' </summary>
+        Public refused As Boolean
     End Class
+
+    ''' <summary>
+    ''' The worst loss of a multi-bet if all its bets were matched: for each of its markets, the
+    ''' most negative of the grid's positions (its "Liability" column) with the market's bets
+    ''' applied together, as getMaxLiability does for one bet; the largest over the markets.
+    ''' </summary>
+    Private Function getMultiBetMaxLiability(ByVal req As MultiBetRequest) As Decimal
+        Dim result As Decimal = 0
+        If IsNothing(req.market) Then Return 0
+        For Each mkt As String In req.market.Distinct
+            If String.IsNullOrEmpty(mkt) Then Continue For
+            Dim worst As Decimal = 0
+            For Each row As DataRow In BetsData.Rows
+                If row("MarketId").ToString <> mkt Then Continue For
+                Dim pos As Decimal = getVal(row("Liability").ToString)
+                For i = 0 To req.selec.Length - 1
+                    If String.IsNullOrEmpty(req.selec(i)) OrElse req.market(i) <> mkt Then Continue For
+                    Dim stake As Decimal = getVal(req.betStake(i))
+                    Dim winAmount As Decimal = stake * (getVal(req.betOdds(i)) - 1)
+                    Dim own As Boolean = row("SelectionId").ToString = req.selec(i)
+                    If req.betType(i) = "B" Then
+                        pos += If(own, winAmount, -stake)
+                    Else
+                        pos += If(own, -winAmount, stake)
+                    End If
+                Next
+                If pos < worst Then worst = pos
+            Next
+            result = Math.Max(result, -worst)
+        Next
+        Return result
+    End Function
 
     Private Function placeMultiBetRequest(ByVal req As MultiBetRequest) As MultiBetResults
         Dim n As Integer = req.selec.Length
@@ -520,6 +565,11 @@ Partial Public Class betfairTabPage
         ReDim res.updateBets(n - 1)
         ReDim res.selecId(n - 1)
         ReDim res.key(n - 1)
+        If req.refused Then
+            res.errorCode = PlaceBetsErrorEnum.API_ERROR
+            If Not IsNothing(req.callBack) Then req.callBack(res)
+            Return res
+        End If
         Try
             Dim markets As New List(Of String)
             For i = 0 To n - 1
@@ -555,6 +605,7 @@ Partial Public Class betfairTabPage
                     slots.Add(i)
                 Next
                 Dim resp As PlaceBetsResp = api.placeBets(bets.ToArray, False, 0, ausMarket, Me, 30000)
+                Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(s) arrayItem(req.desc, s)).ToArray, CInt(api.responseTime))
                 res.errorCode = resp.errorCode
                 If Not IsNothing(resp.betResults) Then
                     For k = 0 To Math.Min(resp.betResults.Length, slots.Count) - 1
@@ -620,9 +671,11 @@ Partial Public Class betfairTabPage
     ''' Lays every runner of the market (non-runners excepted) at the given odds and stake and
     ''' returns the description of the request. verify asks first; inPlay is the keep-bet code
     ''' passed to multiBet; fillKill -2 places no fill-or-kill, -1 the panel setting, else that
-    ''' many seconds.
+    ''' many seconds. Placed in the foreground, results gets multiBet's results (Nothing when
+    ''' placing failed before them).
     ''' </summary>
-    Public Function layField(ByVal odds As String, ByVal stake As String, ByVal verify As Boolean, ByVal inPlay As Byte, ByVal tickOffsetTicks As Integer, ByVal fillKill As Decimal, ByVal runInBackground As Boolean) As String
+    Public Function layField(ByVal odds As String, ByVal stake As String, ByVal verify As Boolean, ByVal inPlay As Byte, ByVal tickOffsetTicks As Integer, ByVal fillKill As Decimal, ByVal runInBackground As Boolean,
+                             Optional ByRef results As MultiBetResults = Nothing) As String
         Dim desc As String = "Layed field @ odds " & odds & " for " & currencySymbol & stake
         Try
             If verify Then
@@ -657,7 +710,7 @@ Partial Public Class betfairTabPage
                     fk(i) = fillKill
                 End If
             Next
-            multiBet(reasons, marketIds, subMarkets, selecIds, names, types, oddsArr, stakes, Nothing, keep, offsets, Nothing, Nothing, fk, Nothing, Nothing, "Last action: " & desc, False, Nothing, Nothing, runInBackground)
+            results = multiBet(reasons, marketIds, subMarkets, selecIds, names, types, oddsArr, stakes, Nothing, keep, offsets, Nothing, Nothing, fk, Nothing, Nothing, "Last action: " & desc, False, Nothing, Nothing, runInBackground)
         Catch ex As Exception
             logDiagnostic(Me, "layField:" & ex.ToString)
         End Try

@@ -361,11 +361,19 @@ Partial Public Class betfairTabPage
 
     ''' <summary>
     ''' Lays the field from an Excel trigger: keepBet is the in-play handling of the bets (as the
-    ''' trigger's -IP/-SP options set it). Returns "OK" when the bets were sent, else the reason.
+    ''' trigger's -IP/-SP options set it). Returns "OK" when every bet was placed, else the reason:
+    ''' "ERROR_" and the failed request's or bet's error code.
     ''' </summary>
     Public Function layField(ByVal odds As String, ByVal stake As String, ByVal keepBet As Byte) As String
-        Dim desc As String = layField(odds, stake, False, keepBet, 0, -2D, False)
+        Dim results As MultiBetResults = Nothing
+        Dim desc As String = layField(odds, stake, False, keepBet, 0, -2D, False, results)
         If desc = "" Then Return "No runners to lay"
+        If IsNothing(results) Then Return "ERROR_" & PlaceBetsErrorEnum.API_ERROR.ToString
+        If results.errorCode <> PlaceBetsErrorEnum.OK Then Return "ERROR_" & results.errorCode.ToString
+        For Each b As PlaceBetsResult In results.bets
+            If IsNothing(b) Then Return "ERROR_" & PlaceBetsErrorEnum.API_ERROR.ToString
+            If Not b.success Then Return "ERROR_" & b.resultCode.ToString
+        Next
         Return "OK"
     End Function
 

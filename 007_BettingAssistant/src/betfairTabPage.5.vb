@@ -295,12 +295,19 @@ Partial Public Class betfairTabPage
                 End If
             End If
         Else
-            ' The setting chooses between a modal box and the status line for the refusal.
-            If My.Settings.maxLiabPopupEnabled Then
-                MsgBox("Bet not placed." & vbLf & "Would exceed max liability of " & currencySymbol & maximumLiability & vbLf & " at " & currencySymbol & maxLiability, MsgBoxStyle.SystemModal)
-            Else
-                setLastActionLabelText("Bet not placed. Would exceed max liability of " & currencySymbol & maximumLiability & " at " & currencySymbol & maxLiability, Color.Red)
-            End If
+            reportMaxLiabilityRefusal(maxLiability)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Tells the user that a bet was refused for the maximum liability: the setting chooses
+    ''' between a modal box and the status line.
+    ''' </summary>
+    Private Sub reportMaxLiabilityRefusal(ByVal maxLiability As Decimal)
+        If My.Settings.maxLiabPopupEnabled Then
+            MsgBox("Bet not placed." & vbLf & "Would exceed max liability of " & currencySymbol & maximumLiability & vbLf & " at " & currencySymbol & maxLiability, MsgBoxStyle.SystemModal)
+        Else
+            setLastActionLabelText("Bet not placed. Would exceed max liability of " & currencySymbol & maximumLiability & " at " & currencySymbol & maxLiability, Color.Red)
         End If
     End Sub
 

@@ -26,7 +26,7 @@ Partial Public Class exchAPI
     Public Async Function cancelCashOut(marketId As String) As Task(Of Boolean)
         Try
             Dim data As String = String.Format("{{""marketId"":""{0}""}}", marketId)
-            Dim response As String = Await postPage("https://cashout-exchange.betfair.com/cashout-exchange/v1.0/cancelAutoCashout?alt=json", 2000, data).ConfigureAwait(False)
+            Dim response As String = Await postPage(cashoutURL & "cancelAutoCashout?alt=json", 2000, data).ConfigureAwait(False)
             ' Only an exact "true" body counts as success; any other reply or any exception gives
             ' False.
             Return (response = "true")
@@ -43,7 +43,7 @@ Partial Public Class exchAPI
                                                                 marketId,
                                                                 profit.ToString(CultureInfo.InvariantCulture),
                                                                 sessionCurrency)
-            Dim response As String = Await postPage("https://cashout-exchange.betfair.com/cashout-exchange/v1.0/addAutoCashout?alt=json", 2000, data).ConfigureAwait(False)
+            Dim response As String = Await postPage(cashoutURL & "addAutoCashout?alt=json", 2000, data).ConfigureAwait(False)
             Return (response = "true")
         Catch
         End Try

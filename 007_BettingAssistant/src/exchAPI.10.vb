@@ -34,17 +34,14 @@ Partial Public Class exchAPI
     ''' </summary>
     Public Shared accountURL As String
     ''' <summary>
+    ''' The direct sign-in's address at the exchange chosen on the sign-in form, set with apiURL.
+    ''' </summary>
+    Public Shared loginURL As String
+    ''' <summary>
     ''' The application key the exchange issued to the program, sent as X-Application with every
     ''' request; the session token goes as X-Authentication.
     ''' </summary>
     Public Shared appKey As String = ""
-
-    Private Const apiURLInternational As String = "https://api.betfair.com/exchange/betting/rest/v1.0/"
-    Private Const apiRPCURLInternational As String = "https://api.betfair.com/exchange/betting/json-rpc/v1"
-    Private Const accountURLInternational As String = "https://api.betfair.com/exchange/account/rest/v1.0/"
-    Private Const apiURLNewZealand As String = "https://api.betfair.com.au/exchange/betting/rest/v1.0/"
-    Private Const apiRPCURLNewZealand As String = "https://api.betfair.com.au/exchange/betting/json-rpc/v1"
-    Private Const accountURLNewZealand As String = "https://api.betfair.com.au/exchange/account/rest/v1.0/"
 
     ''' <summary>
     ''' Price stream of the exchange; it also replays the prices of historic markets.
@@ -112,9 +109,10 @@ Partial Public Class exchAPI
         betsResponseTimes = New ResponseTimesData
         pricesResponseTimes = New ResponseTimesData
         exchSessionToken = ""
-        apiURL = apiURLInternational
-        apiRPCURL = apiRPCURLInternational
-        accountURL = accountURLInternational
+        apiURL = My.Settings.apiURLInternational
+        apiRPCURL = My.Settings.apiRPCURLInternational
+        accountURL = My.Settings.accountURLInternational
+        loginURL = My.Settings.loginURLInternational
     End Sub
 
     Public Sub New()
@@ -128,19 +126,62 @@ Partial Public Class exchAPI
 
     ''' <summary>
     ''' Points the REST addresses at the exchange the user signs in to: the New Zealand (Australian)
-    ''' exchange when NZCustomer is set, otherwise the international one.
+    ''' exchange when NZCustomer is set, otherwise the international one, and the direct sign-in at
+    ''' the exchange chosen on the sign-in form (loginExchange). The addresses are the program's
+    ''' application settings.
     ''' </summary>
     Public Shared Sub enableNewZealandAPI()
         If My.Settings.NZCustomer Then
-            apiURL = apiURLNewZealand
-            apiRPCURL = apiRPCURLNewZealand
-            accountURL = accountURLNewZealand
+            apiURL = My.Settings.apiURLNewZealand
+            apiRPCURL = My.Settings.apiRPCURLNewZealand
+            accountURL = My.Settings.accountURLNewZealand
         Else
-            apiURL = apiURLInternational
-            apiRPCURL = apiRPCURLInternational
-            accountURL = accountURLInternational
+            apiURL = My.Settings.apiURLInternational
+            apiRPCURL = My.Settings.apiRPCURLInternational
+            accountURL = My.Settings.accountURLInternational
         End If
+        Select Case My.Settings.loginExchange
+            Case "Romanian" : loginURL = My.Settings.loginURLRomanian
+            Case "New Zealand" : loginURL = My.Settings.loginURLNewZealand
+            Case Else : loginURL = My.Settings.loginURLInternational
+        End Select
     End Sub
+
+    ''' <summary>
+    ''' The direct sign-in: the exchange's interactive login with the user name and password, at
+    ''' loginURL. A good sign-in sets exchSessionToken and reads the account's currency; the
+    ''' reply's text is kept in BetfairLoginForm.loginResponseText, and a refusal gives its error
+    ''' in errorString.
+    ''' </summary>
+    Public Function login(ByVal userName As String, ByVal password As String) As LoginResp
+        Dim resp As New LoginResp
+        Dim url As String = loginURL
+        Dim reply As String = postExchangeRequest(url, "username=" & Uri.EscapeDataString(If(userName, "")) & "&password=" & Uri.EscapeDataString(If(password, "")), 30000, False, False)
+        BetfairLoginForm.loginResponseText = reply
+        Dim result As Hashtable = TryCast(JSON.JSON.JsonDecode(reply), Hashtable)
+        If IsNothing(result) Then
+            resp.errorCode = LoginErrorEnum.API_ERROR
+            resp.errorString = If(reply = "", "no reply from " & url, reply)
+        ElseIf CStr(result("status")) <> "SUCCESS" OrElse CStr(result("token")) = "" Then
+            resp.errorCode = LoginErrorEnum.API_ERROR
+            resp.errorString = CStr(result("error"))
+        Else
+            exchSessionToken = CStr(result("token"))
+            resp.errorCode = LoginErrorEnum.OK
+            resp.currency = getAccountCurrency()
+        End If
+        Return resp
+    End Function
+
+    ''' <summary>
+    ''' The account's currency (currencyCode of getAccountDetails/), or "" when it could not be
+    ''' read.
+    ''' </summary>
+    Public Function getAccountCurrency() As String
+        Dim details As Hashtable = TryCast(JSON.JSON.JsonDecode(doPostData(accountURL & "getAccountDetails/", "{}", 30000)), Hashtable)
+        If IsNothing(details) OrElse IsNothing(details("currencyCode")) Then Return ""
+        Return CStr(details("currencyCode"))
+    End Function
 
 #End Region
 
@@ -1193,9 +1234,14 @@ Partial Public Class exchAPI
     End Function
 
     ''' <summary>
-    ''' Base of the exchange's cash-out service, the host of addAutoCashout and cancelAutoCashout.
+    ''' Base of the exchange's cash-out service, the host of addAutoCashout and cancelAutoCashout
+    ''' (the application setting cashoutURL).
     ''' </summary>
-    Private Const cashoutURL As String = "https://cashout-exchange.betfair.com/cashout-exchange/v1.0/"
+    Private Shared ReadOnly Property cashoutURL As String
+        Get
+            Return My.Settings.cashoutURL
+        End Get
+    End Property
 
     ''' <summary>
     ''' The automatic cash-out profit level of each market of the comma-separated list of exchange

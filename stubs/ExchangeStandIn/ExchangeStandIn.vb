@@ -4,7 +4,7 @@
 ' cancelOrders, replaceOrders, updateOrders, listCurrentOrders, listClearedOrders,
 ' listMarketProfitAndLoss; account: getAccountFunds) from that state. The operation is the last
 ' part of the request's path, so any base address on this host serves both the betting and the
-' account operations. No session is checked: the program signs in through the exchange's web page.
+' account operations. Sign-in, the session check and the other operations: ExchangeSessions.vb.
 Imports System.Globalization
 Imports System.IO
 Imports System.Net
@@ -13,7 +13,7 @@ Imports System.Text
 Imports System.Threading
 Imports System.Web.Script.Serialization
 
-Public Class StandInExchange
+Partial Public Class StandInExchange
     Implements IDisposable
 
     Private ReadOnly markets As New List(Of StandInMarket)
@@ -203,16 +203,39 @@ Public Class StandInExchange
             Using rd As New StreamReader(ctx.Request.InputStream, Encoding.UTF8)
                 body = rd.ReadToEnd()
             End Using
-            Dim req As Dictionary(Of String, Object) = TryCast(json.DeserializeObject(If(body = "", "{}", body)), Dictionary(Of String, Object))
-            If IsNothing(req) Then req = New Dictionary(Of String, Object)
             Dim operation As String = ctx.Request.Url.AbsolutePath.TrimEnd("/"c)
             operation = operation.Substring(operation.LastIndexOf("/"c) + 1)
-            SyncLock sync
-                reply = dispatch(operation, req)
-            End SyncLock
-            If IsNothing(reply) Then
-                status = 404
-                reply = errorReply("NO_SUCH_OPERATION", operation)
+            logRequest(operation)
+            If operation = "login" Then
+                SyncLock sync
+                    reply = login(body, ctx.Request.Headers("X-Application"))
+                End SyncLock
+            ElseIf IsNothing(sessionUser(ctx.Request.Headers("X-Authentication"))) Then
+                status = 400
+                reply = errorReply("INVALID_SESSION_INFORMATION", "no session issued by this exchange")
+            Else
+                Dim req As Dictionary(Of String, Object) = TryCast(json.DeserializeObject(If(body = "", "{}", body)), Dictionary(Of String, Object))
+                If IsNothing(req) Then req = New Dictionary(Of String, Object)
+                Dim rpcId As Object = Nothing
+                If req.ContainsKey("jsonrpc") Then
+                    ' JSON-RPC: the operation is the last part of the method, its request the params.
+                    rpcId = field(req, "id")
+                    operation = CStr(field(req, "method"))
+                    operation = operation.Substring(operation.LastIndexOf("/"c) + 1)
+                    req = If(TryCast(field(req, "params"), Dictionary(Of String, Object)), New Dictionary(Of String, Object))
+                End If
+                SyncLock sync
+                    currentUser = sessionUser(ctx.Request.Headers("X-Authentication"))
+                    reply = dispatch(operation, req)
+                End SyncLock
+                If IsNothing(reply) Then
+                    status = 404
+                    reply = errorReply("NO_SUCH_OPERATION", operation)
+                End If
+                If Not IsNothing(rpcId) Then
+                    reply = obj("jsonrpc", "2.0", If(status = 200, "result", "error"), reply, "id", rpcId)
+                    status = 200
+                End If
             End If
         Catch ex As Exception
             status = 400
@@ -247,7 +270,7 @@ Public Class StandInExchange
             Case "listMarketProfitAndLoss" : Return listMarketProfitAndLoss(req)
             Case "getAccountFunds" : Return getAccountFunds()
         End Select
-        Return Nothing
+        Return dispatchAccount(operation, req)
     End Function
 
 #End Region

@@ -13,6 +13,7 @@ Public Class ExchangeStandInTests
     Private ReadOnly exchange As New StandInExchange(1000)
     Private ReadOnly oldApiURL As String = exchAPI.apiURL
     Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
 
     Public Sub New()
         exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
@@ -25,12 +26,14 @@ Public Class ExchangeStandInTests
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         exchange.stop()
         exchAPI.apiURL = oldApiURL
         exchAPI.accountURL = oldAccountURL
+        exchAPI.exchSessionToken = oldToken
     End Sub
 
     Private Shared Function backBet(ByVal price As Double, ByVal size As Double) As PlaceExchBets

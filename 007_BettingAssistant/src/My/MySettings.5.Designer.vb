@@ -361,6 +361,96 @@ Namespace My
             End Get
         End Property
         
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.betfair.com/exchange/betting/rest/v1.0/")>  _
+        Public ReadOnly Property apiURLInternational() As String
+            Get
+                Return CType(Me("apiURLInternational"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.betfair.com/exchange/betting/json-rpc/v1")>  _
+        Public ReadOnly Property apiRPCURLInternational() As String
+            Get
+                Return CType(Me("apiRPCURLInternational"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.betfair.com/exchange/account/rest/v1.0/")>  _
+        Public ReadOnly Property accountURLInternational() As String
+            Get
+                Return CType(Me("accountURLInternational"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.betfair.com.au/exchange/betting/rest/v1.0/")>  _
+        Public ReadOnly Property apiURLNewZealand() As String
+            Get
+                Return CType(Me("apiURLNewZealand"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.betfair.com.au/exchange/betting/json-rpc/v1")>  _
+        Public ReadOnly Property apiRPCURLNewZealand() As String
+            Get
+                Return CType(Me("apiRPCURLNewZealand"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.betfair.com.au/exchange/account/rest/v1.0/")>  _
+        Public ReadOnly Property accountURLNewZealand() As String
+            Get
+                Return CType(Me("accountURLNewZealand"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://identitysso.betfair.com/api/login")>  _
+        Public ReadOnly Property loginURLInternational() As String
+            Get
+                Return CType(Me("loginURLInternational"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://identitysso.betfair.ro/api/login")>  _
+        Public ReadOnly Property loginURLRomanian() As String
+            Get
+                Return CType(Me("loginURLRomanian"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://identitysso.betfair.com.au/api/login")>  _
+        Public ReadOnly Property loginURLNewZealand() As String
+            Get
+                Return CType(Me("loginURLNewZealand"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://cashout-exchange.betfair.com/cashout-exchange/v1.0/")>  _
+        Public ReadOnly Property cashoutURL() As String
+            Get
+                Return CType(Me("cashoutURL"),String)
+            End Get
+        End Property
+        
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
