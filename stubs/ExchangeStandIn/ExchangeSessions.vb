@@ -66,7 +66,7 @@ Partial Public Class StandInExchange
     Private Function dispatchAccount(ByVal operation As String, ByVal req As Dictionary(Of String, Object)) As Object
         Select Case operation
             Case "getVendorClientId" : Return vendorClientIds(currentUser)
-            Case "getAccountDetails" : Return obj("currencyCode", currencyCode, "firstName", currentUser, "lastName", "", "localeCode", "en", "region", "GBR", "timezone", "GMT", "discountRate", 0, "pointsBalance", 0, "countryCode", "GB")
+            Case "getAccountDetails" : Return obj("currencyCode", currencyCode)
             Case "listCurrencyRates" : Return listCurrencyRates(req)
             Case "isCashoutAvailable" : Return marketOpen(CStr(field(req, "marketId")))
             Case "addAutoCashout" : Return addAutoCashout(req)
