@@ -6,8 +6,9 @@ Imports Xunit
 ''' <summary>
 ''' The maximum liability of the settings holds from the start, with no Preferences opened: the
 ''' start's copy of the preferences (applyPreferenceValues) sets the cap, and a single bet and a
-''' multi-bet above it reach no exchange. A tab page of a main window opened behind the sign-in
-''' and the subscription check places them on the exchange stand-in.
+''' multi-bet above it reach no exchange, and Lay the field reports the refusal. A tab page of a
+''' main window opened behind the sign-in and the subscription check places them on the exchange
+''' stand-in.
 ''' </summary>
 Public Class MaxLiabilityTests
     Implements IDisposable
@@ -94,6 +95,13 @@ Public Class MaxLiabilityTests
 
         Assert.Equal(PlaceBetsErrorEnum.API_ERROR, res.errorCode)
         Assert.Null(res.bets(0))
+        Assert.Equal(0.0, exposure())
+    End Sub
+
+    ' The Excel LAYFIELD command writes what layField reports; a refused lay of the field is no OK.
+    <Fact>
+    Public Sub a_refused_lay_of_the_field_is_reported_as_an_error()
+        Assert.Equal("ERROR_API_ERROR", tab.layField("5", "10", 0))
         Assert.Equal(0.0, exposure())
     End Sub
 End Class
