@@ -11,10 +11,9 @@ Imports Xunit
 ''' stand-in.
 ''' </summary>
 Public Class MaxLiabilityTests
-    Implements IDisposable
+    Implements IDisposable, IClassFixture(Of MainWindowFixture)
 
     Private Const marketId As String = "170000001"
-    Private Shared mainWindow As Main
     Private ReadOnly exchange As New StandInExchange(1000)
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "settings-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly savedFolder As String = PortableSettingsProvider.settingsFolder
@@ -24,7 +23,7 @@ Public Class MaxLiabilityTests
     Private ReadOnly oldToken As String = exchAPI.exchSessionToken
     Private ReadOnly tab As betfairTabPage
 
-    Public Sub New()
+    Public Sub New(ByVal fixture As MainWindowFixture)
         PortableSettingsProvider.settingsFolder = folder
         settings.maxLiability = 10
         settings.maxLiabPopupEnabled = False
@@ -40,11 +39,6 @@ Public Class MaxLiabilityTests
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
         exchAPI.exchSessionToken = exchange.newSession("tester")
 
-        If IsNothing(mainWindow) Then
-            mainWindow = New Main
-            RemoveHandler mainWindow.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), mainWindow, "Main_Load", False), EventHandler)
-            mainWindow.Show()
-        End If
         tab = New betfairTabPage(False, Nothing, 0, 0)
         tab.currentMarketId = marketId
         For Each runner In {({"101", "Alpha"}), ({"102", "Bravo"})}
