@@ -1061,10 +1061,58 @@ Partial Public Class betfairTabPage
         betsManagerDisplayed = Not betsManagerDisplayed
         Try
             If Not IsNothing(mainBetsManagerPanel) Then mainBetsManagerPanel.Visible = betsManagerDisplayed
+            If Not IsNothing(betsManagerMasterPanel) Then betsManagerMasterPanel.Width = If(betsManagerDisplayed, 460, 25)
             If Not IsNothing(myBetsToolStripButton) Then myBetsToolStripButton.Checked = betsManagerDisplayed
         Catch ex As Exception
         End Try
         RaiseEvent betsManagerResized()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the bets manager in its master panel, beside the My bets tool strip: the market's
+    ''' bets, matched and unmatched, with their refresh and cancel actions, above the new bets.
+    ''' The controls are made once; each market moves the new bets back into place.
+    ''' </summary>
+    Private Sub createBetsManagerControls()
+        If IsNothing(mainBetsManagerPanel) Then
+            mainBetsManagerPanel = New Panel With {.Dock = DockStyle.Fill, .Visible = betsManagerDisplayed}
+            refreshBetsButton = New MyButton With {.Text = "Refresh bets", .Width = 90, .Height = 24, .BackColor = Color.LightGray}
+            cancelBetsButton = New MyButton With {.Text = "Cancel unmatched", .Width = 110, .Height = 24, .BackColor = Color.LightGray}
+            filterUnmatchedBetsManager = New MyCheckBox With {.Text = "Unmatched only", .AutoSize = True}
+            Dim actions As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 30}
+            actions.Controls.AddRange({refreshBetsButton, cancelBetsButton, filterUnmatchedBetsManager})
+            betsManGrid.Dock = DockStyle.Top
+            betsManGrid.Height = 250
+            betsManGrid.AllowUserToAddRows = False
+            betsManGrid.ReadOnly = True
+            betsManGrid.RowHeadersVisible = False
+            betsManGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            For Each col As String In {"Status", "Selection", "BetType", "Odds", "Stake", "BetRef", "SelectionId", "MarketId", "Persistence"}
+                betsManGrid.Columns(betsManGrid.Columns.Add(col, If(col = "BetType", "Type", col))).Visible = Array.IndexOf({"SelectionId", "MarketId", "Persistence"}, col) < 0
+            Next
+            mainBetsManagerPanel.Controls.AddRange({betsManGrid, actions})
+        End If
+        mainBetsManagerPanel.Controls.Add(betsManagerPanel)
+        betsManagerPanel.BringToFront()
+        betsManagerMasterPanel.Controls.Add(mainBetsManagerPanel)
+    End Sub
+
+    ''' <summary>
+    ''' Shows BetsManData, as its view filters it, in the bets manager's grid, below the rows of
+    ''' bets still being placed.
+    ''' </summary>
+    Public Sub showBetsManData()
+        If IsNothing(betsManGrid) OrElse betsManGrid.Columns.Count = 0 Then Exit Sub
+        For i As Integer = betsManGrid.Rows.Count - 1 To 0 Step -1
+            If Not Equals(betsManGrid.Rows(i).Tag, BetsManagerGrid.pendingTag) Then betsManGrid.Rows.RemoveAt(i)
+        Next
+        For Each v As DataRowView In BetsManData.DefaultView
+            Dim r As DataGridViewRow = betsManGrid.Rows(betsManGrid.Rows.Add())
+            For Each c As DataGridViewColumn In betsManGrid.Columns
+                Dim col As String = If(c.Name = "BetType", "Type", c.Name)
+                If BetsManData.Columns.Contains(col) Then r.Cells(c.Index).Value = v(col)
+            Next
+        Next
     End Sub
 
     ''' <summary>
@@ -1148,14 +1196,15 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' The smallest liability in the ascending liabilities that is above the reference; the
+    ''' The largest liability in the ascending liabilities that is below the reference; the
     ''' reference itself when there is none.
     ''' </summary>
     Private Function getNextLowest(ByVal reference As Decimal, ByVal sortedLiabs() As Decimal) As Decimal
+        Dim lower As Decimal = reference
         For Each l As Decimal In sortedLiabs
-            If l > reference Then Return l
+            If l < reference Then lower = l
         Next
-        Return reference
+        Return lower
     End Function
 
     ''' <summary>
@@ -1222,8 +1271,9 @@ Partial Public Class betfairTabPage
 
     ''' <summary>
     ''' Opens a market of the tree in this tab: reads it from the exchange (or takes marketResp),
-    ''' sets the tab's market fields, fills the grid's rows and raises marketLoaded. Returns "" on
-    ''' success, else the reason; "COM goMarket node not found" when there is no node.
+    ''' sets the tab's market fields, fills the table's rows, builds the grid or the ladders and
+    ''' raises marketLoaded. Returns "" on success, else the reason; "COM goMarket node not
+    ''' found" when there is no node.
     ''' </summary>
     Public Function goMarket(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
         If IsNothing(nde) OrElse IsNothing(nde.bfEvent) Then Return "COM goMarket node not found"
@@ -1255,15 +1305,19 @@ Partial Public Class betfairTabPage
                 For Each rn As Runner In marketDetails.runners
                     Dim row As DataRow = BetsData.NewRow
                     setColumnIfPresent(row, "MarketId", currentMarketId)
+                    setColumnIfPresent(row, "MarketType", marketDetails.marketType.ToString)
                     setColumnIfPresent(row, "SelectionId", rn.selectionId.ToString)
                     setColumnIfPresent(row, "Selection", rn.name)
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)
                     setColumnIfPresent(row, "index", BetsData.Rows.Count)
+                    setColumnIfPresent(row, "Reverse bet", False.ToString)
                     BetsData.Rows.Add(row)
                 Next
+                gridLastTradedPrice = Nothing
             End If
             Text = nde.Text
             createGridControls(marketDetails.runners.Length)
+            buildInterface()
             checkQuickPickList(currentMarketId)
             RaiseEvent marketLoaded()
             If Not IsNothing(marketLoadedFlag) Then marketLoadedFlag.Set()
@@ -1277,6 +1331,59 @@ Partial Public Class betfairTabPage
             marketLoading = False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Builds the market's view in the interface shown: the grid's columns and rows, sized
+    ''' into the table layout, or one ladder a runner.
+    ''' </summary>
+    Private Sub buildInterface()
+        If betfairInterfaceType = 1 Then
+            createLadders()
+        Else
+            gridInterface.initGrid()
+            resizeTableLayout()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills the ladder interface with one ladder a runner of the market, side by side; each
+    ''' ladder follows the tab's prices.
+    ''' </summary>
+    Private Sub createLadders()
+        If IsNothing(marketDetails) Then Exit Sub
+        laddersBeingCreated = True
+        While laddersContainer.Panel1.Controls.Count > 0
+            Dim old As Control = laddersContainer.Panel1.Controls(0)
+            laddersContainer.Panel1.Controls.Remove(old)
+            old.Dispose()
+        End While
+        laddersContainer.Panel2Collapsed = True
+        laddersContainer.Panel1.AutoScroll = True
+        Dim left As Integer = 0
+        For i As Integer = 0 To marketDetails.runners.Length - 1
+            Dim l As New myLadderGrid(Me, False)
+            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height, left, 0, False, False)
+            lp.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left
+            l.parentPanel = lp
+            laddersContainer.Panel1.Controls.Add(lp)
+            left += lp.Width
+        Next
+        laddersBeingCreated = False
+        For Each lp As LadderPanel In laddersContainer.Panel1.Controls
+            lp.lGrid.centerLadder = True
+            lp.lGrid.pricesUpdated(Me)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the prices RefreshPrices has just joined to BetsData: the grid redraws its cells,
+    ''' the header the market's total matched, and the ladders and other listeners are told.
+    ''' </summary>
+    Public Sub pricesShown(ByVal marketMatched As Decimal)
+        gridInterface.refreshCells()
+        updateTotalMatched(marketMatched)
+        RaiseEvent pricesDisplayUpdated(Me)
+    End Sub
 
     Private Sub setColumnIfPresent(ByVal row As DataRow, ByVal col As String, ByVal v As Object)
         If row.Table.Columns.Contains(col) Then row(col) = v
@@ -1370,6 +1477,9 @@ Partial Public Class betfairTabPage
             If betfairInterfaceType = 0 Then betfairInterfaceType = 1 Else betfairInterfaceType = 0
             If Not IsNothing(gridInterface) Then gridInterface.Visible = (betfairInterfaceType = 0)
             If Not IsNothing(laddersContainer) Then laddersContainer.Visible = (betfairInterfaceType = 1)
+            ' The ladders and the prices panel share the space below the header; the one shown lies on top.
+            If betfairInterfaceType = 1 Then laddersContainer.BringToFront() Else pricesPanel.BringToFront()
+            If currentMarketId <> "" Then buildInterface()
             If remoteRequest Then logDiagnostic(Me, "Interface switched by remote request to " & betfairInterfaceType.ToString)
             requestRefresh()
         Catch ex As Exception

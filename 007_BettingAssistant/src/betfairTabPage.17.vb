@@ -73,6 +73,11 @@ Partial Public Class betfairTabPage
                                    "BetRef", "projectedSP", "layToBackOdds", "POM", "POMDirection"}
             BetsData.Columns.Add(col, GetType(String))
         Next
+        ' Two ticks a runner, read as Booleans: in no dutch and not reversed until the user ticks them.
+        For Each col As String In {"Dutch", "Reverse bet"}
+            BetsData.Columns(col).DataType = GetType(Boolean)
+            BetsData.Columns(col).DefaultValue = False
+        Next
         BetsData.Columns.Add("index", GetType(Integer))
         BetsData.Columns.Add("sortKey", GetType(Decimal))
 
@@ -294,7 +299,9 @@ Partial Public Class betfairTabPage
         fieldBetEnableTickOffset = New MyCheckBox With {.Text = "Tick offset"}
         fieldBetEnableStopLoss = New MyCheckBox With {.Text = "Stop loss"}
         fieldBetEnableFillOrKill = New MyCheckBox With {.Text = "Fill or kill"}
-        addOptionsPage("Field bets", fieldBetEnableTickOffset, fieldBetEnableStopLoss, fieldBetEnableFillOrKill)
+        stakeInput = New MyTextBox
+        backFieldButton = New MyButton With {.Text = "Back field", .Width = 90, .BackColor = My.Settings.backOddsColor}
+        addOptionsPage("Field bets", optionLabel("Stake"), stakeInput, backFieldButton, fieldBetEnableTickOffset, fieldBetEnableStopLoss, fieldBetEnableFillOrKill)
 
         dutchBackRadio = New MyRadioButton With {.Text = "Back", .Checked = True, .AutoSize = True}
         dutchLayRadio = New MyRadioButton With {.Text = "Lay", .AutoSize = True}

@@ -42,6 +42,7 @@ Partial Class betfairTabPage
             betsManagerPanel.BorderStyle = BorderStyle.Fixed3D
             betsManagerMasterPanel.Name = "BetsManager"
             betsManagerMasterPanel.Controls.Add(betsManagerPanel)
+            createBetsManagerControls()
 
             toolStrp.Dock = DockStyle.Right
             betsManagerMasterPanel.Controls.Add(toolStrp)
@@ -95,6 +96,9 @@ Partial Class betfairTabPage
             closeAllButton.fixedForeColor = Color.Black
             closeAllToolTip.SetToolTip(closeAllButton, "Place bets to realise the profit displayed in the level profit column")
             pricesHeaderRightPanel.Controls.Add(closeAllButton)
+            ' Set up while out of its panel, the button can come back hidden when a second market
+            ' opens in the tab, so it is shown again.
+            closeAllButton.Visible = True
 
 
             autoCloseCountDown.AutoSize = True
@@ -153,6 +157,26 @@ Partial Class betfairTabPage
             countDownLabel.Font = New Font("Courier", 14, FontStyle.Bold)
             pricesHeaderRightPanel.Controls.Add(countDownLabel)
 
+
+            popupLadderButton = New MyButton
+            popupLadderButton.Text = "Ladder popup"
+            popupLadderButton.Width = 100
+            popupLadderButton.Height = 20
+            popupLadderButton.Top = 40
+            popupLadderButton.Left = 130
+            popupLadderButton.useParentBackground = True
+            popupLadderButton.BackColor = Color.LightGray
+            pricesHeaderRightPanel.Controls.Add(popupLadderButton)
+
+            manualRefreshButton = New MyButton
+            manualRefreshButton.Text = "Refresh"
+            manualRefreshButton.Width = 100
+            manualRefreshButton.Height = 20
+            manualRefreshButton.Top = 62
+            manualRefreshButton.Left = 130
+            manualRefreshButton.useParentBackground = True
+            manualRefreshButton.BackColor = Color.LightGray
+            pricesHeaderRightPanel.Controls.Add(manualRefreshButton)
 
             manualRefreshIcon = New PictureBox
             manualRefreshIcon.Width = 18
