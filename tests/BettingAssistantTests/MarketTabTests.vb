@@ -34,6 +34,7 @@ Public Class MarketTabTests
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
         tb = New betfairTabPage(False, Nothing, 0, 0)
         main.TabControl1.TabPages.Add(tb)
     End Sub

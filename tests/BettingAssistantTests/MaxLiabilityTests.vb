@@ -10,8 +10,9 @@ Imports Xunit
 ''' main window opened behind the sign-in and the subscription check places them on the exchange
 ''' stand-in.
 ''' </summary>
+<Collection("Main window")>
 Public Class MaxLiabilityTests
-    Implements IDisposable, IClassFixture(Of MainWindowFixture)
+    Implements IDisposable
 
     Private Const marketId As String = "170000001"
     Private ReadOnly exchange As New StandInExchange(1000)
