@@ -34,7 +34,7 @@ Public Class ProgramBehindTheCheck
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = "test-session"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
         Betting_Assistant.My.MySettings.Default.comPort = port
         Betting_Assistant.My.MySettings.Default("streamServiceAddress") = exchange.streamAddress
 

@@ -17,6 +17,7 @@ Public Class ExcelLinkTests
     Private ReadOnly exchange As New StandInExchange(1000)
     Private ReadOnly oldApiURL As String = exchAPI.apiURL
     Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ExcelLinkTests_" & Guid.NewGuid.ToString("N"))
     ' Each test its own workbook name: the running spreadsheet application keeps the workbooks
     ' that earlier tests opened, and the link finds its workbook by name.
@@ -37,6 +38,7 @@ Public Class ExcelLinkTests
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
         Directory.CreateDirectory(folder)
         File.WriteAllText(book, "Sheet1" & vbLf)
         AddHandler Application.ThreadException, AddressOf windowError
@@ -52,6 +54,7 @@ Public Class ExcelLinkTests
         exchange.stop()
         exchAPI.apiURL = oldApiURL
         exchAPI.accountURL = oldAccountURL
+        exchAPI.exchSessionToken = oldToken
         Directory.Delete(folder, True)
     End Sub
 

@@ -33,7 +33,7 @@ Public Class ExchangeStreamTests
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = "test-session"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
         settings("streamServiceAddress") = exchange.streamAddress
         settings.streamPrices = True
         settings.streamOrders = True

@@ -31,7 +31,7 @@ Public Class MenuAndTabHandlerTests
         exchAPI.whichProxy = exchAPI.Proxies.betfair
         exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
         exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = "test-session"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
