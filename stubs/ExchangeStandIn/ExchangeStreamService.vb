@@ -1,7 +1,7 @@
 ' A stand-in of the exchange's stream service for tests and local runs, part of the exchange
 ' stand-in so that both answer from one state: line-delimited JSON over plain TCP on 127.0.0.1.
-' A client authenticates (any non-empty session token is taken; the application key is not
-' checked), subscribes to markets (marketSubscription) and to the account's orders
+' A client authenticates (with a session token that the REST side issued; the application key is
+' not checked), subscribes to markets (marketSubscription) and to the account's orders
 ' (orderSubscription), and is sent an image of what it subscribed to and then every change of the
 ' stand-in's state: offers, traded volumes and market definitions (mcm), and each order placed,
 ' matched or cancelled through the REST side (ocm). The state is compared with what each client
@@ -145,7 +145,7 @@ Partial Public Class StandInExchange
                     Dim id As Object = field(req, "id")
                     Dim op As String = CStr(field(req, "op"))
                     If op = "authentication" Then
-                        authenticated = CStr(field(req, "session")) <> ""
+                        authenticated = Not IsNothing(owner.sessionUser(CStr(field(req, "session"))))
                         status(id, If(authenticated, Nothing, "INVALID_SESSION_INFORMATION"), Not authenticated)
                     ElseIf Not authenticated Then
                         status(id, "NO_SESSION", True)
