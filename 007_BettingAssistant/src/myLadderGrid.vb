@@ -382,6 +382,22 @@ Public Class myLadderGrid
         End If
     End Sub
 
+    ''' <summary>
+    ''' A left click on a row of the back columns backs the runner at that row's price, on the lay
+    ''' columns lays it, with the stake chosen on the ladder's panel.
+    ''' </summary>
+    Protected Overrides Sub OnCellMouseClick(e As DataGridViewCellMouseEventArgs)
+        MyBase.OnCellMouseClick(e)
+        If e.Button <> MouseButtons.Left Or e.RowIndex < 0 Or e.ColumnIndex < 0 Or IsNothing(parentPanel) Then Exit Sub
+        Dim col As String = Columns(e.ColumnIndex).Name
+        Dim odds As Decimal = ladderData.Rows(e.RowIndex)("price")
+        If col = "backStake" Or col = "backMoneyAvail" Then
+            tb.backLaySelectionLadder(selecId.ToString, selectionIndex, "B", odds.ToString, parentPanel.backStake.ToString, False, False, Nothing, lGrid:=Me)
+        ElseIf col = "layStake" Or col = "layMoneyAvail" Then
+            tb.backLaySelectionLadder(selecId.ToString, selectionIndex, "L", odds.ToString, parentPanel.layStake.ToString, False, False, Nothing, lGrid:=Me)
+        End If
+    End Sub
+
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
         MyBase.OnMouseUp(e)
         If IsNothing(dragMark) Then Exit Sub
