@@ -384,17 +384,20 @@ Public Class myLadderGrid
 
     ''' <summary>
     ''' A left click on a row of the back columns backs the runner at that row's price, on the lay
-    ''' columns lays it, with the stake chosen on the ladder's panel.
+    ''' columns lays it, with the stake chosen on the ladder's panel or else the tab's stake.
     ''' </summary>
     Protected Overrides Sub OnCellMouseClick(e As DataGridViewCellMouseEventArgs)
         MyBase.OnCellMouseClick(e)
         If e.Button <> MouseButtons.Left Or e.RowIndex < 0 Or e.ColumnIndex < 0 Or IsNothing(parentPanel) Then Exit Sub
         Dim col As String = Columns(e.ColumnIndex).Name
         Dim odds As Decimal = ladderData.Rows(e.RowIndex)("price")
+        ' Without a stake chosen on the panel, the runner's stake of the tab (its preset buttons) is used.
         If col = "backStake" Or col = "backMoneyAvail" Then
-            tb.backLaySelectionLadder(selecId.ToString, selectionIndex, "B", odds.ToString, parentPanel.backStake.ToString, False, False, Nothing, lGrid:=Me)
+            Dim stake As Decimal = If(parentPanel.backStake <> 0, parentPanel.backStake, getVal(tb.BetsData.Rows(selectionIndex)("Back Stake").ToString))
+            tb.backLaySelectionLadder(selecId.ToString, selectionIndex, "B", odds.ToString, stake.ToString, False, False, Nothing, lGrid:=Me)
         ElseIf col = "layStake" Or col = "layMoneyAvail" Then
-            tb.backLaySelectionLadder(selecId.ToString, selectionIndex, "L", odds.ToString, parentPanel.layStake.ToString, False, False, Nothing, lGrid:=Me)
+            Dim stake As Decimal = If(parentPanel.layStake <> 0, parentPanel.layStake, getVal(tb.BetsData.Rows(selectionIndex)("Lay Stake").ToString))
+            tb.backLaySelectionLadder(selecId.ToString, selectionIndex, "L", odds.ToString, stake.ToString, False, False, Nothing, lGrid:=Me)
         End If
     End Sub
 
