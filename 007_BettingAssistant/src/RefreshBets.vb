@@ -212,7 +212,7 @@ Public Class RefreshBets
             Dim pl As New GreenUpBet
             pl.selecId = CInt(parts(0))
             pl.handicap = getVal(parts(1))
-            pl.selecName = selectionName(pl.selecId)
+            pl.selecName = tb.runnerName(pl.selecId)
             Dim prices As Object = Nothing
             If Not IsNothing(tb.marketPricesDecomp) Then prices = tb.marketPricesDecomp.runnerTable(pl.selecId & "_" & getVal(parts(1)))
             If w > l Then
@@ -277,7 +277,7 @@ Public Class RefreshBets
             tb.BetsManData.Rows.Clear()
             For Each bet As MUBet In bets
                 tb.BetsManData.LoadDataRow(New Object() {bet.betId.ToString, If(bet.betStatus = BetStatusEnum.M, "F", "U"), tb.currentMarketId, bet.selectionId.ToString,
-                                                         selectionName(bet.selectionId), bet.handicap.ToString, bet.betType.ToString, bet.price.ToString, bet.size.ToString}, True)
+                                                         tb.runnerName(bet.selectionId), bet.handicap.ToString, bet.betType.ToString, bet.price.ToString, bet.size.ToString}, True)
             Next
             tb.BetsManData.EndLoadData()
             tb.showBetsManData()
@@ -287,14 +287,6 @@ Public Class RefreshBets
             logDiagnostic(tb, "Bets into the tab:" & ex.ToString)
         End Try
     End Sub
-
-    Private Function selectionName(ByVal selecId As Integer) As String
-        If IsNothing(tb.marketDetails) OrElse IsNothing(tb.marketDetails.runners) Then Return ""
-        For Each r As Runner In tb.marketDetails.runners
-            If r.selectionId = selecId Then Return r.name
-        Next
-        Return ""
-    End Function
 
     ''' <summary>
     ''' Ends the refreshing; later requests do nothing.

@@ -89,7 +89,7 @@ Partial Public Class RemoteLibRemoting
                 Dim nonRunner As Boolean = decomp.nonRunnerTable.ContainsKey(CStr(sp.selectionId))
                 Dim withdrawn As String = ""
                 If nonRunner Then withdrawn = CType(decomp.nonRunnerTable(CStr(sp.selectionId)), nonRunnerStruc).withdrawalTime
-                text.Append(String.Join("~", runnerName(tb, sp.selectionId), level(sp.backOdds, 2), level(sp.backAmounts, 2), level(sp.backOdds, 1), level(sp.backAmounts, 1),
+                text.Append(String.Join("~", tb.runnerName(sp.selectionId), level(sp.backOdds, 2), level(sp.backAmounts, 2), level(sp.backOdds, 1), level(sp.backAmounts, 1),
                                         level(sp.backOdds, 0), level(sp.backAmounts, 0), level(sp.layOdds, 0), level(sp.layAmounts, 0), level(sp.layOdds, 1), level(sp.layAmounts, 1),
                                         level(sp.layOdds, 2), level(sp.layAmounts, 2), runnerLiability(tb, sp.selectionId), sp.reductionFactor, sp.lastPriceMatched, sp.totalMatched, 0,
                                         decomp.marketInPlay, decomp.marketSuspended, decomp.marketClosed, If(nonRunner, "1", "0"), withdrawn, tb.currentMarketId,
@@ -123,7 +123,7 @@ Partial Public Class RemoteLibRemoting
                 If b.betStatus <> BetStatusEnum.M And b.betStatus <> BetStatusEnum.U Then Continue For
                 Dim betSize As Double = (From p In bets Where p.betId = b.betId And (p.betStatus = BetStatusEnum.M Or p.betStatus = BetStatusEnum.U) Select p.size).Sum
                 Dim betPrice As Double = If(b.requestedPrice <> 0, b.requestedPrice, b.price)
-                layers.Add(String.Join("~", If(b.selectionName, runnerName(tb, b.selectionId)), b.betId, "", b.betType.ToString, b.size, b.price, b.betStatus.ToString,
+                layers.Add(String.Join("~", If(b.selectionName, tb.runnerName(b.selectionId)), b.betId, "", b.betType.ToString, b.size, b.price, b.betStatus.ToString,
                                        b.selectionId, b.handicap, tb.currentMarketId, b.betCategoryType.ToString, b.profit, "", If(b.bspLiability, 0),
                                        dateText(b.placedDate), dateText(b.matchedDate), dateText(b.cancelledDate), betPrice, betSize, b.betPersistenceType.ToString,
                                        b.token, b.fillKillDelay, tabIndex, 0, ""))
@@ -148,14 +148,6 @@ Partial Public Class RemoteLibRemoting
     Private Shared Function dateText(ByVal d As Date) As String
         If d = Date.MinValue Then Return ""
         Return d.ToString("s")
-    End Function
-
-    Private Shared Function runnerName(ByVal tb As betfairTabPage, ByVal selecId As Integer) As String
-        If IsNothing(tb.marketDetails) OrElse IsNothing(tb.marketDetails.runners) Then Return ""
-        For Each r As Runner In tb.marketDetails.runners
-            If r.selectionId = selecId Then Return r.name
-        Next
-        Return ""
     End Function
 
     ''' <summary>

@@ -1502,6 +1502,17 @@ Partial Public Class betfairTabPage
         Dispose()
     End Sub
 
+    ''' <summary>
+    ''' The name of a runner of the tab's market, or "" without one.
+    ''' </summary>
+    Friend Function runnerName(ByVal selecId As Integer) As String
+        If IsNothing(marketDetails) OrElse IsNothing(marketDetails.runners) Then Return ""
+        For Each r As Runner In marketDetails.runners
+            If r.selectionId = selecId Then Return r.name
+        Next
+        Return ""
+    End Function
+
 #End Region
 
 End Class
