@@ -1,11 +1,12 @@
 Imports System.Reflection
 Imports System.Threading
+Imports System.Windows.Forms
 Imports Betting_Assistant
 Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
-''' Bets placed from a market tab (price clicks, the field, close all positions) and the tab's
+''' Bets placed from a market tab (price and ladder clicks, the field, close all positions) and the tab's
 ''' bets and profit columns, through the tab's own code against the exchange stand-in. The tab
 ''' sits in a main window of its own, the program's MainForm while a test runs, shown with its
 ''' Load handler (the sign-in and the subscription check) taken off.
@@ -162,5 +163,36 @@ Public Class TabBetsTests
 
         Thread.Sleep(1000)
         Assert.Empty(betsOnStandIn(0))
+    End Sub
+
+    Private Shared Sub findLadders(ByVal parent As Control, ByVal found As List(Of LadderPanel))
+        For Each c As Control In parent.Controls
+            If TypeOf c Is LadderPanel Then found.Add(CType(c, LadderPanel)) Else findLadders(c, found)
+        Next
+    End Sub
+
+    ''' <summary>A left click on the row of price in column, as the grid's mouse handling raises it.</summary>
+    Private Shared Sub clickCell(ByVal ladder As myLadderGrid, ByVal column As String, ByVal price As Decimal)
+        Dim row As Integer = ladder.ladderData.Rows.IndexOf(ladder.ladderData.Select("price = " & price.ToString(Globalization.CultureInfo.InvariantCulture))(0))
+        Dim e As New DataGridViewCellMouseEventArgs(ladder.Columns(column).Index, row, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        GetType(myLadderGrid).GetMethod("OnCellMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ladder, {e})
+    End Sub
+
+    <Fact>
+    Public Sub a_click_on_a_ladders_back_column_places_a_back_bet_of_the_ladders_stake_at_that_price()
+        tab.switchInterfaceClicked(False)
+        Dim ladders As New List(Of LadderPanel)
+        findLadders(tab, ladders)
+        Dim alpha As LadderPanel = ladders.First(Function(l) l.lGrid.selecId = 101)
+        alpha.backStake = 7D
+
+        clickCell(alpha.lGrid, "backStake", 3.5D)
+
+        Dim bets() As MUBet = betsOnStandIn(1)
+        Assert.Single(bets)
+        Assert.Equal(101, bets(0).selectionId)
+        Assert.Equal(BetTypeEnum.B, bets(0).betType)
+        Assert.Equal(3.5, bets(0).price)
+        Assert.Equal(7.0, bets(0).size)
     End Sub
 End Class
