@@ -82,7 +82,10 @@ Partial Public Class betfairTabPage
                                 If (Me.BetsData.Rows(j).Item("MarketId") = Me.currentMarketId) And InStr(Me.BetsData.Rows(j).Item("Selection").ToString, "(NR)") = 0 Then
                                     fieldNum += 1
 
-                                    ' Indices 1 to fieldNum hold the bets and index 0 stays empty.
+                                    ' Indices 1 to fieldNum hold the bets and index 0 stays empty,
+                                    ' but reasons is filled 0-based at fieldNum - 1. After two
+                                    ' runners, marketIds has indices 0 to 2 with 1 and 2 filled,
+                                    ' while reasons(0) and reasons(1) are filled.
                                     ReDim Preserve marketIds(fieldNum)
                                     ReDim Preserve subMarkets(fieldNum)
                                     ReDim Preserve selectionsIds(fieldNum)
@@ -97,15 +100,15 @@ Partial Public Class betfairTabPage
                                     ReDim Preserve fillKillDelays(fieldNum)
                                     ReDim Preserve inPlays(fieldNum)
                                     If Not comFunction Then
-                                        reasons(fieldNum) = "Back field clicked"
+                                        reasons(fieldNum - 1) = "Back field clicked"
                                     Else
-                                        reasons(fieldNum) = "COM backField()"
+                                        reasons(fieldNum - 1) = "COM backField()"
                                     End If
-                                    If Me.cancelAfterMatchCheckBox.Checked Then reasons(fieldNum) += ", cancel after matched"
-                                    If (Me.fieldBetEnableTickOffset.Checked And Me.tickOffset.Value <> 0) Then reasons(fieldNum) += ", tick offset:" + Me.tickOffset.Value.ToString
-                                    If (Me.fieldBetEnableStopLoss.Checked And Me.stopLossOptionsPanel.stopLoss <> 0) Then reasons(fieldNum) += ", stop loss:" + Me.stopLossOptionsPanel.stopLoss.ToString
-                                    If (Me.fieldBetEnableStopLoss.Checked And Me.stopLossOptionsPanel.stopLoss = 0 And Me.stopLossOptionsPanel.stopLossOdds <> 0) Then reasons(fieldNum) += ", stop loss odds:" + Me.stopLossOptionsPanel.stopLossOdds.ToString
-                                    If (Me.fieldBetEnableFillOrKill.Checked And Me.fillKillCheckBox.Checked) Then reasons(fieldNum) += ", fill or kill:" + Me.fillKillDelay.Value.ToString() + " sec(s)"
+                                    If Me.cancelAfterMatchCheckBox.Checked Then reasons(fieldNum - 1) += ", cancel after matched"
+                                    If (Me.fieldBetEnableTickOffset.Checked And Me.tickOffset.Value <> 0) Then reasons(fieldNum - 1) += ", tick offset:" + Me.tickOffset.Value.ToString
+                                    If (Me.fieldBetEnableStopLoss.Checked And Me.stopLossOptionsPanel.stopLoss <> 0) Then reasons(fieldNum - 1) += ", stop loss:" + Me.stopLossOptionsPanel.stopLoss.ToString
+                                    If (Me.fieldBetEnableStopLoss.Checked And Me.stopLossOptionsPanel.stopLoss = 0 And Me.stopLossOptionsPanel.stopLossOdds <> 0) Then reasons(fieldNum - 1) += ", stop loss odds:" + Me.stopLossOptionsPanel.stopLossOdds.ToString
+                                    If (Me.fieldBetEnableFillOrKill.Checked And Me.fillKillCheckBox.Checked) Then reasons(fieldNum - 1) += ", fill or kill:" + Me.fillKillDelay.Value.ToString() + " sec(s)"
 
                                     marketIds(fieldNum) = Me.currentMarketId
                                     subMarkets(fieldNum) = Me.BetsData.Rows(j).Item("SubMarket")
@@ -171,7 +174,7 @@ Partial Public Class betfairTabPage
                                 ReDim Preserve stopLossOdds(fieldNum)
                                 ReDim Preserve fillKillDelays(fieldNum)
                                 ReDim Preserve inPlays(fieldNum)
-                                reasons(fieldNum) = "Back field clicked"
+                                reasons(fieldNum - 1) = "Back field clicked"
 
                                 marketIds(fieldNum) = Me.currentMarketId
                                 subMarkets(fieldNum) = Me.marketDetails.runners(i).handicap
@@ -327,9 +330,9 @@ Partial Public Class betfairTabPage
                         ' number as text. The second closing bet gives locations(1) = "2".
                         ReDim Preserve locations(fieldNum - 1)
                         If alt = False Then
-                            reasons(fieldNum) = "Close positions clicked"
+                            reasons(fieldNum - 1) = "Close positions clicked"
                         Else
-                            reasons(fieldNum) = "Alt close positions clicked"
+                            reasons(fieldNum - 1) = "Alt close positions clicked"
                         End If
                         marketIds(fieldNum) = Me.currentMarketId
                         subMarkets(fieldNum) = Me.BetsData.Rows(j).Item("SubMarket").ToString

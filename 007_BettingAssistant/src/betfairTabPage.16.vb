@@ -477,7 +477,8 @@ Partial Public Class betfairTabPage
     ''' the results; otherwise the results are returned (and passed to callBack when one is given).
     ''' betPlacedMessage goes to the last-action line unless silent; recordBets keeps the new bet
     ''' refs in recordedBetRefs. The results hold one slot per bet placed, with keys(k) for bet k.
-    ''' desc(i) is the bet's reason in the transaction log. Unless ignoreMaxLiability, bets whose
+    ''' desc(k) is the reason in the transaction log of the k-th bet placed, counted from 0 (with
+    ''' slot 0 empty, the bet of slot i has desc(i - 1)). Unless ignoreMaxLiability, bets whose
     ''' worst loss together passes the maximum liability are all refused, as a single bet is.
     ''' </summary>
     Public Function multiBet(ByVal desc() As String, ByVal market() As String, ByVal subMarket() As String, ByVal selec() As String, ByVal selecName() As String, ByVal betType() As String, ByVal betOdds() As String, ByVal betStake() As String,
@@ -615,7 +616,7 @@ Partial Public Class betfairTabPage
                     slots.Add(k)
                 Next
                 Dim resp As PlaceBetsResp = api.placeBets(bets.ToArray, False, 0, ausMarket, Me, 30000)
-                Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(k) arrayItem(req.desc, betSlots(k))).ToArray, CInt(api.responseTime))
+                Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(k) arrayItem(req.desc, k)).ToArray, CInt(api.responseTime))
                 res.errorCode = resp.errorCode
                 If Not IsNothing(resp.betResults) Then
                     For k = 0 To Math.Min(resp.betResults.Length, slots.Count) - 1
