@@ -475,8 +475,9 @@ Public Module Module1
     ''' The ladder price for odds that may lie between two prices. direction 0 takes the nearer
     ''' price (the higher one at the midpoint), 1 the price at or below and 2 the price at or
     ''' above; roundNearest takes the nearer price whatever the direction. Odds below 1.01 give 0
-    ''' when rounding down and 1.01 otherwise; odds above 1000 give 1000. Asian markets use ticks of
-    ''' 0.01, line markets their own ticks of lineInterval from lineMin to lineMax.
+    ''' when rounding down, stay as they are when rounding up (so that a check of the odds can
+    ''' refuse them) and give 1.01 to the nearer price; odds above 1000 give 1000. Asian markets
+    ''' use ticks of 0.01, line markets their own ticks of lineInterval from lineMin to lineMax.
     ''' </summary>
     Public Function getNearestOdds(ByVal odds As Decimal, ByVal direction As Integer, ByVal asianMarket As Boolean,
                                    Optional ByVal roundNearest As Boolean = False, Optional ByVal lineMarket As Boolean = False,
@@ -488,7 +489,7 @@ Public Module Module1
             If line > lineMax Then Return lineMax
             Return line
         End If
-        If odds < ladderMin Then Return If(direction = 1, 0D, ladderMin)
+        If odds < ladderMin Then Return If(direction = 1, 0D, If(direction = 2, odds, ladderMin))
         If odds >= ladderMax Then Return ladderMax
         If asianMarket Then Return roundToTick(odds, ladderMin, asianTick, direction)
 

@@ -4,7 +4,8 @@ Imports Xunit
 Public Class Module1Tests
 
     ' Direction 0 takes the nearer price (the higher one at a midpoint), 1 the price below, 2 the
-    ' price above; a price on the ladder is kept. Below 1.01 rounding down gives 0.
+    ' price above; a price on the ladder is kept. Below 1.01 rounding down gives 0 and rounding up
+    ' keeps the odds.
     <Theory>
     <InlineData(2.01, 0, 2.02)>
     <InlineData(2.01, 1, 2.0)>
@@ -13,7 +14,7 @@ Public Class Module1Tests
     <InlineData(99.0, 2, 100.0)>
     <InlineData(2.02, 1, 2.02)>
     <InlineData(1.0, 1, 0.0)>
-    <InlineData(1.0, 2, 1.01)>
+    <InlineData(1.0, 2, 1.0)>
     <InlineData(1005.0, 0, 1000.0)>
     Public Sub getNearestOdds_snaps_to_the_ladder(odds As Double, direction As Integer, expected As Double)
         Assert.Equal(CDec(expected), Module1.getNearestOdds(CDec(odds), direction, False))
