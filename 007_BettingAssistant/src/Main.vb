@@ -60,13 +60,25 @@ Partial Public Class Main
     Private Declare Function WindowFromPointNative Lib "user32.dll" Alias "WindowFromPoint" (ByVal pt As betfairTabPage.POINTSTRUC) As IntPtr
 
     ''' <summary>
-    ''' Where user32 lacks the entry point (Mono), the lookup fails as it does where no window lies
-    ''' at the point: IntPtr.Zero.
+    ''' Where user32 lacks the entry point (Mono), the control under the point is found among the
+    ''' program's own open windows, the one opened last first: the innermost visible control of
+    ''' the first window that holds the point, or IntPtr.Zero where none does.
     ''' </summary>
     Private Shared Function WindowFromPoint(ByVal pt As betfairTabPage.POINTSTRUC) As IntPtr
         Try
             Return WindowFromPointNative(pt)
         Catch ex As TypeLoadException
+            Dim p As New Point(pt.x, pt.y)
+            For i = Application.OpenForms.Count - 1 To 0 Step -1
+                Dim c As Control = Application.OpenForms(i)
+                If Not c.Visible OrElse Not c.RectangleToScreen(c.ClientRectangle).Contains(p) Then Continue For
+                Dim child As Control = c.GetChildAtPoint(c.PointToClient(p), GetChildAtPointSkip.Invisible)
+                Do Until IsNothing(child)
+                    c = child
+                    child = c.GetChildAtPoint(c.PointToClient(p), GetChildAtPointSkip.Invisible)
+                Loop
+                Return c.Handle
+            Next
             Return IntPtr.Zero
         End Try
     End Function
