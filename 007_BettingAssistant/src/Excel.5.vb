@@ -442,9 +442,11 @@ Partial Public Class Excel
                                                 betParams.trigBetDescription(betNo - 1) = "Excel trigger:" & w0 & ", Odds:" & betParams.trigOdds(betNo) & " Stake:" & betParams.trigStake(betNo) & " Tick offset:" & betParams.trigTickOffset(betNo) & " Fill or kill:" & betParams.trigFillKill(betNo)
                                                 logD("Excel bet triggered:" & w0 & ", Odds:" & betParams.trigOdds(betNo) & ", Stake:" & betParams.trigStake(betNo) & ", Selection:" & betParams.selecName(betNo))
                                             Else
-                                                ' Any rejected pair leaves the status blank, which
-                                                ' also means no trigger time is written below.
+                                                ' A pair rejected for its odds is named in the
+                                                ' status; any other rejected pair leaves it blank.
+                                                ' Either way no trigger time is written below.
                                                 wCellsT1(r + 1, 1) = ""
+                                                If newOdd < CDec(1.01) Or newOdd > CDec(1000) Then wCellsT1(r + 1, 1) = "ERROR_INVALID_ODDS"
                                             End If
                                         Next
                                     Else
@@ -519,6 +521,7 @@ Partial Public Class Excel
                                                 logD("Excel bet triggered:" & w0 & ", Odds:" & betParams.trigOdds(betNo) & ", Stake:" & betParams.trigStake(betNo) & ", Selection:" & betParams.selecName(betNo))
                                             Else
                                                 wCellsT1(r + 1, 1) = ""
+                                                If newOdd < CDec(1.01) Or newOdd > CDec(1000) Then wCellsT1(r + 1, 1) = "ERROR_INVALID_ODDS"
                                             End If
                                         Next
                                     Else
