@@ -1,0 +1,136 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Betting_Assistant
+Imports ExchangeStandIn
+Imports Xunit
+
+''' <summary>
+''' The reasons of a tab's bets in the transaction log, odds below the ladder in an Excel trigger
+''' and the letter hot keys over the grid, through a tab of the shared main window on a market of
+''' the exchange stand-in.
+''' </summary>
+<Collection("Main window")>
+Public Class ReasonsOddsKeysTests
+    Implements IDisposable
+
+    Private Const marketId As String = "1.170000001"
+    Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
+    Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
+    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly oldApiURL As String = exchAPI.apiURL
+    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly main As Main
+    Private ReadOnly tb As betfairTabPage
+
+    Public Sub New(ByVal fixture As MainWindowFixture)
+        main = fixture.main
+        AddHandler Application.ThreadException, AddressOf windowError
+        mainFormField.SetValue(Nothing, main)
+        exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
+        exchange.addRunner(marketId, 101, "Alpha")
+        exchange.addRunner(marketId, 102, "Bravo")
+        exchange.addOffer(marketId, 101, "BACK", 3.1, 50)
+        exchange.addOffer(marketId, 102, "BACK", 4.5, 50)
+        exchange.start()
+        exchAPI.whichProxy = exchAPI.Proxies.betfair
+        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
+        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
+        tb = New betfairTabPage(False, Nothing, 0, 0)
+        main.TabControl1.TabPages.Add(tb)
+        main.TabControl1.SelectedTab = tb
+        Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .isWinMarket = True}, "\Horse Racing\Newbury")
+        Assert.Equal("", tb.goMarket(node, False, False, False, Nothing))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        tb.closeMarket()
+        Application.DoEvents()
+        RemoveHandler Application.ThreadException, AddressOf windowError
+        mainFormField.SetValue(Nothing, previousMainForm)
+        exchange.stop()
+        exchAPI.apiURL = oldApiURL
+        exchAPI.accountURL = oldAccountURL
+    End Sub
+
+    ''' <summary>An error of a control's drawing is written out and does not end the window.</summary>
+    Private Sub windowError(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Console.WriteLine("Window error: " & e.Exception.Message)
+    End Sub
+
+    ''' <summary>The window's messages are handled until the condition holds, for 30 s at most.</summary>
+    Private Shared Sub waitFor(ByVal condition As Func(Of Boolean))
+        Dim deadline As Date = Now.AddSeconds(30)
+        Do Until condition()
+            Application.DoEvents()
+            Assert.True(Now < deadline)
+        Loop
+    End Sub
+
+    ' placeBets of the remoting interface backs both runners; each line of the log has the
+    ' reason of its own bet.
+    <Fact>
+    Public Sub each_bet_of_a_remoting_placebets_has_its_reason_in_the_transaction_log()
+        Dim log As ListBox = CType(main.transLogForm.Controls(0), ListBox)
+        Dim first As Integer = log.Items.Count
+        Dim refs() As String = New RemoteLibRemoting().placeBets({0, 1}, {"B", "B"}, {2.0, 2.0}, {2.0, 2.0}, "", main.TabControl1.TabPages.IndexOf(tb), True, {"a", "b"}, 0, Nothing)
+        waitFor(Function() log.Items.Count = first + 2)
+        For i As Integer = 0 To 1
+            Assert.Equal({refs(i), "COM server"}, CStr(log.Items(first + i)).Split(CChar(vbTab)).Skip(2).Take(2))
+        Next
+    End Sub
+
+    ' "BACK 0 5" typed into the first runner's trigger cells (Q5:S5) is refused with its reason in
+    ' the bet ref cell (T5), and no bet reaches the exchange.
+    <Fact>
+    Public Sub an_excel_trigger_with_odds_below_the_ladder_is_refused_on_the_sheet()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "ReasonsOddsKeysTests_" & Guid.NewGuid.ToString("N"))
+        Dim bookName As String = "Triggers_" & Guid.NewGuid.ToString("N") & ".xlsx"
+        Dim sheet As String = Path.Combine(folder, bookName & ".Sheet1.txt")
+        Directory.CreateDirectory(folder)
+        Try
+            File.WriteAllText(Path.Combine(folder, bookName), "Sheet1" & vbLf)
+            tb.connectExcel(New betfairTabPage.excelConnectionInfo With {.excelFileName = Path.Combine(folder, bookName), .excelWorkBook = bookName, .excelSheet = "Sheet1", .excelCell = "A1"})
+            tb.enableTriggeredBetting = True
+            For Each trigger As String In {"", "BACK" & vbTab & "0" & vbTab & "5"}
+                If trigger <> "" Then
+                    Dim rows() As String = File.ReadAllLines(sheet)
+                    rows(4) = String.Join(vbTab, rows(4).Split(CChar(vbTab)).Take(16)) & vbTab & trigger
+                    File.WriteAllLines(sheet, rows)
+                End If
+                tb.xl.excelUpdateComplete.Reset()
+                tb.requestRefresh()
+                waitFor(Function() tb.xl.excelUpdateComplete.WaitOne(20))
+            Next
+            Assert.Equal("ERROR_INVALID_ODDS", File.ReadAllLines(sheet)(4).Split(CChar(vbTab))(19))
+            Assert.Empty(If(New exchAPI().getCurrentBets("170000001", Nothing, Nothing, False, Nothing, 10000, ""), New MUBet() {}))
+        Finally
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ' With the grid's stake hot keys on, Q (its key message, as the window's message loop hands
+    ' it to the key filter) with the pointer over Bravo's row gives the grid's runners, Bravo
+    ' among them, the first preset back stake. The preset button stands in for the one that the
+    ' tab's header builds from the program's bitmaps, which the test runner lacks.
+    <Fact>
+    Public Sub a_stake_hot_key_over_a_grid_row_sets_the_grids_back_stake()
+        Dim settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
+        Dim saved As Boolean = settings.gridStakeHotKeysEnabled
+        settings.gridStakeHotKeysEnabled = True
+        Try
+            tb.stdPresetBackStake(0) = New MyButton With {.Name = "PresetBackStake0", .Text = "7"}
+            tb.refreshPricesObj.requestRefreshWait()
+            Application.DoEvents()
+            Dim grid As StandardGrid = tb.gridInterface.grid
+            Dim cell As Drawing.Rectangle = grid.GetCellDisplayRectangle(0, 1, False)
+            Cursor.Position = grid.PointToScreen(New Drawing.Point(cell.X + 5, cell.Y + 5))
+            Dim keys As IMessageFilter = CType(GetType(Main).GetField("_globalKeyEvents", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), IMessageFilter)
+            keys.PreFilterMessage(Message.Create(grid.Handle, &H100, New IntPtr(Windows.Forms.Keys.Q), IntPtr.Zero))
+            Assert.Equal("7", tb.BetsData.Rows(1)("Back Stake").ToString)
+        Finally
+            settings.gridStakeHotKeysEnabled = saved
+        End Try
+    End Sub
+End Class
