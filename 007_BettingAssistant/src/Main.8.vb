@@ -224,12 +224,18 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' The market tree stands at the left of the market area, marketTreeWidth wide, and moves
-    ''' with the window.
+    ''' The market tree stands over the place the selected tab keeps for it in its left panel
+    ''' (selectMarketBottomPanel1, above the quick pick list), and moves with the window and
+    ''' with that place.
     ''' </summary>
     Private Sub positionMarketTreeForm()
-        If IsNothing(selectMarketTreeFrm) OrElse selectMarketTreeFrm.IsDisposed Then Exit Sub
-        selectMarketTreeFrm.Bounds = New Rectangle(Panel1.PointToScreen(Point.Empty), New Size(My.Settings.marketTreeWidth, Panel1.Height))
+        If IsNothing(selectMarketTreeFrm) OrElse selectMarketTreeFrm.IsDisposed OrElse IsNothing(selectedTabPage) Then Exit Sub
+        Dim place As Panel = selectedTabPage.selectMarketBottomPanel1
+        selectMarketTreeFrm.Bounds = place.RectangleToScreen(place.ClientRectangle)
+    End Sub
+
+    Private Sub marketTreePlace_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        positionMarketTreeForm()
     End Sub
 
     ''' <summary>
@@ -261,10 +267,12 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' A new or closed tab: the refresh rates and the saved tab count follow.
+    ''' A new or closed tab: the refresh rates and the saved tab count follow, and the market tree
+    ''' follows the place a new tab keeps for it.
     ''' </summary>
     Private Sub TabControl1_ControlAdded(ByVal sender As Object, ByVal e As ControlEventArgs) Handles TabControl1.ControlAdded
         Try
+            If TypeOf e.Control Is betfairTabPage Then AddHandler CType(e.Control, betfairTabPage).selectMarketBottomPanel1.SizeChanged, AddressOf marketTreePlace_SizeChanged
             getFastestRefreshRate()
             setBettingOptionsBackColor()
         Catch ex As Exception
@@ -279,13 +287,15 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' The status bar shows the figures of the selected tab, and the menu its options.
+    ''' The status bar shows the figures of the selected tab, the menu its options, and the market
+    ''' tree stands in its place.
     ''' </summary>
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         Try
             Dim tb As betfairTabPage = selectedTabPage
             If IsNothing(tb) Then Exit Sub
             BetfairBalance.updateDisplay()
+            positionMarketTreeForm()
             tb.positionMarketTree()
             MenuItem41.Checked = (tb.betfairInterfaceType = 0)
             MenuItem42.Checked = (tb.betfairInterfaceType = 1)

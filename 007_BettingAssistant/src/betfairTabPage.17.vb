@@ -181,8 +181,9 @@ Partial Public Class betfairTabPage
     End Function
 
     ''' <summary>
-    ''' Lays the tab out: the options strip on top, the quick pick list on the left, and the
-    ''' prices area (header with the action buttons, grid panel, bets manager) filling the rest.
+    ''' Lays the tab out: the markets on the left (the market tree's place and the quick pick
+    ''' list), the options strip on top of the rest, and the prices area (header with the action
+    ''' buttons, grid panel, bets manager) filling what is left.
     ''' The header's contents are placed by createGridControls when a market opens.
     ''' </summary>
     Private Sub createControls()
@@ -221,12 +222,26 @@ Partial Public Class betfairTabPage
         gridSortOrder = New MyComboBox
         ladderRaceStatusLabel = New Label With {.AutoSize = True}
 
-        ' Quick pick list on the left
-        leftPanel = New CollapsibleGroupBox With {.Dock = DockStyle.Left, .Width = 220, .Text = "Markets"}
+        ' Markets on the left, the whole height of the tab: the market tree window stands over
+        ' selectMarketBottomPanel1, under the buttons of the top panel; the quick pick list lies
+        ' below it, past marketsSplitter
+        leftPanel = New CollapsibleGroupBox With {.Dock = DockStyle.Left, .Width = My.Settings.marketTreeWidth, .Text = "Markets"}
+        selectMarketTopPanel = New Panel With {.Dock = DockStyle.Top, .Height = 26}
+        marketsRefreshButton = New MyButton With {.Dock = DockStyle.Left, .Width = 70, .Text = "Refresh"}
+        marketSearchButton = New MyButton With {.Dock = DockStyle.Left, .Width = 70, .Text = "Search"}
+        selectMarketClose = New Label With {.Dock = DockStyle.Right, .Width = 20, .Text = "X", .TextAlign = ContentAlignment.MiddleCenter}
+        selectMarketTopPanel.Controls.AddRange({selectMarketClose, marketSearchButton, marketsRefreshButton})
+        selectMarketBottomPanel = New Panel With {.Dock = DockStyle.Fill}
+        selectMarketBottomPanel1 = New Panel With {.Dock = DockStyle.Top}
+        marketsSplitter = New Splitter With {.Dock = DockStyle.Top}
+        selectMarketBottomPanel2 = New Panel With {.Dock = DockStyle.Fill}
         quickPickPanel = New MyGroupBox With {.Dock = DockStyle.Fill, .Text = "Quick Pick (0)"}
         quickPickList = New MyListBox(Me) With {.Dock = DockStyle.Fill}
         quickPickPanel.Controls.Add(quickPickList)
-        leftPanel.Controls.Add(quickPickPanel)
+        selectMarketBottomPanel2.Controls.Add(quickPickPanel)
+        selectMarketBottomPanel.Controls.AddRange({selectMarketBottomPanel2, marketsSplitter, selectMarketBottomPanel1})
+        leftPanel.Controls.AddRange({selectMarketBottomPanel, selectMarketTopPanel})
+        AddHandler selectMarketBottomPanel.Resize, Sub() selectMarketBottomPanel1.Height = selectMarketBottomPanel.Height \ 2
         quickPickSplitter = New Splitter With {.Dock = DockStyle.Left}
 
         ' Options on top
@@ -236,9 +251,9 @@ Partial Public Class betfairTabPage
         createOptionControls()
 
         Controls.Add(mainFillPanel)
+        Controls.Add(mainTopPanel)
         Controls.Add(quickPickSplitter)
         Controls.Add(leftPanel)
-        Controls.Add(mainTopPanel)
         ResumeLayout(False)
     End Sub
 
