@@ -227,7 +227,7 @@ Partial Public Class betfairTabPage
         ' below it, past marketsSplitter
         leftPanel = New CollapsibleGroupBox With {.Dock = DockStyle.Left, .Width = My.Settings.marketTreeWidth, .Text = "Markets"}
         selectMarketTopPanel = New Panel With {.Dock = DockStyle.Top, .Height = 26}
-        marketsRefreshButton = New MyButton With {.Dock = DockStyle.Left, .Width = 70, .Text = "Refresh"}
+        marketsRefreshButton = New MyButton With {.Dock = DockStyle.Left, .Width = 90, .Text = "Refresh tree"}
         marketSearchButton = New MyButton With {.Dock = DockStyle.Left, .Width = 70, .Text = "Search"}
         selectMarketClose = New Label With {.Dock = DockStyle.Right, .Width = 20, .Text = "X", .TextAlign = ContentAlignment.MiddleCenter}
         selectMarketTopPanel.Controls.AddRange({selectMarketClose, marketSearchButton, marketsRefreshButton})
