@@ -409,6 +409,7 @@ processHotkey:
 
                 recordScreenCommand(0) = ""
 
+                findRaldadorRecordProcess()
                 ' A Nothing recorder process is treated as the recorder not being installed.
                 If Not IsNothing(raldadorRecordProcess) Then
 

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports RaldadorRecordIRemote
 
 Partial Public Class Main
 
@@ -152,30 +153,62 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Hands a recording command to the screen recorder through its command file, beside the
-    ''' logs: one line "file|screen|x|y|width|height" for each window to record (the second only
-    ''' when file2 is given) and the length limit, or STOP when file1 is empty. False when the
-    ''' recorder is not running or the file cannot be written.
+    ''' The screen recorder's remoting object, found with its process by findRaldadorRecordProcess.
+    ''' </summary>
+    Private raldadorRecord As IRaldadorRecord
+
+    ''' <summary>
+    ''' Finds the running screen recorder on its IPC channel and its process; both stay Nothing
+    ''' when it does not answer.
+    ''' </summary>
+    Private Sub findRaldadorRecordProcess()
+        Try
+            raldadorRecord = CType(Activator.GetObject(GetType(IRaldadorRecord), "ipc://raldador_record_server/RaldadorRecord"), IRaldadorRecord)
+            raldadorRecordProcess = Process.GetProcessById(raldadorRecord.processId)
+        Catch ex As Exception
+            raldadorRecord = Nothing
+            raldadorRecordProcess = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Hands a recording command to the screen recorder: a recording of the window at x1, y1
+    ''' (width1 by height1) on screen1 into file1, and of the second window into file2 when it is
+    ''' given, for at most limit minutes; a stop when file1 is empty. While a recording runs,
+    ''' raldadorRecordTimer watches the recorder. False when the recorder is not running or does
+    ''' not take the command.
     ''' </summary>
     Private Function startScreenRecording(ByVal file1 As String, ByVal file2 As String, ByVal x1 As Integer, ByVal y1 As Integer, ByVal width1 As Integer, ByVal height1 As Integer,
                                           ByVal x2 As Integer, ByVal y2 As Integer, ByVal width2 As Integer, ByVal height2 As Integer, ByVal limit As Integer, ByVal screen1 As String, ByVal screen2 As String) As Boolean
         Try
             If IsNothing(raldadorRecordProcess) OrElse raldadorRecordProcess.HasExited Then Return False
-            Dim lines As New List(Of String)
-            If file1 = "" Then
-                lines.Add("STOP")
-            Else
-                lines.Add(String.Join("|", file1, screen1, x1, y1, width1, height1))
-                If file2 <> "" Then lines.Add(String.Join("|", file2, screen2, x2, y2, width2, height2))
-                lines.Add("LIMIT|" & limit.ToString)
-            End If
-            File.WriteAllLines(Module1.logPath & "\RecordCommand.txt", lines)
-            logDiagnostic(Nothing, "Screen recording command: " & String.Join(";", lines), Nothing)
+            raldadorRecordTimer.Stop()
+            logDiagnostic(Nothing, "Screen recording command: " & If(file1 = "", "stop", String.Join("|", file1, screen1, x1, y1, width1, height1, file2, limit)), Nothing)
+            If file1 = "" Then Return raldadorRecord.stopRecording()
+            If Not raldadorRecord.startRecording(file1, screen1, x1, y1, width1, height1, file2, screen2, x2, y2, width2, height2, limit) Then Return False
+            raldadorRecordTimer.Interval = 1000
+            raldadorRecordTimer.Start()
             Return True
         Catch ex As Exception
             logDiagnostic(Nothing, "Error sending screen recording command:" & ex.ToString, Nothing)
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Once the recorder has ended the recording by itself (at its length limit) or has closed,
+    ''' the record key starts a new recording again.
+    ''' </summary>
+    Private Sub raldadorRecordTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles raldadorRecordTimer.Tick
+        Dim stillRecording As Boolean
+        Try
+            stillRecording = Not raldadorRecordProcess.HasExited AndAlso raldadorRecord.recording
+        Catch ex As Exception
+        End Try
+        If stillRecording Then Exit Sub
+        raldadorRecordTimer.Stop()
+        screenRecordingActive = False
+        logDiagnostic(Nothing, "Screen recording ended by the recorder.", Nothing)
+    End Sub
 
 End Class
