@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Threading
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -17,7 +16,7 @@ Public Class ProgramBehindTheCheck
     Public Const marketId As Integer = 170000001
     Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
     Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
-    Public ReadOnly exchange As New StandInExchange(1000)
+    Public ReadOnly exchange As New ExchangeFixture
     Public ReadOnly port As String = CStr(20000 + Process.GetCurrentProcess.Id Mod 10000)
     Public main As Main
 
@@ -30,11 +29,6 @@ Public Class ProgramBehindTheCheck
         exchange.addOffer("1." & marketId, 101, "LAY", 3.2, 30)
         exchange.addOffer("1." & marketId, 102, "BACK", 4.5, 40)
         exchange.addOffer("1." & marketId, 102, "LAY", 4.7, 25)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         Betting_Assistant.My.MySettings.Default.comPort = port
         Betting_Assistant.My.MySettings.Default("streamServiceAddress") = exchange.streamAddress
 
@@ -62,7 +56,7 @@ Public Class ProgramBehindTheCheck
         GetType(Main).GetField("closeSilently", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, True)
         main.Invoke(Sub() main.Close())
         mainFormField.SetValue(Nothing, previousMainForm)
-        exchange.stop()
+        exchange.Dispose()
     End Sub
 
     Private Sub startBehindTheCheck()

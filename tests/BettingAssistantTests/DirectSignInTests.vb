@@ -1,5 +1,4 @@
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -10,23 +9,17 @@ Imports Xunit
 Public Class DirectSignInTests
     Implements IDisposable
 
-    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly oldLoginURL As String = exchAPI.loginURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
-    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
 
     Public Sub New()
-        exchange.start()
         exchAPI.loginURL = exchange.baseAddress & "api/login"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
         exchAPI.exchSessionToken = ""
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        exchange.stop()
+        exchange.Dispose()
         exchAPI.loginURL = oldLoginURL
-        exchAPI.accountURL = oldAccountURL
-        exchAPI.exchSessionToken = oldToken
     End Sub
 
     <Fact>

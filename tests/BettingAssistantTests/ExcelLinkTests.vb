@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Windows.Forms
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -14,10 +13,7 @@ Public Class ExcelLinkTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
-    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ExcelLinkTests_" & Guid.NewGuid.ToString("N"))
     ' Each test its own workbook name: the running spreadsheet application keeps the workbooks
     ' that earlier tests opened, and the link finds its workbook by name.
@@ -34,11 +30,6 @@ Public Class ExcelLinkTests
         exchange.addOffer(marketId, 101, "BACK", 3.1, 5)
         exchange.addOffer(marketId, 101, "LAY", 3.2, 30)
         exchange.addOffer(marketId, 102, "BACK", 4.5, 40)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         Directory.CreateDirectory(folder)
         File.WriteAllText(book, "Sheet1" & vbLf)
         AddHandler Application.ThreadException, AddressOf windowError
@@ -51,10 +42,7 @@ Public Class ExcelLinkTests
             Application.DoEvents()
         End If
         RemoveHandler Application.ThreadException, AddressOf windowError
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
-        exchAPI.exchSessionToken = oldToken
+        exchange.Dispose()
         Directory.Delete(folder, True)
     End Sub
 

@@ -1,5 +1,4 @@
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -10,10 +9,7 @@ Public Class ExchangeStandInTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
-    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
+    Private ReadOnly exchange As New ExchangeFixture
 
     Public Sub New()
         exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
@@ -22,18 +18,10 @@ Public Class ExchangeStandInTests
         exchange.addOffer(marketId, 101, "BACK", 3.1, 5)
         exchange.addOffer(marketId, 101, "BACK", 3.0, 20)
         exchange.addOffer(marketId, 101, "LAY", 3.2, 30)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
-        exchAPI.exchSessionToken = oldToken
+        exchange.Dispose()
     End Sub
 
     Private Shared Function backBet(ByVal price As Double, ByVal size As Double) As PlaceExchBets

@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Threading
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -13,10 +12,8 @@ Public Class ExchangeStreamTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
     Private ReadOnly oldAddress As String = settings.streamServiceAddress
     Private ReadOnly oldStream As PricesStream = exchAPI.bfStream
     Private ReadOnly oldOrderStream As BetfairOrderStream = exchAPI.bfOrderStream
@@ -29,11 +26,6 @@ Public Class ExchangeStreamTests
         exchange.addOffer(marketId, 101, "BACK", 3.1, 5)
         exchange.addOffer(marketId, 101, "BACK", 3.0, 20)
         exchange.addOffer(marketId, 101, "LAY", 3.2, 30)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         settings("streamServiceAddress") = exchange.streamAddress
         settings.streamPrices = True
         settings.streamOrders = True
@@ -44,9 +36,7 @@ Public Class ExchangeStreamTests
         If Not IsNothing(exchAPI.bfOrderStream) Then exchAPI.bfOrderStream.stop()
         exchAPI.bfStream = oldStream
         exchAPI.bfOrderStream = oldOrderStream
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
+        exchange.Dispose()
         settings("streamServiceAddress") = oldAddress
     End Sub
 

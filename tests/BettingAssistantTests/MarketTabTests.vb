@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -12,9 +11,7 @@ Public Class MarketTabTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly main As Main
     Private ReadOnly tb As betfairTabPage
 
@@ -30,11 +27,6 @@ Public Class MarketTabTests
         exchange.addOffer(marketId, 102, "BACK", 4.5, 40)
         exchange.addOffer(marketId, 102, "LAY", 4.7, 25)
         exchange.addOffer(marketId, 103, "LAY", 6.4, 8)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         tb = New betfairTabPage(False, Nothing, 0, 0)
         main.TabControl1.TabPages.Add(tb)
     End Sub
@@ -43,9 +35,7 @@ Public Class MarketTabTests
         ' The tab stays undisposed, so its refresh is turned off: later tests pump its timer.
         stopRefresh(tb)
         main.TabControl1.TabPages.Remove(tb)
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
+        exchange.Dispose()
     End Sub
 
     Private Sub openMarket()

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -15,13 +14,10 @@ Public Class MaxLiabilityTests
     Implements IDisposable
 
     Private Const marketId As String = "170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "settings-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly savedFolder As String = PortableSettingsProvider.settingsFolder
     Private ReadOnly settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
-    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
     Private ReadOnly tab As betfairTabPage
 
     Public Sub New(ByVal fixture As MainWindowFixture)
@@ -34,11 +30,6 @@ Public Class MaxLiabilityTests
         exchange.addRunner("1." & marketId, 102, "Bravo")
         exchange.addOffer("1." & marketId, 101, "LAY", 5, 100)
         exchange.addOffer("1." & marketId, 102, "LAY", 5, 100)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
 
         tab = New betfairTabPage(False, Nothing, 0, 0)
         tab.currentMarketId = marketId
@@ -59,14 +50,11 @@ Public Class MaxLiabilityTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         tab.Dispose()
-        exchange.stop()
+        exchange.Dispose()
         settings.Reload()
         PortableSettingsProvider.settingsFolder = savedFolder
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Module1.maximumLiability = 0
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
-        exchAPI.exchSessionToken = oldToken
     End Sub
 
     Private Function exposure() As Double

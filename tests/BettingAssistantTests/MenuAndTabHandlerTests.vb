@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -13,9 +12,7 @@ Public Class MenuAndTabHandlerTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly main As Main
 
     Public Sub New(ByVal fixture As MainWindowFixture)
@@ -27,17 +24,10 @@ Public Class MenuAndTabHandlerTests
         exchange.addOffer(marketId, 101, "BACK", 3.1, 50)
         exchange.addOffer(marketId, 102, "BACK", 4.5, 50)
         exchange.addOffer(marketId, 103, "BACK", 6.0, 50)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
+        exchange.Dispose()
     End Sub
 
     ''' <summary>

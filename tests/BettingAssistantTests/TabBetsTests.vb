@@ -2,7 +2,6 @@ Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -15,9 +14,7 @@ Public Class TabBetsTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly exchange As New ExchangeFixture
     Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
     Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
     Private ReadOnly main As Main
@@ -31,11 +28,6 @@ Public Class TabBetsTests
         exchange.addOffer(marketId, 101, "LAY", 3.2, 100)
         exchange.addOffer(marketId, 102, "BACK", 2.0, 100)
         exchange.addOffer(marketId, 102, "LAY", 2.1, 100)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         main = New Main
         RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load", False), EventHandler)
         main.MyScale = GetScaleFactorFor1080p()
@@ -51,9 +43,7 @@ Public Class TabBetsTests
         tab.refreshBetsObj.dispose()
         main.Dispose()
         mainFormField.SetValue(Nothing, previousMainForm)
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
+        exchange.Dispose()
     End Sub
 
     ''' <summary>The prices the tab's table shows for a runner, as the price refresh writes them.</summary>

@@ -1,0 +1,35 @@
+Imports Betting_Assistant
+Imports ExchangeStandIn
+
+''' <summary>
+''' The exchange stand-in of a test, started on a free loopback port with a starting balance of
+''' 1000, and the program's exchange layer pointed at it: exchAPI's base addresses and a session
+''' token that the stand-in issued. Disposing it stops the stand-in and gives exchAPI its
+''' addresses and token back. A test class holds one as a field, seeds its markets on it, and
+''' disposes it in its own Dispose.
+''' </summary>
+Public Class ExchangeFixture
+    Inherits StandInExchange
+    Implements IDisposable
+
+    Private ReadOnly oldApiURL As String = exchAPI.apiURL
+    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
+
+    Public Sub New()
+        MyBase.New(1000)
+        start()
+        exchAPI.whichProxy = exchAPI.Proxies.betfair
+        exchAPI.apiURL = baseAddress & "exchange/betting/rest/v1.0/"
+        exchAPI.accountURL = baseAddress & "exchange/account/rest/v1.0/"
+        exchAPI.exchSessionToken = newSession("tester")
+    End Sub
+
+    Public Shadows Sub Dispose() Implements IDisposable.Dispose
+        [stop]()
+        exchAPI.apiURL = oldApiURL
+        exchAPI.accountURL = oldAccountURL
+        exchAPI.exchSessionToken = oldToken
+    End Sub
+
+End Class
