@@ -222,26 +222,23 @@ Partial Public Class betfairTabPage
         gridSortOrder = New MyComboBox
         ladderRaceStatusLabel = New Label With {.AutoSize = True}
 
-        ' Markets on the left, the whole height of the tab: the market tree window stands over
-        ' selectMarketBottomPanel1, under the buttons of the top panel; the quick pick list lies
-        ' below it, past marketsSplitter
+        ' Markets on the left, the whole height of the tab: under the buttons of its top panel the
+        ' market tree window stands over selectMarketBottomPanel1, and the quick pick list fills
+        ' the rest, past marketsSplitter
         leftPanel = New CollapsibleGroupBox With {.Dock = DockStyle.Left, .Width = My.Settings.marketTreeWidth, .Text = "Markets"}
+        quickPickPanel = New MyGroupBox With {.Dock = DockStyle.Fill, .Text = "Quick Pick (0)"}
+        quickPickList = New MyListBox(Me) With {.Dock = DockStyle.Fill}
+        quickPickPanel.Controls.Add(quickPickList)
+        leftPanel.Controls.Add(quickPickPanel)
         selectMarketTopPanel = New Panel With {.Dock = DockStyle.Top, .Height = 26}
         marketsRefreshButton = New MyButton With {.Dock = DockStyle.Left, .Width = 90, .Text = "Refresh tree"}
         marketSearchButton = New MyButton With {.Dock = DockStyle.Left, .Width = 70, .Text = "Search"}
         selectMarketClose = New Label With {.Dock = DockStyle.Right, .Width = 20, .Text = "X", .TextAlign = ContentAlignment.MiddleCenter}
         selectMarketTopPanel.Controls.AddRange({selectMarketClose, marketSearchButton, marketsRefreshButton})
-        selectMarketBottomPanel = New Panel With {.Dock = DockStyle.Fill}
         selectMarketBottomPanel1 = New Panel With {.Dock = DockStyle.Top}
         marketsSplitter = New Splitter With {.Dock = DockStyle.Top}
-        selectMarketBottomPanel2 = New Panel With {.Dock = DockStyle.Fill}
-        quickPickPanel = New MyGroupBox With {.Dock = DockStyle.Fill, .Text = "Quick Pick (0)"}
-        quickPickList = New MyListBox(Me) With {.Dock = DockStyle.Fill}
-        quickPickPanel.Controls.Add(quickPickList)
-        selectMarketBottomPanel2.Controls.Add(quickPickPanel)
-        selectMarketBottomPanel.Controls.AddRange({selectMarketBottomPanel2, marketsSplitter, selectMarketBottomPanel1})
-        leftPanel.Controls.AddRange({selectMarketBottomPanel, selectMarketTopPanel})
-        AddHandler selectMarketBottomPanel.Resize, Sub() selectMarketBottomPanel1.Height = selectMarketBottomPanel.Height \ 2
+        leftPanel.Controls.AddRange({marketsSplitter, selectMarketBottomPanel1, selectMarketTopPanel})
+        AddHandler leftPanel.Resize, Sub() selectMarketBottomPanel1.Height = (leftPanel.DisplayRectangle.Height - selectMarketTopPanel.Height) \ 2
         quickPickSplitter = New Splitter With {.Dock = DockStyle.Left}
 
         ' Options on top
