@@ -18,4 +18,16 @@ Public Class MarketsTabControl
             Refresh()
         End If
     End Sub
+
+    ''' <summary>
+    ''' The main form draws no tabs of its own (its DrawMode is OwnerDrawFixed): each tab shows its
+    ''' page's caption, the selected one in bold.
+    ''' </summary>
+    Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
+        MyBase.OnDrawItem(e)
+        If e.Index < 0 OrElse e.Index >= TabCount Then Return
+        Using f As New Font(Font, If(e.Index = SelectedIndex, FontStyle.Bold, FontStyle.Regular))
+            TextRenderer.DrawText(e.Graphics, TabPages(e.Index).Text, f, e.Bounds, ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.EndEllipsis)
+        End Using
+    End Sub
 End Class
