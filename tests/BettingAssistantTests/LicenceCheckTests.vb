@@ -68,9 +68,9 @@ Public Class LicenceCheckTests
 
     ''' <summary>
     ''' Runs the program's Main window on a UI thread of its own, as the program's MainForm, signs
-    ''' in on the Direct Login tab with the given settings profile (as the sign-in window offers
-    ''' the profiles that have a settings file), and answers the subscription form with its OK
-    ''' button. True when the window closed within 30 seconds; subscriptionShown tells whether the
+    ''' in on the Direct Login tab with the given settings profile chosen, and answers the
+    ''' subscription form with its OK button. The sign-in window lists the profiles once its
+    ''' browser core has started, which these machines lack, so the profile is added to its list. True when the window closed within 30 seconds; subscriptionShown tells whether the
     ''' subscription form came up.
     ''' </summary>
     Private Function startProgram(ByVal profile As String, ByRef subscriptionShown As Boolean) As Boolean
@@ -110,7 +110,7 @@ Public Class LicenceCheckTests
     End Function
 
     ' The licence service knows no one: the user is not registered and has no subscription, the
-    ' subscription form says so, and the program closes.
+    ' subscription form comes up, and the program closes.
     <Fact>
     Public Sub an_unregistered_user_sees_the_subscription_form_and_the_program_closes()
         Dim subscriptionShown As Boolean
