@@ -127,6 +127,9 @@ Partial Public Class MyTreeView
                 If group = "" Then group = "Other"
 
                 Dim sportNode As eventTreeNode = childNode(mainNode, nodesByPath, CInt(Val(mkt("eventType").Value(Of String)("id"))), exchangeId, sport, "")
+                ' A group without a competition (a country, or Other) is numbered below 0 in the
+                ' order the groups are made, so that getEvents finds each one by its own id.
+                If groupId = 0 Then groupId = -(nodesByPath.Count + 1)
                 Dim groupNode As eventTreeNode = childNode(sportNode, nodesByPath, groupId, exchangeId, group, "\" & sport)
                 Dim eventNode As eventTreeNode = childNode(groupNode, nodesByPath, CInt(Val(ev.Value(Of String)("id"))), exchangeId, ev.Value(Of String)("name"), "\" & sport & "\" & group)
 
@@ -187,8 +190,10 @@ Partial Public Class MyTreeView
     End Function
 
     ''' <summary>
-    ''' The children of an event (or sport) node as "name|id", as getSports gives the sports;
-    ''' Nothing when the node is unknown or has none.
+    ''' The children of a sport, group or event node, each as seven "|" fields: "M" for a market
+    ''' else "E", name, id, start time (a market's own, else the first of the markets below it),
+    ''' exchange id, and the market's turn in play and starting price flags, which the tree does
+    ''' not hold (""). Nothing when the node is unknown or has none.
     ''' </summary>
     Public Function getEvents(ByVal eventId As Double) As String()
         If IsNothing(mainNode) Then Return Nothing
@@ -197,9 +202,18 @@ Partial Public Class MyTreeView
         Dim events(parent.Nodes.Count - 1) As String
         For i = 0 To parent.Nodes.Count - 1
             Dim nde As eventTreeNode = parent.Nodes(i)
-            events(i) = nde.bfEvent.eventName & "|" & nde.bfEvent.eventId
+            events(i) = String.Join("|", If(nde.bfEvent.startTime.HasValue, "M", "E"), nde.bfEvent.eventName, nde.bfEvent.eventId, Format(firstStart(nde), "s"), nde.bfEvent.exchangeId, "", "")
         Next
         Return events
+    End Function
+
+    Private Function firstStart(ByVal nde As eventTreeNode) As Date
+        If nde.bfEvent.startTime.HasValue Then Return nde.bfEvent.startTime.Value
+        Dim times As New List(Of Date)
+        For Each child As eventTreeNode In nde.Nodes
+            times.Add(firstStart(child))
+        Next
+        Return If(times.Count > 0, times.Min, Date.MinValue)
     End Function
 
     ''' <summary>
