@@ -275,8 +275,9 @@ Public Class PipeRequestClient
     End Sub
 
     ''' <summary>
-    ''' Always returns a Hashtable. A missing reply, a reply with no "result", or a "***TIMEOUT***"
-    ''' result all become result = "UNKNOWN_ERROR".
+    ''' Always returns a Hashtable. A missing reply or a "***TIMEOUT***" result becomes result =
+    ''' "UNKNOWN_ERROR"; a reply with no "result" (the account funds, a bet update, a runner's
+    ''' details) is returned as the server sent it, for its reader to read its own fields.
     ''' </summary>
     Public Function callAPIFunction(ByVal functionName As String, ByVal ParamArray args() As Object) As Collections.Hashtable
         Dim fr As New FunctionRequest
@@ -302,9 +303,6 @@ Public Class PipeRequestClient
 
         If resp Is Nothing Then
             BetfairAPI.logDiagnostic($"API call for function {functionName} failed. The response is an empty string.", thisInstance, Nothing)
-            Return errHash
-        ElseIf resp.ContainsKey("result") = False Then
-            BetfairAPI.logDiagnostic($"API call for function {functionName} failed. It does not contain a result.", thisInstance, Nothing)
             Return errHash
         ElseIf TypeOf resp.Item("result") Is String Then
             If resp.Item("result") = "***TIMEOUT***" Then

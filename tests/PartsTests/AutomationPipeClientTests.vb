@@ -22,12 +22,12 @@ Public Class AutomationPipeClientTests
     End Sub
 
     <Fact>
-    Public Sub PipeRequestClientGivesUnknownErrorForReplyWithoutResult()
+    Public Sub PipeRequestClientReturnsReplyWithoutResultAsSent()
         Using server As New PipeTestServer("raldador_api_server_8000", Function(line) "{""balance"":10.5}")
             Dim client As New BA_COM_Betfair.PipeRequestClient(1)
             Dim reply = client.callAPIFunction("getBalance")
 
-            Assert.Equal("UNKNOWN_ERROR", reply("result"))
+            Assert.Equal(10.5, reply("balance"))
         End Using
     End Sub
 
