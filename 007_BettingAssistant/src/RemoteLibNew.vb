@@ -192,7 +192,9 @@ Public Class RemoteLibNew
     ''' <summary>
     ''' selectionNumbers are the rows of the tab's grid and back_lay holds "B" or "L" per bet. The
     ''' older server takes one fill-or-kill delay for all bets, the first one here; the custom
-    ''' column and bet category of each bet have no place in it.
+    ''' column and bet category of each bet have no place in it. Without waiting the bets are
+    ''' placed by an older server of the call's own, whose betPlaced listener sends each bet's
+    ''' result to the client that placed it as the betsPlaced event.
     ''' </summary>
     Public Function placeBets(ByVal selectionNumbers() As Integer, ByVal back_lay() As String, ByVal prices() As Double, ByVal sizes() As Double, ByVal ip As String, ByVal tabIndex As Integer, ByVal waitForResult As Boolean,
                               ByVal tokens() As String, ByVal fillKillDelays() As Double, ByVal keepBetTypes() As Integer, ByVal useCustomCols() As Integer, ByVal betCategories() As Integer, ByVal thisInstance As Integer) As String()
@@ -200,8 +202,30 @@ Public Class RemoteLibNew
         If Not IsNothing(fillKillDelays) AndAlso fillKillDelays.Length > 0 Then fillKillDelay = fillKillDelays(0)
         Dim kBt() As Byte = Nothing
         If Not IsNothing(keepBetTypes) Then kBt = (From k In keepBetTypes Select CByte(k)).ToArray
-        Return server.placeBets(selectionNumbers, back_lay, prices, sizes, ip, tabIndex, waitForResult, tokens, fillKillDelay, kBt)
+        Dim placer As RemoteLibRemoting = server
+        If Not waitForResult Then placer = New RemoteLibRemoting With {
+            .betPlacedCallBack = Sub(betId, selecId, avgPriceMatched, sizeMatched, resultCode, token, tIndex) sendBetPlaced(betId, selecId, avgPriceMatched, sizeMatched, resultCode, token, tIndex, fillKillDelay, thisInstance)}
+        Return placer.placeBets(selectionNumbers, back_lay, prices, sizes, ip, tabIndex, waitForResult, tokens, fillKillDelay, kBt)
     End Function
+
+    ''' <summary>
+    ''' The betsPlaced event of one bet: its result, runner name and, for a bet the exchange placed,
+    ''' its market, side, price, stake, persistence, category and placed date as the exchange holds
+    ''' them.
+    ''' </summary>
+    Private Sub sendBetPlaced(ByVal betId As Long, ByVal selecId As Integer, ByVal avgPriceMatched As Double, ByVal sizeMatched As Double, ByVal resultCode As String, ByVal token As String, ByVal tabIndex As Integer,
+                              ByVal fillKillDelay As Double, ByVal thisInstance As Integer)
+        Dim evnt As New Dictionary(Of String, Object) From {{"eventName", "betsPlaced"}, {"betId", CStr(betId)}, {"selecId", selecId}, {"selecName", tab(tabIndex).runnerName(selecId)},
+            {"avgPriceMatched", avgPriceMatched}, {"sizeMatched", sizeMatched}, {"resultCode", resultCode}, {"token", token}, {"tabIndex", tabIndex}, {"fillKillDelay", fillKillDelay}, {"thisInstance", thisInstance}}
+        Dim gbr As GetBetResp = If(betId = 0, Nothing, exchAPI.getBets({CStr(betId)}, False)(0))
+        If Not IsNothing(gbr) AndAlso gbr.errorCode = GetBetErrorEnum.OK Then
+            With gbr.bet
+                evnt("marketId") = .marketId : evnt("betType") = .betType.ToString : evnt("price") = .price : evnt("size") = .requestedSize
+                evnt("betPersistenceType") = .betPersistenceType.ToString : evnt("betCategoryType") = .betCategoryType.ToString : evnt("placedDate") = .placedDate
+            End With
+        End If
+        APIRemoteLib.raiseComEvent(objectToJson(evnt))
+    End Sub
 
     Public Function cancelAllBets(ByVal tabIndex As Integer) As String
         Return okWhenEmpty(server.cancelAllBets("", tabIndex))
