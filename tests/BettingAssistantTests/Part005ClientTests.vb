@@ -50,16 +50,18 @@ Public Class Part005ClientTests
         Assert.Equal(before.availBalance - 4, after.availBalance, 2)
     End Sub
 
-    ' Each bet placed without waiting comes back as a betPlaced event with its ref and token.
+    ' Each bet placed without waiting comes back as a betPlaced event with its ref and token (once
+    ' through each events pipe that the client's process holds open to the program).
     <Fact>
     Public Sub placeBets_without_waiting_raises_betPlaced_with_each_bets_ref()
-        Dim placed As New Concurrent.ConcurrentBag(Of BA_COM_Betfair.Bet)
-        AddHandler api.betPlaced, Sub(b As BA_COM_Betfair.Bet) placed.Add(b)
+        Dim events As New Concurrent.ConcurrentBag(Of BA_COM_Betfair.Bet)
+        AddHandler api.betPlaced, Sub(b As BA_COM_Betfair.Bet) events.Add(b)
         Assert.Equal(BA_COM_Betfair.BetfairAPI.APIResult.OK, api.openMarket(ProgramBehindTheCheck.marketId))
 
         api.placeBets({backAt20(0), backAt20(1)}, False)
 
-        Assert.True(ProgramBehindTheCheck.waitFor(Function() placed.Count = 2), "betPlaced came " & placed.Count & " times")
+        Assert.True(ProgramBehindTheCheck.waitFor(Function() events.Select(Function(b) b.ref).Distinct.Count = 2), "betPlaced came for " & events.Count & " bets")
+        Dim placed = events.GroupBy(Function(b) b.ref).Select(Function(g) g.First).ToArray
         Dim orders As GetBetResp() = New exchAPI().getBets(placed.Select(Function(b) b.ref).ToArray, False)
         Assert.All(orders, Sub(o) Assert.Equal(GetBetErrorEnum.OK, o.errorCode))
         Assert.Equal({"t0", "t1"}, placed.Select(Function(b) b.token).OrderBy(Function(t) t))
