@@ -217,7 +217,7 @@ Public Class RemoteLibNew
                               ByVal fillKillDelay As Double, ByVal thisInstance As Integer)
         Dim evnt As New Dictionary(Of String, Object) From {{"eventName", "betsPlaced"}, {"betId", CStr(betId)}, {"selecId", selecId}, {"selecName", tab(tabIndex).runnerName(selecId)},
             {"avgPriceMatched", avgPriceMatched}, {"sizeMatched", sizeMatched}, {"resultCode", resultCode}, {"token", token}, {"tabIndex", tabIndex}, {"fillKillDelay", fillKillDelay}, {"thisInstance", thisInstance}}
-        Dim gbr As GetBetResp = If(betId = 0, Nothing, exchAPI.getBets({CStr(betId)}, False)(0))
+        Dim gbr As GetBetResp = If(betId = 0, Nothing, exchAPI.getBets({CStr(betId)}, False)?(0))
         If Not IsNothing(gbr) AndAlso gbr.errorCode = GetBetErrorEnum.OK Then
             With gbr.bet
                 evnt("marketId") = .marketId : evnt("betType") = .betType.ToString : evnt("price") = .price : evnt("size") = .requestedSize
