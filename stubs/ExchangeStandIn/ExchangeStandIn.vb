@@ -331,20 +331,49 @@ Partial Public Class StandInExchange
     Private Function listMarketCatalogue(ByVal req As Dictionary(Of String, Object)) As Object
         Dim result As New List(Of Object)
         Dim maxResults As Integer = CInt(num(If(field(req, "maxResults"), 1000)))
-        For Each m As StandInMarket In selectMarkets(strings(field(req, "filter"), "marketIds")).Take(maxResults)
+        Dim filter As Dictionary(Of String, Object) = field(req, "filter")
+        For Each m As StandInMarket In markets.Where(Function(x) passesFilter(x, filter)).Take(maxResults)
             Dim runners As New List(Of Object)
             For Each r As StandInRunner In m.runners
                 runners.Add(obj("selectionId", r.selectionId, "runnerName", r.runnerName, "handicap", r.handicap, "sortPriority", runners.Count + 1))
             Next
-            result.Add(obj("marketId", m.marketId, "marketName", m.marketName, "marketStartTime", isoDate(m.startTime),
+            Dim entry As Dictionary(Of String, Object) = obj("marketId", m.marketId, "marketName", m.marketName, "marketStartTime", isoDate(m.startTime),
                            "totalMatched", m.runners.Sum(Function(r) r.totalMatched),
                            "eventType", obj("id", CStr(m.eventTypeId), "name", m.eventTypeName),
-                           "event", obj("id", CStr(m.eventId), "name", m.eventName, "countryCode", m.countryCode),
-                           "description", obj("bspMarket", False, "turnInPlayEnabled", True, "discountAllowed", True, "marketBaseRate", m.baseRate,
-                                              "persistenceEnabled", True, "marketTime", isoDate(m.startTime), "rulesHasDate", False),
-                           "runners", runners))
+                           "event", obj("id", CStr(m.eventId), "name", m.eventName, "countryCode", m.countryCode, "venue", m.venue),
+                           "description", obj("bspMarket", m.bspMarket, "turnInPlayEnabled", m.turnInPlayEnabled, "discountAllowed", True, "marketBaseRate", m.baseRate,
+                                              "persistenceEnabled", True, "marketTime", isoDate(m.startTime), "rulesHasDate", False, "marketType", m.marketType),
+                           "runners", runners)
+            If m.competitionId <> 0 Then entry("competition") = obj("id", CStr(m.competitionId), "name", m.competitionName)
+            result.Add(entry)
         Next
         Return result
+    End Function
+
+    ''' <summary>
+    ''' Whether a market passes a catalogue filter as the exchange applies it: a list field given
+    ''' and not empty keeps the markets whose value is in it; inPlayOnly, turnInPlayEnabled and
+    ''' bspOnly keep those whose state equals the flag; marketStartTime those starting from its
+    ''' "from" to its "to"; textQuery (* any text) those whose market, event, competition, venue or
+    ''' sport name holds it, in any case.
+    ''' </summary>
+    Private Shared Function passesFilter(ByVal m As StandInMarket, ByVal f As Dictionary(Of String, Object)) As Boolean
+        Dim listed As Func(Of String, String, Boolean) = Function(name, value) If(strings(f, name), New List(Of String)).DefaultIfEmpty(value).Contains(value)
+        Dim flag As Func(Of String, Boolean, Boolean) = Function(name, value) IsNothing(field(f, name)) OrElse CStr(field(f, name)).ToLower = value.ToString.ToLower
+        Dim times As Dictionary(Of String, Object) = field(f, "marketStartTime")
+        Dim query As String = CStr(field(f, "textQuery"))
+        Return listed("marketIds", m.marketId) AndAlso listed("eventTypeIds", CStr(m.eventTypeId)) AndAlso listed("eventIds", CStr(m.eventId)) AndAlso
+            listed("competitionIds", CStr(m.competitionId)) AndAlso listed("marketCountries", m.countryCode) AndAlso listed("venues", m.venue) AndAlso
+            listed("marketTypeCodes", m.marketType) AndAlso flag("inPlayOnly", m.inPlay) AndAlso flag("turnInPlayEnabled", m.turnInPlayEnabled) AndAlso
+            flag("bspOnly", m.bspMarket) AndAlso
+            (IsNothing(field(times, "from")) OrElse m.startTime.ToUniversalTime >= isoParse(field(times, "from"))) AndAlso
+            (IsNothing(field(times, "to")) OrElse m.startTime.ToUniversalTime <= isoParse(field(times, "to"))) AndAlso
+            (String.IsNullOrEmpty(query) OrElse {m.marketName, m.eventName, m.competitionName, m.venue, m.eventTypeName}.Any(
+                Function(t) RegularExpressions.Regex.IsMatch(If(t, ""), RegularExpressions.Regex.Escape(query).Replace("\*", ".*"), RegularExpressions.RegexOptions.IgnoreCase)))
+    End Function
+
+    Private Shared Function isoParse(ByVal v As Object) As Date
+        Return Date.Parse(CStr(v), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal)
     End Function
 
     ''' <summary>

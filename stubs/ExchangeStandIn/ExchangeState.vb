@@ -1,5 +1,5 @@
 ' A stand-in of the exchange's API for tests and local runs: the in-memory state it answers from
-' (markets, runners and their price ladders, orders and the account's funds).
+' (markets, runners and their price ladders, orders, the account's funds and tennis scores).
 
 ''' <summary>
 ''' A market of the stand-in. marketId is the exchange's form, "1." and the number.
@@ -12,10 +12,18 @@ Public Class StandInMarket
     Public eventId As Integer
     Public eventName As String
     Public countryCode As String = ""
+    Public venue As String = ""
+    ''' <summary>The market's competition; competitionId 0 when it has none.</summary>
+    Public competitionId As Integer
+    Public competitionName As String = ""
+    ''' <summary>The market type code (WIN, PLACE, MATCH_ODDS ...); "" when not given.</summary>
+    Public marketType As String = ""
     Public startTime As Date
     ''' <summary>OPEN, SUSPENDED or CLOSED.</summary>
     Public status As String = "OPEN"
     Public inPlay As Boolean
+    Public turnInPlayEnabled As Boolean = True
+    Public bspMarket As Boolean
     Public betDelay As Integer
     ''' <summary>Commission rate in percent, charged on a market's net winnings at settlement.</summary>
     Public baseRate As Double = 5
@@ -102,4 +110,15 @@ Public Class StandInOrder
         Dim backProfit As Double = If(selectionId = winnerId, matchedValue - sizeMatched, -sizeMatched)
         Return If(side = "BACK", backProfit, -backProfit)
     End Function
+End Class
+
+''' <summary>
+''' The score of a tennis match as the scores service gives it: each player's sets, games and
+''' points in the current game. updateSequence grows with each change.
+''' </summary>
+Public Class StandInScore
+    Public eventId As Integer
+    Public homeName, awayName As String
+    Public homeSets, awaySets, homeGames, awayGames, homePoints, awayPoints As String
+    Public updateSequence As Long
 End Class

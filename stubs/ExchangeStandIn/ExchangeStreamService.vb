@@ -278,7 +278,9 @@ Partial Public Class StandInExchange
                 runnersDef.Add(d)
             Next
             Dim state As Dictionary(Of String, Object) = obj("def", json.Serialize(obj("status", m.status, "inPlay", m.inPlay, "betDelay", m.betDelay,
-                "numberOfWinners", m.numberOfWinners, "bspMarket", False, "marketTime", m.startTime.ToUniversalTime.ToString("yyyy-MM-dd'T'HH:mm:ss.fff'Z'", CultureInfo.InvariantCulture),
+                "eventId", CStr(m.eventId), "eventTypeId", CStr(m.eventTypeId), "competitionId", If(m.competitionId = 0, "", CStr(m.competitionId)), "countryCode", m.countryCode,
+                "venue", m.venue, "marketType", m.marketType, "turnInPlayEnabled", m.turnInPlayEnabled,
+                "numberOfWinners", m.numberOfWinners, "bspMarket", m.bspMarket, "marketTime", m.startTime.ToUniversalTime.ToString("yyyy-MM-dd'T'HH:mm:ss.fff'Z'", CultureInfo.InvariantCulture),
                 "version", m.version, "runners", runnersDef)))
             For Each r As StandInRunner In m.runners
                 Dim back = owner.offers(m, r, "BACK").Where(Function(p) p.Value > 0).OrderByDescending(Function(p) p.Key).ToList
