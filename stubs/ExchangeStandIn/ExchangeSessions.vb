@@ -12,6 +12,8 @@ Partial Public Class StandInExchange
     Private ReadOnly vendorClientIds As New Dictionary(Of String, String)
     ''' <summary>The automatic cash-out profit level of each market that has one.</summary>
     Private ReadOnly autoCashouts As New Dictionary(Of String, Double)
+    ''' <summary>The score of each tennis match that has one, by event id.</summary>
+    Private ReadOnly scores As New Dictionary(Of Integer, StandInScore)
     ''' <summary>The user of the request being answered.</summary>
     Private currentUser As String
 
@@ -73,7 +75,7 @@ Partial Public Class StandInExchange
             Case "cancelAutoCashout" : Return autoCashouts.Remove(If(CStr(field(req, "marketId")), ""))
             Case "listAutoCashout" : Return listAutoCashout(req)
             Case "listAvailableEvents" : Return listAvailableEvents(req)
-            Case "listScores" : Return New List(Of Object)
+            Case "listScores" : Return listScores(req)
         End Select
         Return Nothing
     End Function
@@ -113,28 +115,91 @@ Partial Public Class StandInExchange
         Return result
     End Function
 
-    ''' <summary>The in-play events of the asked event types; the stand-in keeps no scores for them.</summary>
+    ''' <summary>
+    ''' The events that have scores, of the asked event types and events, with the status of the
+    ''' event (IN_PLAY while a market of it is in play).
+    ''' </summary>
     Private Function listAvailableEvents(ByVal req As Dictionary(Of String, Object)) As Object
         Dim types As List(Of String) = strings(req, "eventTypeIds")
+        Dim ids As List(Of String) = strings(req, "eventIds")
         Dim result As New List(Of Object)
-        For Each m As StandInMarket In markets.Where(Function(x) x.inPlay AndAlso (IsNothing(types) OrElse types.Contains(CStr(x.eventTypeId)))).GroupBy(Function(x) x.eventId).Select(Function(g) g.First)
-            result.Add(obj("eventId", m.eventId, "eventTypeId", m.eventTypeId, "eventStatus", "IN_PLAY"))
+        For Each s As StandInScore In scores.Values
+            Dim ev As Dictionary(Of String, Object) = scoreEvent(s)
+            If types IsNot Nothing AndAlso Not types.Contains(CStr(ev("eventTypeId"))) Then Continue For
+            If ids IsNot Nothing AndAlso Not ids.Contains(CStr(s.eventId)) Then Continue For
+            result.Add(ev)
+        Next
+        Return result
+    End Function
+
+    ''' <summary>The event of a score: its id, its sport (that of its markets) and its status.</summary>
+    Private Function scoreEvent(ByVal s As StandInScore) As Dictionary(Of String, Object)
+        Dim ms As List(Of StandInMarket) = markets.Where(Function(x) x.eventId = s.eventId).ToList
+        Return obj("eventId", s.eventId, "eventTypeId", If(ms.Count > 0, ms(0).eventTypeId, 0), "eventStatus", If(ms.Any(Function(x) x.inPlay), "IN_PLAY", "NOT_STARTED"))
+    End Function
+
+    ''' <summary>
+    ''' The scores of the events of updateKeys that changed after the key's
+    ''' lastUpdateSequenceProcessed (every score held when none is given).
+    ''' </summary>
+    Private Function listScores(ByVal req As Dictionary(Of String, Object)) As Object
+        Dim result As New List(Of Object)
+        For Each key As Dictionary(Of String, Object) In If(TryCast(field(req, "updateKeys"), Object()), New Object() {})
+            Dim s As StandInScore = Nothing
+            If Not scores.TryGetValue(CInt(num(field(key, "eventId"))), s) Then Continue For
+            If s.updateSequence <= num(If(field(key, "lastUpdateSequenceProcessed"), -1)) Then Continue For
+            Dim d As Dictionary(Of String, Object) = scoreEvent(s)
+            d("responseCode") = "OK"
+            d("updateContext") = obj("updateSequence", s.updateSequence, "updateType", "SCORE")
+            d("score") = obj("home", obj("name", s.homeName, "sets", s.homeSets, "games", s.homeGames, "score", s.homePoints),
+                             "away", obj("name", s.awayName, "sets", s.awaySets, "games", s.awayGames, "score", s.awayPoints))
+            result.Add(d)
         Next
         Return result
     End Function
 
     ''' <summary>
-    ''' Seeds the stand-in from a plain seed file: "M marketId|name|eventTypeId|eventTypeName|eventId|eventName|minutesToStart",
-    ''' "R marketId|selectionId|name", "O marketId|selectionId|BACK/LAY|price|size" and
-    ''' "X currencyCode|rate from GBP" lines; blank lines and lines starting with # are skipped.
+    ''' Sets the score of a tennis match: sets, games and points are "home-away", e.g. "1-0",
+    ''' "3-2", "15-30".
+    ''' </summary>
+    Public Sub setScore(ByVal eventId As Integer, ByVal homeName As String, ByVal awayName As String, ByVal sets As String, ByVal games As String, ByVal points As String)
+        SyncLock sync
+            Dim s As StandInScore = Nothing
+            If Not scores.TryGetValue(eventId, s) Then s = New StandInScore With {.eventId = eventId}
+            s.homeName = homeName
+            s.awayName = awayName
+            s.homeSets = sets.Split("-"c)(0) : s.awaySets = sets.Split("-"c)(1)
+            s.homeGames = games.Split("-"c)(0) : s.awayGames = games.Split("-"c)(1)
+            s.homePoints = points.Split("-"c)(0) : s.awayPoints = points.Split("-"c)(1)
+            s.updateSequence += 1
+            scores(eventId) = s
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Seeds the stand-in from a plain seed file: "M marketId|name|eventTypeId|eventTypeName|eventId|eventName|minutesToStart"
+    ''' with, optionally, "|countryCode|venue|competitionId|competitionName|marketType|IN_PLAY"
+    ''' (any may be empty; IN_PLAY marks the market in play), "R marketId|selectionId|name",
+    ''' "O marketId|selectionId|BACK/LAY|price|size", "S eventId|home|away|sets|games|points" (a
+    ''' tennis score, each part "home-away") and "X currencyCode|rate from GBP" lines; blank lines
+    ''' and lines starting with # are skipped.
     ''' </summary>
     Public Sub loadSeed(ByVal path As String)
         For Each line As String In File.ReadAllLines(path)
             If line.Trim = "" OrElse line.StartsWith("#") Then Continue For
             Dim f() As String = line.Substring(2).Split("|"c)
             Select Case line(0)
-                Case "M"c : addMarket(f(0), f(1), CInt(f(2)), f(3), CInt(f(4)), f(5), Date.UtcNow.AddMinutes(Double.Parse(f(6), CultureInfo.InvariantCulture)))
+                Case "M"c
+                    Dim m As StandInMarket = addMarket(f(0), f(1), CInt(f(2)), f(3), CInt(f(4)), f(5), Date.UtcNow.AddMinutes(Double.Parse(f(6), CultureInfo.InvariantCulture)))
+                    ReDim Preserve f(12)
+                    m.countryCode = If(f(7), "")
+                    m.venue = If(f(8), "")
+                    m.competitionId = CInt(Val(f(9)))
+                    m.competitionName = If(f(10), "")
+                    m.marketType = If(f(11), "")
+                    m.inPlay = (f(12) = "IN_PLAY")
                 Case "R"c : addRunner(f(0), CLng(f(1)), f(2))
+                Case "S"c : setScore(CInt(f(0)), f(1), f(2), f(3), f(4), f(5))
                 Case "O"c : addOffer(f(0), CLng(f(1)), f(2), Double.Parse(f(3), CultureInfo.InvariantCulture), Double.Parse(f(4), CultureInfo.InvariantCulture))
                 Case "X"c : currencyRates(f(0)) = Double.Parse(f(1), CultureInfo.InvariantCulture)
             End Select
