@@ -63,11 +63,12 @@ Partial Public Class MyTreeView
         Dim success As Boolean = False
         Try
             Dim catalogue As JArray = getMarketCatalogue("{}")
+            Dim inPlay As JArray = getMarketCatalogue("{""inPlayOnly"":true}")
             If Not IsNothing(catalogue) Then
                 If InvokeRequired Then
-                    Invoke(Sub() buildTree(catalogue))
+                    Invoke(Sub() buildTree(catalogue, inPlay))
                 Else
-                    buildTree(catalogue)
+                    buildTree(catalogue, inPlay)
                 End If
                 success = True
             End If
@@ -95,10 +96,12 @@ Partial Public Class MyTreeView
     ''' <summary>
     ''' Rebuilds the tree as sport, then competition (or country for racing), then event, then
     ''' market. A market node's path is the path of its event, e.g. "\Horse Racing\GB\Ascot 15th
-    ''' Dec", and racing markets show their start time first ("14:30 2m Hcap").
+    ''' Dec", and racing markets show their start time first ("14:30 2m Hcap"). The markets of inPlay
+    ''' (the catalogue's in-play ones) are marked in play.
     ''' </summary>
-    Private Sub buildTree(ByVal catalogue As JArray)
+    Private Sub buildTree(ByVal catalogue As JArray, ByVal inPlay As JArray)
         Dim nodesByPath As New Hashtable
+        Dim inPlayIds As New HashSet(Of String)(If(inPlay, New JArray).Select(Function(x) x.Value(Of String)("marketId")))
         BeginUpdate()
         Try
             Nodes.Clear()
@@ -136,6 +139,7 @@ Partial Public Class MyTreeView
                 Dim marketNode As eventTreeNode = newNode(CInt(Val(ids(1))), exchangeId, name, eventNode.path & "\" & eventNode.Text, startTime)
                 marketNode.bfEvent.parentId = eventNode.bfEvent.eventId
                 marketNode.bfEvent.isWinMarket = (mkt.Value(Of String)("marketName").ToUpper.Contains("PLACE") = False)
+                marketNode.bfEvent.inPlay = inPlayIds.Contains(mkt.Value(Of String)("marketId"))
                 eventNode.Nodes.Add(marketNode)
 
                 allNodes(marketNode.bfEvent.eventId) = marketNode
