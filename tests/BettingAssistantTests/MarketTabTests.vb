@@ -156,7 +156,7 @@ Public Class MarketTabTests
         Return found.Single
     End Function
 
-    Private Shared Sub stopRefresh(ByVal page As betfairTabPage)
+    Friend Shared Sub stopRefresh(ByVal page As betfairTabPage)
         control(Of CheckBox)(page, "Auto refresh").Checked = False
     End Sub
 
@@ -224,7 +224,7 @@ Public Class MarketTabTests
         Next
     End Sub
 
-    Private Shared Sub waitFor(ByVal done As Func(Of Boolean), Optional ByVal timeout As Integer = 10000)
+    Friend Shared Sub waitFor(ByVal done As Func(Of Boolean), Optional ByVal timeout As Integer = 10000)
         Dim sw As Stopwatch = Stopwatch.StartNew
         Do Until done() Or sw.ElapsedMilliseconds > timeout
             Application.DoEvents()
