@@ -12,9 +12,7 @@ Imports Xunit
 Public Class MarketFiltersTests
     Implements IDisposable
 
-    Private ReadOnly exchange As New StandInExchange(1000)
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly oldRpcURL As String = exchAPI.apiRPCURL
     Private ReadOnly main As Main
     Private ReadOnly oldTreeForm As SelectMarketTreeForm
@@ -31,12 +29,7 @@ Public Class MarketFiltersTests
         addMarket(170000008, "Match Odds", 2, "Tennis", 30000008, "Able v Baker", "", True)
         addMarket(170000009, "Match Odds", 2, "Tennis", 30000009, "Cole v Dunn", "", True)
         exchange.setScore(30000008, "Able", "Baker", "1-0", "3-2", "15-30")
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
         exchAPI.apiRPCURL = exchange.baseAddress & "exchange/betting/json-rpc/v1"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         main.TabControl1.TabPages.Add(tb)
         main.TabControl1.SelectedTab = tb
         main.selectMarketTreeFrm = New SelectMarketTreeForm With {.Owner = main}
@@ -52,9 +45,7 @@ Public Class MarketFiltersTests
         main.TabControl1.TabPages.Remove(tb)
         main.selectMarketTreeFrm.Close()
         main.selectMarketTreeFrm = oldTreeForm
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
+        exchange.Dispose()
         exchAPI.apiRPCURL = oldRpcURL
     End Sub
 
