@@ -425,8 +425,9 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' The worst loss of the market if the bet were matched: the most negative of the positions
     ''' (the grid's "Liability" column, the profit if that selection wins) after the bet, as a
-    ''' positive amount; 0 when no outcome loses. The bet's row is found by selecId when it is not
-    ''' 0, else it is row r. An SP lay counts its stake as the liability.
+    ''' positive amount; 0 when no outcome loses. With the maximum liability per click, the positions
+    ''' start at 0, so the bet's own worst loss counts. The bet's row is found by selecId when it is
+    ''' not 0, else it is row r. An SP lay counts its stake as the liability.
     ''' </summary>
     Public Function getMaxLiability(ByVal r As Integer, ByVal bidType As String, ByVal odds As Decimal, ByVal stake As Decimal, ByVal spBet As Boolean, ByVal selecId As Long) As Decimal
         Try
@@ -443,7 +444,7 @@ Partial Public Class betfairTabPage
             If spBet And bidType = "L" Then winAmount = stake
             Dim worst As Decimal = 0
             For i = 0 To BetsData.Rows.Count - 1
-                Dim pos As Decimal = getVal(BetsData.Rows(i)("Liability").ToString)
+                Dim pos As Decimal = If(My.Settings.maxLiabilityPerClick, 0D, getVal(BetsData.Rows(i)("Liability").ToString))
                 If bidType = "B" Then
                     If i = betRow Then pos += winAmount Else pos -= stake
                 Else
@@ -528,7 +529,8 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' The worst loss of a multi-bet if all its bets were matched: for each of its markets, the
     ''' most negative of the grid's positions (its "Liability" column) with the market's bets
-    ''' applied together, as getMaxLiability does for one bet; the largest over the markets.
+    ''' applied together, as getMaxLiability does for one bet (per click, from positions of 0); the
+    ''' largest over the markets.
     ''' </summary>
     Private Function getMultiBetMaxLiability(ByVal req As MultiBetRequest) As Decimal
         Dim result As Decimal = 0
@@ -538,7 +540,7 @@ Partial Public Class betfairTabPage
             Dim worst As Decimal = 0
             For Each row As DataRow In BetsData.Rows
                 If row("MarketId").ToString <> mkt Then Continue For
-                Dim pos As Decimal = getVal(row("Liability").ToString)
+                Dim pos As Decimal = If(My.Settings.maxLiabilityPerClick, 0D, getVal(row("Liability").ToString))
                 For i = 0 To req.selec.Length - 1
                     If String.IsNullOrEmpty(req.selec(i)) OrElse req.market(i) <> mkt Then Continue For
                     Dim stake As Decimal = getVal(req.betStake(i))

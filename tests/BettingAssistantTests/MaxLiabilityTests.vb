@@ -99,4 +99,21 @@ Public Class MaxLiabilityTests
         Assert.Equal("ERROR_API_ERROR", tab.layField("5", "10", 0))
         Assert.Equal(0.0, exposure())
     End Sub
+
+    ' Alpha's position loses 30 if it wins. A lay of 2 at 5 on Bravo risks 8 of its own and leaves
+    ' 28 on Alpha: above the cap against the market's position, within it per click.
+    <Fact>
+    Public Sub per_click_the_cap_holds_against_the_clicks_own_bets_alone()
+        tab.BetsData.Rows(0)("Liability") = "-30"
+        Dim layBravo = Sub() tab.backLaySelectionVerified(1, "cap test", "L", "5", "2", False, False, False, False, 0, "", -1, False, False, 0D, -2D, False, -1, False, False, False, 0D, False,
+                                                          True, -1, False, False, False, False, False, False, False, Nothing, "", False, False, False)
+        layBravo()
+        Assert.Equal(0.0, exposure())
+
+        settings.maxLiabilityPerClick = True
+        layBravo()
+        Assert.Equal(-8.0, exposure())
+        tab.multiBet({"a"}, {marketId}, {""}, {"102"}, {"Bravo"}, {"L"}, {"5"}, {"2"}, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "", False, Nothing, Nothing)
+        Assert.Equal(-16.0, exposure())
+    End Sub
 End Class
