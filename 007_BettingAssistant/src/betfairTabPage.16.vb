@@ -1315,6 +1315,8 @@ Partial Public Class betfairTabPage
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)
                     setColumnIfPresent(row, "index", BetsData.Rows.Count)
                     setColumnIfPresent(row, "Reverse bet", False.ToString)
+                    setColumnIfPresent(row, "Back Stake", If(My.Settings.defaultBackStake <> 0, My.Settings.defaultBackStake.ToString, ""))
+                    setColumnIfPresent(row, "Lay Stake", If(My.Settings.defaultLayStake <> 0, My.Settings.defaultLayStake.ToString, ""))
                     BetsData.Rows.Add(row)
                 Next
                 gridLastTradedPrice = Nothing

@@ -309,7 +309,7 @@ Partial Public Class betfairTabPage
         dutchLayRadio = New MyRadioButton With {.Text = "Lay", .AutoSize = True}
         dutchProfit = True
         dutchLabel = New Label With {.Text = "Profit", .AutoSize = True, .Margin = New Padding(3, 6, 0, 0)}
-        dutchProfitInput = New MyTextBox
+        dutchProfitInput = New MyTextBox With {.Text = If(My.Settings.defaultDutchProfit <> 0, My.Settings.defaultDutchProfit.ToString, "")}
         PlaceDutchBetButton = New MyButton With {.Text = "Place dutch bets", .AutoSize = True}
         dutchWarningLabel = New Label With {.AutoSize = True, .ForeColor = Color.Red, .Margin = New Padding(3, 6, 0, 0)}
         addOptionsPage("Dutching", dutchBackRadio, dutchLayRadio, dutchLabel, dutchProfitInput, PlaceDutchBetButton, dutchWarningLabel)

@@ -1,0 +1,93 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Betting_Assistant
+Imports ExchangeStandIn
+Imports Xunit
+
+''' <summary>
+''' What the Preferences keep takes effect where the program does that thing: the default stakes
+''' of a market opened in a tab and the Dutching page's profit. The tab sits in the shared main
+''' window and opens a market of the exchange stand-in.
+''' </summary>
+<Collection("Main window")>
+Public Class PreferencesEffectsTests
+    Implements IDisposable
+
+    Private Const marketId As String = "1.170000001"
+    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly market As StandInMarket
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "preferences-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly savedFolder As String = PortableSettingsProvider.settingsFolder
+    Private ReadOnly settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
+    Private ReadOnly oldApiURL As String = exchAPI.apiURL
+    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly log As New StringWriter
+    Private ReadOnly listener As New TextWriterTraceListener(log)
+    Private ReadOnly main As Main
+    Private tb As betfairTabPage
+
+    Public Sub New(ByVal fixture As MainWindowFixture)
+        main = fixture.main
+        PortableSettingsProvider.settingsFolder = folder
+        Directory.CreateDirectory(folder)
+        market = exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
+        exchange.addRunner(marketId, 101, "Alpha")
+        exchange.addRunner(marketId, 102, "Bravo")
+        exchange.addOffer(marketId, 101, "BACK", 3.0, 100)
+        exchange.addOffer(marketId, 102, "LAY", 2.1, 100)
+        exchange.start()
+        exchAPI.whichProxy = exchAPI.Proxies.betfair
+        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
+        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
+        exchAPI.exchSessionToken = exchange.newSession("tester")
+        Trace.Listeners.Add(listener)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Trace.Listeners.Remove(listener)
+        If Not IsNothing(tb) Then
+            main.TabControl1.TabPages.Remove(tb)
+            tb.Dispose()
+        End If
+        exchange.stop()
+        settings.Reload()
+        PortableSettingsProvider.settingsFolder = savedFolder
+        Directory.Delete(folder, True)
+        exchAPI.apiURL = oldApiURL
+        exchAPI.accountURL = oldAccountURL
+    End Sub
+
+    ''' <summary>
+    ''' A new tab, made with the preferences as they are now, opens the market and reads its prices.
+    ''' </summary>
+    Private Sub openMarket()
+        tb = New betfairTabPage(False, Nothing, 0, 0)
+        main.TabControl1.TabPages.Add(tb)
+        Dim nde As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .startTime = Date.Now.AddHours(1)}, "\Horse Racing\GB\Newbury") With {.Text = "2m Hcap Chase"}
+        Assert.Equal("", tb.goMarket(nde, True, False, False, Nothing))
+        tb.refreshPricesObj.requestRefreshWait()
+    End Sub
+
+    Private Function logLine(ByVal start As String) As String
+        Return log.ToString.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault(Function(l) l.Contains(start))
+    End Function
+
+    <Fact>
+    Public Sub a_new_market_starts_at_the_default_stakes()
+        settings.defaultBackStake = 12
+        settings.defaultLayStake = 8
+        openMarket()
+        For Each row As DataRow In tb.BetsData.Rows
+            Assert.Equal(12D, getVal(row("Back Stake")))
+            Assert.Equal(8D, getVal(row("Lay Stake")))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub the_dutching_page_starts_at_the_default_profit()
+        settings.defaultDutchProfit = 25
+        openMarket()
+        Dim page As TabPage = tb.masterTopRightPanel.TabPages.Cast(Of TabPage).Single(Function(p) p.Text = "Dutching")
+        Assert.Equal("25", page.Controls(0).Controls.OfType(Of MyTextBox).Single.Text)
+    End Sub
+End Class
