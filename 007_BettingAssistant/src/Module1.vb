@@ -617,14 +617,26 @@ Public Module Module1
     End Function
 
     ''' <summary>
-    ''' Plays a .wav file without waiting for it to end. A missing or unreadable file plays nothing.
+    ''' Plays a .wav file without waiting for it to end, and writes to the diagnostic log (for the
+    ''' market of tb, as what) that it played or why not: a missing or unreadable file, one that is
+    ''' no WAV file, or no sound device (under Unix the sound devices are /dev/snd).
     ''' </summary>
-    Public Sub PlayWav(ByVal fileName As String)
+    Public Sub PlayWav(ByVal fileName As String, Optional ByVal tb As Object = Nothing, Optional ByVal what As String = "Sound")
+        Dim reason As String = ""
         Try
-            Dim player As New Media.SoundPlayer(fileName)
-            player.Play()
+            Dim data() As Byte = IO.File.ReadAllBytes(fileName)
+            If data.Length < 12 OrElse Text.Encoding.ASCII.GetString(data, 0, 4) <> "RIFF" OrElse Text.Encoding.ASCII.GetString(data, 8, 4) <> "WAVE" Then
+                reason = "no WAV file"
+            ElseIf Environment.OSVersion.Platform = PlatformID.Unix AndAlso Not IO.Directory.Exists("/dev/snd") Then
+                reason = "no sound device"
+            Else
+                Dim player As New Media.SoundPlayer(fileName)
+                player.Play()
+            End If
         Catch ex As Exception
+            reason = ex.Message
         End Try
+        logDiagnostic(tb, what & If(reason = "", " played: ", " not played (" & reason & "): ") & fileName)
     End Sub
 
 #End Region

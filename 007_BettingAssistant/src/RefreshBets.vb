@@ -53,6 +53,10 @@ Public Class RefreshBets
     Private nextFakeBetId As Long = -1
     Private unmatchedBets As New Hashtable
     Private disposed As Boolean
+    ''' <summary>
+    ''' The market of the last refresh that read its bets, whose matched bets the next one compares.
+    ''' </summary>
+    Private matchedMarketId As String = ""
 
     Public Sub New(ByVal tb_ As betfairTabPage)
         tb = tb_
@@ -107,6 +111,7 @@ Public Class RefreshBets
     Public Sub requestRefreshWait(ByVal requestedBy As String, ByVal detail As String)
         If disposed Then Exit Sub
         Dim newlyCancelled As New Hashtable
+        Dim newlyMatched As Boolean = False
         Dim shown As List(Of MUBet) = Nothing
         SyncLock refreshSync
             Try
@@ -140,10 +145,13 @@ Public Class RefreshBets
                 Next
 
                 Dim nowUnmatched As New Hashtable
+                Dim wasMatched As Hashtable = If(marketId = matchedMarketId, matchedBets.Clone, Nothing)
+                matchedMarketId = marketId
                 matchedBets.Clear()
                 For Each bet As MUBet In all
                     If bet.betStatus = BetStatusEnum.M Then
                         matchedBets(bet.betId) = bet
+                        newlyMatched = newlyMatched Or (Not IsNothing(wasMatched) AndAlso (Not wasMatched.ContainsKey(bet.betId) OrElse bet.size > wasMatched(bet.betId).size))
                     ElseIf bet.betStatus = BetStatusEnum.U Then
                         nowUnmatched(bet.betId) = bet
                     End If
@@ -176,6 +184,7 @@ Public Class RefreshBets
             If Not IsNothing(MainForm) Then tabIndex = MainForm.TabControl1.TabPages.IndexOf(tb)
             RaiseEvent cancelledBetsChanged(newlyCancelled, tabIndex)
         End If
+        If newlyMatched Then tb.playAlert("Bet matched", My.Settings.matchedBetAlertEnabled, My.Settings.matchedBetAlertWAV)
     End Sub
 
     ''' <summary>

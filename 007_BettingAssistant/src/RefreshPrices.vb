@@ -37,6 +37,7 @@ Public Class RefreshPrices
                         Dim decomp As New DecompressedMarketPrices
                         decomp.decompressMarketPrices(prices, tb, tb.asianMarket)
                         tb.marketPricesDecomp = decomp
+                        tb.marketStateRefreshed(decomp, currentMarketId = marketId)
                         currentMarketId = marketId
                         shown = decomp
                         If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishPrices(tb)

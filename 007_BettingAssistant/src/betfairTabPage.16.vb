@@ -1394,6 +1394,37 @@ Partial Public Class betfairTabPage
         RaiseEvent pricesDisplayUpdated(Me)
     End Sub
 
+    ''' <summary>
+    ''' The market's state as a prices refresh read it. On a refresh of the same market as the last
+    ''' one, a market that suspends, one that turns in play, and the time secondsFromEventStartAlert
+    ''' before the event's start each play their sound once; a newly shown market only sets where
+    ''' it stands.
+    ''' </summary>
+    Public Sub marketStateRefreshed(ByVal decomp As DecompressedMarketPrices, ByVal sameMarket As Boolean)
+        Dim startDue As Boolean = (eventStart - Now).TotalSeconds <= My.Settings.secondsFromEventStartAlert
+        If sameMarket Then
+            If decomp.marketSuspended And Not suspendPlayed Then playAlert("Market suspended", My.Settings.suspendSoundEnabled, My.Settings.suspendWAV)
+            If decomp.marketInPlay And Not prevMarketInPlay Then playAlert("Market in play", My.Settings.marketInPlayWAVEnabled, My.Settings.marketInPlayWAV)
+            If startDue And Not countDownWAVPlayed Then playAlert("Event start", My.Settings.eventStartSoundEnabled, My.Settings.eventStartWAV)
+        End If
+        suspendPlayed = decomp.marketSuspended
+        prevMarketInPlay = decomp.marketInPlay
+        countDownWAVPlayed = startDue
+    End Sub
+
+    ''' <summary>
+    ''' Plays the sound of an alert that is enabled, while the tab's sound notifications are on
+    ''' (the status bar's sound panel switches them); the diagnostic log says it played or why not.
+    ''' </summary>
+    Public Sub playAlert(ByVal alert As String, ByVal enabled As Boolean, ByVal wavFile As String)
+        If Not enabled Then Exit Sub
+        If soundNotificationsEnabled Then
+            PlayWav(wavFile, Me, alert & " sound")
+        Else
+            logDiagnostic(Me, alert & " sound not played: the tab's sound notifications are off")
+        End If
+    End Sub
+
     Private Sub setColumnIfPresent(ByVal row As DataRow, ByVal col As String, ByVal v As Object)
         If row.Table.Columns.Contains(col) Then row(col) = v
     End Sub

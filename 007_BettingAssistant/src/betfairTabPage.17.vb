@@ -33,6 +33,7 @@ Partial Public Class betfairTabPage
         End If
         Text = "New tab"
         uiContext = SynchronizationContext.Current
+        soundNotificationsEnabled = My.Settings.soundAlertEnabledOnEachTabByDefault
 
         createDataTables()
         createOwnedObjects()

@@ -6,8 +6,9 @@ Imports Xunit
 
 ''' <summary>
 ''' What the Preferences keep takes effect where the program does that thing: the default stakes
-''' of a market opened in a tab and the Dutching page's profit. The tab sits in the shared main
-''' window and opens a market of the exchange stand-in.
+''' of a market opened in a tab, the Dutching page's profit, and the sounds of a matched bet and of
+''' a market that turns in play (the diagnostic log says each played or why not). The tab sits in
+''' the shared main window and opens a market of the exchange stand-in.
 ''' </summary>
 <Collection("Main window")>
 Public Class PreferencesEffectsTests
@@ -89,5 +90,40 @@ Public Class PreferencesEffectsTests
         openMarket()
         Dim page As TabPage = tb.masterTopRightPanel.TabPages.Cast(Of TabPage).Single(Function(p) p.Text = "Dutching")
         Assert.Equal("25", page.Controls(0).Controls.OfType(Of MyTextBox).Single.Text)
+    End Sub
+
+    ' A WAV file of a tenth of a second of silence; the machine may have no sound device to play it.
+    <Fact>
+    Public Sub a_matched_bet_of_the_user_plays_the_matched_sound()
+        Dim wav As String = Path.Combine(folder, "matched.wav")
+        Using w As New BinaryWriter(File.Create(wav))
+            w.Write(Text.Encoding.ASCII.GetBytes("RIFF")) : w.Write(36 + 800) : w.Write(Text.Encoding.ASCII.GetBytes("WAVEfmt "))
+            w.Write(16) : w.Write(1S) : w.Write(1S) : w.Write(8000) : w.Write(8000) : w.Write(1S) : w.Write(8S)
+            w.Write(Text.Encoding.ASCII.GetBytes("data")) : w.Write(800) : w.Write(New Byte(799) {})
+        End Using
+        settings.matchedBetAlertWAV = wav
+        settings.matchedBetAlertEnabled = True
+        settings.defaultBackStake = 5
+        openMarket()
+        tb.refreshBetsObj.requestRefreshWait("test", "")
+        Assert.Null(logLine("Bet matched sound"))
+        tb.ClickPrices("back odds 1", 0, False)
+        For i As Integer = 1 To 50
+            If Not IsNothing(logLine("Bet matched sound")) Then Exit For
+            tb.refreshBetsObj.requestRefreshWait("test", "")
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.EndsWith(": " & wav, logLine("Bet matched sound"))
+    End Sub
+
+    ' A missing file is only logged.
+    <Fact>
+    Public Sub a_market_that_turns_in_play_plays_its_sound_or_logs_why_not()
+        settings.marketInPlayWAV = Path.Combine(folder, "missing.wav")
+        settings.marketInPlayWAVEnabled = True
+        openMarket()
+        market.inPlay = True
+        tb.refreshPricesObj.requestRefreshWait()
+        Assert.Contains("Market in play sound not played (", logLine("Market in play sound"))
     End Sub
 End Class
