@@ -68,7 +68,8 @@ Public Class LaunchExternalLiveStream
 End Class
 
 ''' <summary>
-''' Notes on a runner, one text file a runner in a folder a sport under the settings folder.
+''' Notes on a runner, one text file a runner in a folder a sport under the notes folder of the
+''' preferences (horseNotesFolder), or under the settings folder while that is not set.
 ''' </summary>
 Public Class Notes
     Inherits Form
@@ -114,7 +115,7 @@ Public Class Notes
         For Each c As Char In IO.Path.GetInvalidFileNameChars
             name = name.Replace(c, "_"c)
         Next
-        Return IO.Path.Combine(Module1.logPath, sport.ToString & "Notes", name & ".txt")
+        Return IO.Path.Combine(If(My.Settings.horseNotesFolder <> "", My.Settings.horseNotesFolder, Module1.logPath), sport.ToString & "Notes", name & ".txt")
     End Function
 
     Public Sub loadHorse(ByVal selectionName_ As String)

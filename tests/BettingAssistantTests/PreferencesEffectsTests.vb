@@ -6,9 +6,10 @@ Imports Xunit
 
 ''' <summary>
 ''' What the Preferences keep takes effect where the program does that thing: the default stakes
-''' of a market opened in a tab, the Dutching page's profit, and the sounds of a matched bet and of
-''' a market that turns in play (the diagnostic log says each played or why not). The tab sits in
-''' the shared main window and opens a market of the exchange stand-in.
+''' of a market opened in a tab, the Dutching page's profit, the sounds of a matched bet and of a
+''' market that turns in play (the diagnostic log says each played or why not), and the folder of
+''' the runners' notes. The tab sits in the shared main window and opens a market of the exchange
+''' stand-in.
 ''' </summary>
 <Collection("Main window")>
 Public Class PreferencesEffectsTests
@@ -125,5 +126,19 @@ Public Class PreferencesEffectsTests
         market.inPlay = True
         tb.refreshPricesObj.requestRefreshWait()
         Assert.Contains("Market in play sound not played (", logLine("Market in play sound"))
+    End Sub
+
+    <Fact>
+    Public Sub a_note_is_kept_in_the_chosen_folder()
+        settings.horseNotesFolder = Path.Combine(folder, "notes")
+        Using notes As New Notes(Notes.sportEnum.HorseRacing)
+            notes.loadHorse("Alpha")
+            notes.Controls.OfType(Of TextBox).Single.Text = "Likes soft ground"
+            notes.saveHorse()
+        End Using
+        Assert.True(File.Exists(Path.Combine(folder, "notes", "HorseRacingNotes", "Alpha.txt")))
+        openMarket()
+        tb.lookupHorseNotes()
+        Assert.Equal("Likes soft ground", tb.horseNotesText(0))
     End Sub
 End Class
