@@ -1330,6 +1330,8 @@ Partial Public Class betfairTabPage
             RaiseEvent marketLoaded()
             If Not IsNothing(marketLoadedFlag) Then marketLoadedFlag.Set()
             refreshBetsActive = True
+            ' The market's bets as they stand, which the order stream only sends again on a change.
+            requestBetsRefresh()
             If Not IsNothing(exchAPI.bfStream) And Not historicMarket Then exchAPI.bfStream.checkResubRequired()
             Return ""
         Catch ex As Exception

@@ -62,13 +62,18 @@ Public Class PreferencesEffectsTests
     ''' <summary>
     ''' A new tab, made with the preferences as they are now, opens the market and reads its prices.
     ''' </summary>
-    Private Sub openMarket()
+    Private Sub openMarket(Optional ByVal autoRefresh As Boolean = True)
         tb = New betfairTabPage(False, Nothing, 0, 0)
+        optionsPage("General").Controls.OfType(Of CheckBox).Single(Function(c) c.Text = "Auto refresh").Checked = autoRefresh
         main.TabControl1.TabPages.Add(tb)
         Dim nde As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .startTime = Date.Now.AddHours(1)}, "\Horse Racing\GB\Newbury") With {.Text = "2m Hcap Chase"}
         Assert.Equal("", tb.goMarket(nde, True, False, False, Nothing))
         tb.refreshPricesObj.requestRefreshWait()
     End Sub
+
+    Private Function optionsPage(ByVal title As String) As Control
+        Return tb.masterTopRightPanel.TabPages.Cast(Of TabPage).Single(Function(p) p.Text = title).Controls(0)
+    End Function
 
     Private Function logLine(ByVal start As String) As String
         Return log.ToString.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault(Function(l) l.Contains(start))
@@ -89,11 +94,11 @@ Public Class PreferencesEffectsTests
     Public Sub the_dutching_page_starts_at_the_default_profit()
         settings.defaultDutchProfit = 25
         openMarket()
-        Dim page As TabPage = tb.masterTopRightPanel.TabPages.Cast(Of TabPage).Single(Function(p) p.Text = "Dutching")
-        Assert.Equal("25", page.Controls(0).Controls.OfType(Of MyTextBox).Single.Text)
+        Assert.Equal("25", optionsPage("Dutching").Controls.OfType(Of MyTextBox).Single.Text)
     End Sub
 
     ' A WAV file of a tenth of a second of silence; the machine may have no sound device to play it.
+    ' Without Auto refresh the tab polls no bets, as with the order stream, whose updates ask for them.
     <Fact>
     Public Sub a_matched_bet_of_the_user_plays_the_matched_sound()
         Dim wav As String = Path.Combine(folder, "matched.wav")
@@ -105,9 +110,13 @@ Public Class PreferencesEffectsTests
         settings.matchedBetAlertWAV = wav
         settings.matchedBetAlertEnabled = True
         settings.defaultBackStake = 5
-        openMarket()
-        tb.refreshBetsObj.requestRefreshWait("test", "")
-        Assert.Null(logLine("Bet matched sound"))
+        openMarket(False)
+        For i As Integer = 1 To 50
+            If tb.refreshBetsObj.lastUpdateTime <> Date.MinValue Then Exit For
+            Application.DoEvents()
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.NotEqual(Date.MinValue, tb.refreshBetsObj.lastUpdateTime)
         tb.ClickPrices("back odds 1", 0, False)
         For i As Integer = 1 To 50
             If Not IsNothing(logLine("Bet matched sound")) Then Exit For
