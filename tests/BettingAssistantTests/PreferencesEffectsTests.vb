@@ -16,13 +16,11 @@ Public Class PreferencesEffectsTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly market As StandInMarket
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "preferences-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly savedFolder As String = PortableSettingsProvider.settingsFolder
     Private ReadOnly settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
     Private ReadOnly log As New StringWriter
     Private ReadOnly listener As New TextWriterTraceListener(log)
     Private ReadOnly main As Main
@@ -37,11 +35,6 @@ Public Class PreferencesEffectsTests
         exchange.addRunner(marketId, 102, "Bravo")
         exchange.addOffer(marketId, 101, "BACK", 3.0, 100)
         exchange.addOffer(marketId, 102, "LAY", 2.1, 100)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         Trace.Listeners.Add(listener)
     End Sub
 
@@ -51,12 +44,10 @@ Public Class PreferencesEffectsTests
             main.TabControl1.TabPages.Remove(tb)
             tb.Dispose()
         End If
-        exchange.stop()
+        exchange.Dispose()
         settings.Reload()
         PortableSettingsProvider.settingsFolder = savedFolder
         Directory.Delete(folder, True)
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
     End Sub
 
     ''' <summary>
