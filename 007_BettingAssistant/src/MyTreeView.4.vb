@@ -63,11 +63,12 @@ Partial Public Class MyTreeView
         Dim success As Boolean = False
         Try
             Dim catalogue As JArray = getMarketCatalogue("{}")
+            Dim inPlay As JArray = getMarketCatalogue("{""inPlayOnly"":true}")
             If Not IsNothing(catalogue) Then
                 If InvokeRequired Then
-                    Invoke(Sub() buildTree(catalogue))
+                    Invoke(Sub() buildTree(catalogue, inPlay))
                 Else
-                    buildTree(catalogue)
+                    buildTree(catalogue, inPlay)
                 End If
                 success = True
             End If
@@ -95,10 +96,12 @@ Partial Public Class MyTreeView
     ''' <summary>
     ''' Rebuilds the tree as sport, then competition (or country for racing), then event, then
     ''' market. A market node's path is the path of its event, e.g. "\Horse Racing\GB\Ascot 15th
-    ''' Dec", and racing markets show their start time first ("14:30 2m Hcap").
+    ''' Dec", and racing markets show their start time first ("14:30 2m Hcap"). The markets of inPlay
+    ''' (the catalogue's in-play ones) are marked in play.
     ''' </summary>
-    Private Sub buildTree(ByVal catalogue As JArray)
+    Private Sub buildTree(ByVal catalogue As JArray, ByVal inPlay As JArray)
         Dim nodesByPath As New Hashtable
+        Dim inPlayIds As New HashSet(Of String)(If(inPlay, New JArray).Select(Function(x) x.Value(Of String)("marketId")))
         BeginUpdate()
         Try
             Nodes.Clear()
@@ -127,6 +130,9 @@ Partial Public Class MyTreeView
                 If group = "" Then group = "Other"
 
                 Dim sportNode As eventTreeNode = childNode(mainNode, nodesByPath, CInt(Val(mkt("eventType").Value(Of String)("id"))), exchangeId, sport, "")
+                ' A group without a competition (a country, or Other) is numbered below 0 in the
+                ' order the groups are made, so that getEvents finds each one by its own id.
+                If groupId = 0 Then groupId = -(nodesByPath.Count + 1)
                 Dim groupNode As eventTreeNode = childNode(sportNode, nodesByPath, groupId, exchangeId, group, "\" & sport)
                 Dim eventNode As eventTreeNode = childNode(groupNode, nodesByPath, CInt(Val(ev.Value(Of String)("id"))), exchangeId, ev.Value(Of String)("name"), "\" & sport & "\" & group)
 
@@ -136,6 +142,7 @@ Partial Public Class MyTreeView
                 Dim marketNode As eventTreeNode = newNode(CInt(Val(ids(1))), exchangeId, name, eventNode.path & "\" & eventNode.Text, startTime)
                 marketNode.bfEvent.parentId = eventNode.bfEvent.eventId
                 marketNode.bfEvent.isWinMarket = (mkt.Value(Of String)("marketName").ToUpper.Contains("PLACE") = False)
+                marketNode.bfEvent.inPlay = inPlayIds.Contains(mkt.Value(Of String)("marketId"))
                 eventNode.Nodes.Add(marketNode)
 
                 allNodes(marketNode.bfEvent.eventId) = marketNode
@@ -187,8 +194,10 @@ Partial Public Class MyTreeView
     End Function
 
     ''' <summary>
-    ''' The children of an event (or sport) node as "name|id", as getSports gives the sports;
-    ''' Nothing when the node is unknown or has none.
+    ''' The children of a sport, group or event node, each as seven "|" fields: "M" for a market
+    ''' else "E", name, id, start time (a market's own, else the first of the markets below it),
+    ''' exchange id, and the market's turn in play and starting price flags, which the tree does
+    ''' not hold (""). Nothing when the node is unknown or has none.
     ''' </summary>
     Public Function getEvents(ByVal eventId As Double) As String()
         If IsNothing(mainNode) Then Return Nothing
@@ -197,9 +206,18 @@ Partial Public Class MyTreeView
         Dim events(parent.Nodes.Count - 1) As String
         For i = 0 To parent.Nodes.Count - 1
             Dim nde As eventTreeNode = parent.Nodes(i)
-            events(i) = nde.bfEvent.eventName & "|" & nde.bfEvent.eventId
+            events(i) = String.Join("|", If(nde.bfEvent.startTime.HasValue, "M", "E"), nde.bfEvent.eventName, nde.bfEvent.eventId, Format(firstStart(nde), "s"), nde.bfEvent.exchangeId, "", "")
         Next
         Return events
+    End Function
+
+    Private Function firstStart(ByVal nde As eventTreeNode) As Date
+        If nde.bfEvent.startTime.HasValue Then Return nde.bfEvent.startTime.Value
+        Dim times As New List(Of Date)
+        For Each child As eventTreeNode In nde.Nodes
+            times.Add(firstStart(child))
+        Next
+        Return If(times.Count > 0, times.Min, Date.MinValue)
     End Function
 
     ''' <summary>

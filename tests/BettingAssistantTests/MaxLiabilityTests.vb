@@ -1,6 +1,5 @@
 Imports System.IO
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -15,13 +14,10 @@ Public Class MaxLiabilityTests
     Implements IDisposable
 
     Private Const marketId As String = "170000001"
-    Private ReadOnly exchange As New StandInExchange(1000)
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "settings-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly savedFolder As String = PortableSettingsProvider.settingsFolder
     Private ReadOnly settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
-    Private ReadOnly oldToken As String = exchAPI.exchSessionToken
     Private ReadOnly tab As betfairTabPage
 
     Public Sub New(ByVal fixture As MainWindowFixture)
@@ -34,11 +30,6 @@ Public Class MaxLiabilityTests
         exchange.addRunner("1." & marketId, 102, "Bravo")
         exchange.addOffer("1." & marketId, 101, "LAY", 5, 100)
         exchange.addOffer("1." & marketId, 102, "LAY", 5, 100)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
 
         tab = New betfairTabPage(False, Nothing, 0, 0)
         tab.currentMarketId = marketId
@@ -59,14 +50,11 @@ Public Class MaxLiabilityTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         tab.Dispose()
-        exchange.stop()
+        exchange.Dispose()
         settings.Reload()
         PortableSettingsProvider.settingsFolder = savedFolder
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Module1.maximumLiability = 0
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
-        exchAPI.exchSessionToken = oldToken
     End Sub
 
     Private Function exposure() As Double
@@ -98,5 +86,22 @@ Public Class MaxLiabilityTests
     Public Sub a_refused_lay_of_the_field_is_reported_as_an_error()
         Assert.Equal("ERROR_API_ERROR", tab.layField("5", "10", 0))
         Assert.Equal(0.0, exposure())
+    End Sub
+
+    ' Alpha's position loses 30 if it wins. A lay of 2 at 5 on Bravo risks 8 of its own and leaves
+    ' 28 on Alpha: above the cap against the market's position, within it per click.
+    <Fact>
+    Public Sub per_click_the_cap_holds_against_the_clicks_own_bets_alone()
+        tab.BetsData.Rows(0)("Liability") = "-30"
+        Dim layBravo = Sub() tab.backLaySelectionVerified(1, "cap test", "L", "5", "2", False, False, False, False, 0, "", -1, False, False, 0D, -2D, False, -1, False, False, False, 0D, False,
+                                                          True, -1, False, False, False, False, False, False, False, Nothing, "", False, False, False)
+        layBravo()
+        Assert.Equal(0.0, exposure())
+
+        settings.maxLiabilityPerClick = True
+        layBravo()
+        Assert.Equal(-8.0, exposure())
+        tab.multiBet({"a"}, {marketId}, {""}, {"102"}, {"Bravo"}, {"L"}, {"5"}, {"2"}, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "", False, Nothing, Nothing)
+        Assert.Equal(-16.0, exposure())
     End Sub
 End Class
