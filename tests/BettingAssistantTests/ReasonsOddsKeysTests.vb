@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Betting_Assistant
-Imports ExchangeStandIn
 Imports Xunit
 
 ''' <summary>
@@ -17,9 +16,7 @@ Public Class ReasonsOddsKeysTests
     Private Const marketId As String = "1.170000001"
     Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
     Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
-    Private ReadOnly exchange As New StandInExchange(1000)
-    Private ReadOnly oldApiURL As String = exchAPI.apiURL
-    Private ReadOnly oldAccountURL As String = exchAPI.accountURL
+    Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly main As Main
     Private ReadOnly tb As betfairTabPage
 
@@ -32,11 +29,6 @@ Public Class ReasonsOddsKeysTests
         exchange.addRunner(marketId, 102, "Bravo")
         exchange.addOffer(marketId, 101, "BACK", 3.1, 50)
         exchange.addOffer(marketId, 102, "BACK", 4.5, 50)
-        exchange.start()
-        exchAPI.whichProxy = exchAPI.Proxies.betfair
-        exchAPI.apiURL = exchange.baseAddress & "exchange/betting/rest/v1.0/"
-        exchAPI.accountURL = exchange.baseAddress & "exchange/account/rest/v1.0/"
-        exchAPI.exchSessionToken = exchange.newSession("tester")
         tb = New betfairTabPage(False, Nothing, 0, 0)
         main.TabControl1.TabPages.Add(tb)
         main.TabControl1.SelectedTab = tb
@@ -49,9 +41,7 @@ Public Class ReasonsOddsKeysTests
         Application.DoEvents()
         RemoveHandler Application.ThreadException, AddressOf windowError
         mainFormField.SetValue(Nothing, previousMainForm)
-        exchange.stop()
-        exchAPI.apiURL = oldApiURL
-        exchAPI.accountURL = oldAccountURL
+        exchange.Dispose()
     End Sub
 
     ''' <summary>An error of a control's drawing is written out and does not end the window.</summary>
