@@ -6,10 +6,10 @@ Imports Xunit
 
 ''' <summary>
 ''' The reasons of a tab's bets in the transaction log, odds below the ladder in an Excel trigger
-''' and the letter hot keys over the grid, through a tab of the shared main window on a market of
-''' the exchange stand-in.
+''' and the letter hot keys over the grid, through a tab on a market of the exchange stand-in. The
+''' tab sits in a main window of its own, the program's MainForm while a test runs, whose handle
+''' the transaction log needs.
 ''' </summary>
-<Collection("Main window")>
 Public Class ReasonsOddsKeysTests
     Implements IDisposable
 
@@ -20,9 +20,11 @@ Public Class ReasonsOddsKeysTests
     Private ReadOnly main As Main
     Private ReadOnly tb As betfairTabPage
 
-    Public Sub New(ByVal fixture As MainWindowFixture)
-        main = fixture.main
+    Public Sub New()
         AddHandler Application.ThreadException, AddressOf windowError
+        main = New Main With {.MyScale = New SizeF(1, 1)}
+        RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load"), EventHandler)
+        main.Show()
         mainFormField.SetValue(Nothing, main)
         exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
         exchange.addRunner(marketId, 101, "Alpha")
@@ -39,6 +41,7 @@ Public Class ReasonsOddsKeysTests
     Public Sub Dispose() Implements IDisposable.Dispose
         tb.closeMarket()
         Application.DoEvents()
+        main.Dispose()
         RemoveHandler Application.ThreadException, AddressOf windowError
         mainFormField.SetValue(Nothing, previousMainForm)
         exchange.Dispose()
@@ -58,17 +61,15 @@ Public Class ReasonsOddsKeysTests
         Loop
     End Sub
 
-    ' placeBets of the remoting interface backs both runners; each line of the log has the
+    ' placeBets of the remoting interface backs both runners; the log's line of each bet has the
     ' reason of its own bet.
     <Fact>
     Public Sub each_bet_of_a_remoting_placebets_has_its_reason_in_the_transaction_log()
         Dim log As ListBox = CType(main.transLogForm.Controls(0), ListBox)
-        Dim first As Integer = log.Items.Count
         Dim refs() As String = New RemoteLibRemoting().placeBets({0, 1}, {"B", "B"}, {2.0, 2.0}, {2.0, 2.0}, "", main.TabControl1.TabPages.IndexOf(tb), True, {"a", "b"}, 0, Nothing)
-        waitFor(Function() log.Items.Count = first + 2)
-        For i As Integer = 0 To 1
-            Assert.Equal({refs(i), "COM server"}, CStr(log.Items(first + i)).Split(CChar(vbTab)).Skip(2).Take(2))
-        Next
+        Dim reasons = Function(ref As String) log.Items.Cast(Of String).Select(Function(l) l.Split(CChar(vbTab))).Where(Function(f) f(2) = ref).Select(Function(f) f(3))
+        waitFor(Function() refs.All(Function(r) reasons(r).Any))
+        Assert.All(refs, Sub(r) Assert.Contains("COM server", reasons(r)))
     End Sub
 
     ' "BACK 0 5" typed into the first runner's trigger cells (Q5:S5) is refused with its reason in
