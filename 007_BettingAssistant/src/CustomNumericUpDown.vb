@@ -13,4 +13,13 @@ Public Class CustomNumericUpDown
     Private Sub CustomNumericUpDown_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ValueChanged
         RaiseEvent OnValueChanged(Me, e)
     End Sub
+
+    ''' <summary>
+    ''' A number typed into the box is taken when the box is left, which Mono's NumericUpDown
+    ''' does not do by itself.
+    ''' </summary>
+    Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+        ValidateEditText()
+        MyBase.OnLeave(e)
+    End Sub
 End Class

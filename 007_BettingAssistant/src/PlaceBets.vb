@@ -321,7 +321,7 @@ Public Class PlaceBets
         If inPlayBetType = 4 Then offsetKeep = 2
         Dim allowInPlay As Boolean = tabPage.marketInPlay Or offsetKeep <> 0
         Dim tOffset As New TickOffset(betRef, CInt(Val(selecIds)), selection, bidType, tickOffsetValue, 100, 100, tickOffsetDelay, tickOffsetFillPerc, ticksAsPerc, offsetKeep, allowInPlay, Not stopLossCancelAtInPlay, tickOffsetFixedOdds, autoLevel,
-                                      stopLoss, stopLossLevelLoss, slidingStopLoss, ticksAsPercStopLoss, stopLossOdds, chaseStopLoss, chaseStopLossDelay, tabPage)
+                                      stopLoss, stopLossLevelLoss, slidingStopLoss, ticksAsPercStopLoss, stopLossOdds, chaseStopLoss, chaseStopLossDelay, tabPage, dontWaitOffsetMatch)
 
     End Sub
 

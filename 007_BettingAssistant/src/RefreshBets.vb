@@ -53,6 +53,7 @@ Public Class RefreshBets
     Private nextFakeBetId As Long = -1
     Private unmatchedBets As New Hashtable
     Private disposed As Boolean
+    Private lastBetsShown As String
 
     Public Sub New(ByVal tb_ As betfairTabPage)
         tb = tb_
@@ -242,7 +243,8 @@ Public Class RefreshBets
     ''' bets, to the Liability column; whether it has unmatched bets, and what its own bets make if
     ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
     ''' BetsManData, one row a bet and state ("U" unmatched, "F" matched), and to the bets manager;
-    ''' and the level profit stakes that calcGreenUp works out from them.
+    ''' and the level profit stakes that calcGreenUp works out from them; then tells the tab's bet
+    ''' engines (betsUpdated), with whether the bets differ from those shown last.
     ''' </summary>
     Private Sub showInTab(ByVal bets As List(Of MUBet))
         Try
@@ -280,8 +282,12 @@ Public Class RefreshBets
                                                          tb.runnerName(bet.selectionId), bet.handicap.ToString, bet.betType.ToString, bet.price.ToString, bet.size.ToString}, True)
             Next
             tb.BetsManData.EndLoadData()
+            tb.lastBetsRefreshMarketId = CInt(Val(tb.currentMarketId))
             tb.showBetsManData()
             tb.calcGreenUp()
+            Dim betsShown As String = String.Join(";", bets.Select(Function(b) b.betId & b.betStatus.ToString & b.size & "@" & b.price))
+            tb.raiseBetsUpdated(betsShown <> lastBetsShown)
+            lastBetsShown = betsShown
             If tb.gridInterface.grid.Columns.Count > 0 Then tb.gridInterface.refreshCells()
         Catch ex As Exception
             logDiagnostic(tb, "Bets into the tab:" & ex.ToString)

@@ -36,6 +36,7 @@ Public Class TickOffset
     Private lastLadderIndicatorOdds, lastLadderStopLossIndicatorOdds As Decimal
     Private unmatchedStake, unmatchedOdds, matchedStake, matchedOdds As Decimal
     Private betFound As Boolean = False
+    Private dontWaitMatch As Boolean
     Private updateInProgress As Boolean
     ''' <summary>
     ''' Shared events: subscribers get updates from every instance. A stake of 0 means remove the
@@ -84,7 +85,7 @@ Public Class TickOffset
 
     Public Sub New(ByVal ref As Long, ByVal selecId_ As Integer, ByVal selecName_ As String, ByVal betType_ As String, ByVal offset_ As Integer, _
                    ByVal offsetIfWinPerc_ As Integer, ByVal offsetIfLosePerc_ As Integer, ByVal offsetDelay_ As Decimal, ByVal fillPerc_ As Integer, ByVal asPerc_ As Boolean, ByVal keepInPlay_ As Byte, ByVal allowInPlay_ As Boolean, ByVal allowStopLossInPlay_ As Boolean, ByVal fixedOdds_ As Decimal, ByVal levelProfit_ As Boolean, _
-                   ByVal stopLoss_ As Integer, ByVal levelLoss_ As Boolean, ByVal slidingStopLoss_ As Boolean, ByVal stopLossTicksAsPerc_ As Boolean, ByVal fixedStopLossOdds_ As Decimal, ByVal chaseStopLoss_ As Boolean, ByVal chaseStopLossDelay_ As Decimal, ByVal tb_ As betfairTabPage)
+                   ByVal stopLoss_ As Integer, ByVal levelLoss_ As Boolean, ByVal slidingStopLoss_ As Boolean, ByVal stopLossTicksAsPerc_ As Boolean, ByVal fixedStopLossOdds_ As Decimal, ByVal chaseStopLoss_ As Boolean, ByVal chaseStopLossDelay_ As Decimal, ByVal tb_ As betfairTabPage, Optional ByVal dontWaitMatch_ As Boolean = False)
 
         Try
             logD(String.Format("Tick offset for ref:{0} created.", ref))
@@ -116,6 +117,7 @@ Public Class TickOffset
             allowStopLossInPlay = allowStopLossInPlay_
             fixedOdds = fixedOdds_
             ausMarket = tb.ausMarket
+            dontWaitMatch = dontWaitMatch_
 
             ' These handlers, on shared events as well as tb, keep this instance alive and
             ' receiving events until the finalising branch of betsUpdatedMainThread removes them.
@@ -758,9 +760,10 @@ Public Class TickOffset
                 ' Reaching the fill threshold cancels the unmatched remainder of the original; a
                 ' threshold of 100 never cancels.
                 If fillPerc >= Me.fillPerc And Me.fillPerc < 100 Then tb.cancelBetByRef(betRef.ToString, "Remainder of tick offset bet cancelled because fill percentage " & Me.fillPerc.ToString & "% reached.", False, Nothing)
-                ' With tickOffsetWaitFullMatch set, no offset is placed until the fill threshold
-                ' is reached. Otherwise each newly matched chunk gets its own offset.
-                If totalProfit > 0 And Not My.Settings.tickOffsetWaitFullMatch Or totalProfit > 0 And My.Settings.tickOffsetWaitFullMatch And fillPerc >= Me.fillPerc Then
+                ' With tickOffsetWaitFullMatch set (and the tab's "Don't wait for match" not
+                ' ticked), no offset is placed until the fill threshold is reached. Otherwise each
+                ' newly matched chunk gets its own offset.
+                If totalProfit > 0 And Not (My.Settings.tickOffsetWaitFullMatch And Not dontWaitMatch) Or totalProfit > 0 And My.Settings.tickOffsetWaitFullMatch And fillPerc >= Me.fillPerc Then
                     If placedStake > 0 Then
                         ' Average odds of only the newly matched part, so each offset covers just
                         ' the stake matched since the last pass. Example: 20 already offset at 3.0

@@ -1274,7 +1274,8 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' Opens a market of the tree in this tab: reads it from the exchange (or takes marketResp),
     ''' sets the tab's market fields, fills the table's rows, builds the grid or the ladders,
-    ''' raises marketLoaded and has the price stream subscribe to it (a live market). Returns ""
+    ''' raises marketLoaded and has the price stream and the cash-out monitor subscribe to it (a
+    ''' live market). Returns ""
     ''' on success, else the reason; "COM goMarket node not found" when there is no node.
     ''' </summary>
     Public Function goMarket(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
@@ -1292,11 +1293,14 @@ Partial Public Class betfairTabPage
             marketDetails = marketResp.market
             currentMarketNode = nde
             pendingMarketId = ""
+            CashoutMonitor.unsubscribe(currentMarketId, Me)
             currentMarketId = marketDetails.marketId.ToString
+            CashoutMonitor.subscribe(currentMarketId)
             currentMarket = nde.Text
             If Not IsNothing(nde.path) Then marketPath = nde.path
             numberOfWinners = CByte(marketDetails.numberOfWinners)
             bspMarket = marketDetails.bspMarket
+            keepBetMarket = marketDetails.turnInPlay
             eventStart = marketDetails.marketTime
             hasSilks = marketDetails.hasSilks
             numberOfRunners = marketDetails.runners.Length

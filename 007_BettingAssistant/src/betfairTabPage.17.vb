@@ -279,8 +279,8 @@ Partial Public Class betfairTabPage
         fillKillDelay = New CustomNumericUpDown With {.DecimalPlaces = 1, .Minimum = 0, .Maximum = 3600, .Value = 5}
         addOptionsPage("Fill or kill", fillKillCheckBox, fillKillBfAPICheckBox, optionLabel("Delay (s)"), fillKillDelay)
 
-        backOffsetUpDown = New OffsetNumericUpDown
-        layOffsetUpDown = New OffsetNumericUpDown
+        backOffsetUpDown = New OffsetNumericUpDown With {.Minimum = -100}
+        layOffsetUpDown = New OffsetNumericUpDown With {.Minimum = -100}
         offsetRequestRightClickCB = New MyCheckBox With {.Text = "Right click"}
         addOptionsPage("Offset", optionLabel("Back"), backOffsetUpDown, optionLabel("Lay"), layOffsetUpDown, offsetRequestRightClickCB)
 

@@ -291,6 +291,7 @@ Partial Public Class betfairTabPage
                     RemoveHandler quickPickList.itemsDeleted, AddressOf quickPickItemsDeleted
 
                     RemoveHandler CashoutMonitor.cashoutStatusChanged, AddressOf cashOutStatusChanged
+                    CashoutMonitor.unsubscribe(currentMarketId, Me)
 
 
                 Case 2

@@ -555,4 +555,12 @@ Partial Class betfairTabPage
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Raised by the bets refresh once the bets are in BetsManData, for the tab's bet engines
+    ''' (TickOffset).
+    ''' </summary>
+    Public Sub raiseBetsUpdated(ByVal betsChanged As Boolean)
+        RaiseEvent betsUpdated(Me, betsChanged)
+    End Sub
+
 End Class
