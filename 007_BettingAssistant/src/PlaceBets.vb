@@ -221,6 +221,16 @@ Public Class PlaceBets
                         tabPage.updateActionLabel("Last action: Layed " & selection & " @ " & odds & " for " & currencySymbol & stake & " (" & desc & ")", Color.White)
                     End If
                 End If
+                ' In trading mode the bet opens a trade on its row, which the bets refresh follows
+                ' (betfairTabPage.followTrades) until TakeLevelProfit closes it.
+                If tradingMode And Not closeTrade And Not mirrorBet Then
+                    Dim tradeRef As String = newRef
+                    tabPage.Invoke(Sub()
+                                       tabPage.BetsData.Rows(id)("BetRef") = tradeRef
+                                       tabPage.BetsData.Rows(id)("RequestedStake") = stake
+                                       tabPage.BetsData.Rows(id)("BetStatus") = If(bidType = "B", "1", "2")
+                                   End Sub)
+                End If
                 If Not mirrorBet And (tickOffsetValue <> 0 Or tickOffsetFixedOdds <> 0 Or stopLoss <> 0 Or stopLossOdds <> 0) Then
                     MainForm.Invoke(New createTickOffsetDeleg(AddressOf createTickOffset), CLng(newRef))
                 End If

@@ -240,7 +240,8 @@ Public Class RefreshBets
 
     ''' <summary>
     ''' Writes the bets to the tab, on its thread: each runner's profit if it wins, over the matched
-    ''' bets, to the Liability column; whether it has unmatched bets, and what its own bets make if
+    ''' bets, to the Liability column, and the highest of them to highestProfit (what an auto
+    ''' cash-out level must stay under); whether it has unmatched bets, and what its own bets make if
     ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
     ''' BetsManData, one row a bet and state ("U" unmatched, "F" matched), and to the bets manager;
     ''' and the level profit stakes that calcGreenUp works out from them; then tells the tab's bet
@@ -271,6 +272,7 @@ Public Class RefreshBets
                     End If
                 Next
                 row("Liability") = Format(profit, "0.00")
+                If r = 0 OrElse profit > tb.highestProfit Then tb.highestProfit = profit
             Next
             tb.gridUnmatched = unmatched
             tb.gridProfit = ifWins
@@ -285,6 +287,7 @@ Public Class RefreshBets
             tb.lastBetsRefreshMarketId = CInt(Val(tb.currentMarketId))
             tb.showBetsManData()
             tb.calcGreenUp()
+            tb.followTrades(bets)
             Dim betsShown As String = String.Join(";", bets.Select(Function(b) b.betId & b.betStatus.ToString & b.size & "@" & b.price))
             tb.raiseBetsUpdated(betsShown <> lastBetsShown)
             lastBetsShown = betsShown

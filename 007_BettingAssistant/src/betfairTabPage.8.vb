@@ -132,6 +132,29 @@ Partial Public Class betfairTabPage
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Trading mode: the row of a trade (BetStatus "1" a back, "2" a lay, BetRef its bet) turns
+    ''' "3" or "4" once the bet is wholly matched, with its MatchedOdds; such a row's
+    ''' TradingModeLevelProfitStake (and the Alt one) is the stake that closes the trade alone at
+    ''' the level profit odds, for TakeLevelProfit. Called by the bets refresh after calcGreenUp.
+    ''' </summary>
+    Public Sub followTrades(ByVal bets As List(Of MUBet))
+        For Each row As DataRow In BetsData.Rows
+            Dim ref As String = row("BetRef").ToString
+            If (row("BetStatus").ToString = "1" Or row("BetStatus").ToString = "2") AndAlso Not bets.Exists(Function(b) b.betId.ToString = ref And b.betStatus = BetStatusEnum.U) Then
+                Dim matched As MUBet = bets.Find(Function(b) b.betId.ToString = ref)
+                If Not IsNothing(matched) Then
+                    row("MatchedOdds") = matched.price.ToString
+                    row("BetStatus") = If(row("BetStatus").ToString = "1", "3", "4")
+                End If
+            End If
+            If row("BetStatus").ToString = "3" Or row("BetStatus").ToString = "4" Then
+                Dim value As Decimal = getVal(row("RequestedStake").ToString) * getVal(row("MatchedOdds").ToString)
+                If getVal(row("LevelProfitOdds").ToString) > 0 Then row("TradingModeLevelProfitStake") = Math.Round(value / getVal(row("LevelProfitOdds").ToString), 2).ToString
+                If getVal(row("AltLevelProfitOdds").ToString) > 0 Then row("AltTradingModeLevelProfitStake") = Math.Round(value / getVal(row("AltLevelProfitOdds").ToString), 2).ToString
+            End If
+        Next
+    End Sub
 
     Public Sub IncDecOddsClick(ByVal r As Integer, ByVal nme As String)
         Try
