@@ -6,44 +6,17 @@ Imports Xunit
 
 ''' <summary>
 ''' Bets placed from a market tab (price and ladder clicks, the field, close all positions) and the tab's
-''' bets and profit columns, through the tab's own code against the exchange stand-in. The tab
-''' sits in a main window of its own, the program's MainForm while a test runs, shown with its
-''' Load handler (the sign-in and the subscription check) taken off.
+''' bets and profit columns, through the tab's own code against the exchange stand-in
+''' (MarketTabFixture).
 ''' </summary>
 Public Class TabBetsTests
     Implements IDisposable
 
-    Private Const marketId As String = "1.170000001"
-    Private ReadOnly exchange As New ExchangeFixture
-    Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
-    Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
-    Private ReadOnly main As Main
-    Private ReadOnly tab As betfairTabPage
-
-    Public Sub New()
-        exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
-        exchange.addRunner(marketId, 101, "Alpha")
-        exchange.addRunner(marketId, 102, "Bravo")
-        exchange.addOffer(marketId, 101, "BACK", 3.0, 100)
-        exchange.addOffer(marketId, 101, "LAY", 3.2, 100)
-        exchange.addOffer(marketId, 102, "BACK", 2.0, 100)
-        exchange.addOffer(marketId, 102, "LAY", 2.1, 100)
-        main = New Main
-        RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load", False), EventHandler)
-        main.MyScale = GetScaleFactorFor1080p()
-        main.Show()
-        mainFormField.SetValue(Nothing, main)
-        tab = New betfairTabPage(False, Nothing, 0, 0)
-        main.TabControl1.TabPages.Add(tab)
-        Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase"}, "Horse Racing\Newbury")
-        Assert.Equal("", tab.goMarket(node, False, False, False, Nothing))
-    End Sub
+    Private ReadOnly fixture As New MarketTabFixture
+    Private ReadOnly tab As betfairTabPage = fixture.tab
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        tab.refreshBetsObj.dispose()
-        main.Dispose()
-        mainFormField.SetValue(Nothing, previousMainForm)
-        exchange.Dispose()
+        fixture.Dispose()
     End Sub
 
     ''' <summary>The prices the tab's table shows for a runner, as the price refresh writes them.</summary>
