@@ -563,4 +563,12 @@ Partial Class betfairTabPage
         RaiseEvent betsUpdated(Me, betsChanged)
     End Sub
 
+    ''' <summary>
+    ''' The status bar's tick offset panel follows the top-level page's Ticks, as its stop loss
+    ''' panel follows the Stop loss page.
+    ''' </summary>
+    Private Sub tickOffset_OnValueChanged(sender As Object, e As EventArgs) Handles tickOffset.OnValueChanged
+        If Not beingCreated AndAlso IsNothing(parentTabPage) Then MainForm.StatusBarPanel4.Text = If(tickOffset.Value = 0, "Tick offset: off", "Tick offset: " & tickOffset.Value.ToString)
+    End Sub
+
 End Class
