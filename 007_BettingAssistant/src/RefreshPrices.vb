@@ -38,6 +38,7 @@ Public Class RefreshPrices
                         decomp.decompressMarketPrices(prices, tb, tb.asianMarket)
                         tb.marketPricesDecomp = decomp
                         currentMarketId = marketId
+                        tb.lastMarketIdRefreshed = marketId
                         shown = decomp
                         If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishPrices(tb)
                     Else
