@@ -251,7 +251,7 @@ Partial Public Class betfairTabPage
         autoRefresh = autoRefreshTickBox.Checked
         fullStreamCheckBox = New MyCheckBox With {.Text = "Full stream", .Checked = My.Settings.fullStreamByDefault, .Visible = My.Settings.streamPrices}
         fullStreamingEnabled = fullStreamCheckBox.Checked
-        throttleUpDown = New NumericUpDown With {.Minimum = 0, .Maximum = 1000}
+        throttleUpDown = New CustomNumericUpDown With {.Minimum = 0, .Maximum = 1000}
         throttleChanged()
         verifyBetsCheckBox = New MyCheckBox With {.Text = "Verify bets"}
         tradingModeCheckBox = New CheckBox With {.Text = "Trading mode"}
