@@ -241,11 +241,12 @@ Public Class RefreshBets
     ''' <summary>
     ''' Writes the bets to the tab, on its thread: each runner's profit if it wins, over the matched
     ''' bets, to the Liability column, and the highest of them to highestProfit (what an auto
-    ''' cash-out level must stay under); whether it has unmatched bets, and what its own bets make if
-    ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
+    ''' cash-out level must stay under); whether it has unmatched bets, and what its own bets make
+    ''' if it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
     ''' BetsManData, one row a bet and state ("U" unmatched, "F" matched), and to the bets manager;
-    ''' and the level profit stakes that calcGreenUp works out from them; then tells the tab's bet
-    ''' engines (betsUpdated), with whether the bets differ from those shown last.
+    ''' the level profit stakes that calcGreenUp works out from them, and the trades of trading
+    ''' mode (followTrades). Then it tells the tab's bet engines (betsUpdated), with whether the
+    ''' bets differ from those shown last.
     ''' </summary>
     Private Sub showInTab(ByVal bets As List(Of MUBet))
         Try

@@ -1274,9 +1274,9 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' Opens a market of the tree in this tab: reads it from the exchange (or takes marketResp),
     ''' sets the tab's market fields, fills the table's rows, builds the grid or the ladders,
-    ''' raises marketLoaded and has the price stream and the cash-out monitor subscribe to it (a
-    ''' live market). Returns ""
-    ''' on success, else the reason; "COM goMarket node not found" when there is no node.
+    ''' raises marketLoaded and has the price stream (a live market) and the cash-out monitor
+    ''' subscribe to it. Returns "" on success, else the reason; "COM goMarket node not found" when
+    ''' there is no node.
     ''' </summary>
     Public Function goMarket(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
         If IsNothing(nde) OrElse IsNothing(nde.bfEvent) Then Return "COM goMarket node not found"
