@@ -37,6 +37,7 @@ Public Class RefreshPrices
                         Dim decomp As New DecompressedMarketPrices
                         decomp.decompressMarketPrices(prices, tb, tb.asianMarket)
                         tb.marketPricesDecomp = decomp
+                        tb.marketStateRefreshed(decomp, currentMarketId = marketId)
                         currentMarketId = marketId
                         tb.lastMarketIdRefreshed = marketId
                         shown = decomp

@@ -425,8 +425,9 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' The worst loss of the market if the bet were matched: the most negative of the positions
     ''' (the grid's "Liability" column, the profit if that selection wins) after the bet, as a
-    ''' positive amount; 0 when no outcome loses. The bet's row is found by selecId when it is not
-    ''' 0, else it is row r. An SP lay counts its stake as the liability.
+    ''' positive amount; 0 when no outcome loses. With the maximum liability per click, the positions
+    ''' start at 0, so the bet's own worst loss counts. The bet's row is found by selecId when it is
+    ''' not 0, else it is row r. An SP lay counts its stake as the liability.
     ''' </summary>
     Public Function getMaxLiability(ByVal r As Integer, ByVal bidType As String, ByVal odds As Decimal, ByVal stake As Decimal, ByVal spBet As Boolean, ByVal selecId As Long) As Decimal
         Try
@@ -443,7 +444,7 @@ Partial Public Class betfairTabPage
             If spBet And bidType = "L" Then winAmount = stake
             Dim worst As Decimal = 0
             For i = 0 To BetsData.Rows.Count - 1
-                Dim pos As Decimal = getVal(BetsData.Rows(i)("Liability").ToString)
+                Dim pos As Decimal = If(My.Settings.maxLiabilityPerClick, 0D, getVal(BetsData.Rows(i)("Liability").ToString))
                 If bidType = "B" Then
                     If i = betRow Then pos += winAmount Else pos -= stake
                 Else
@@ -528,7 +529,8 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' The worst loss of a multi-bet if all its bets were matched: for each of its markets, the
     ''' most negative of the grid's positions (its "Liability" column) with the market's bets
-    ''' applied together, as getMaxLiability does for one bet; the largest over the markets.
+    ''' applied together, as getMaxLiability does for one bet (per click, from positions of 0); the
+    ''' largest over the markets.
     ''' </summary>
     Private Function getMultiBetMaxLiability(ByVal req As MultiBetRequest) As Decimal
         Dim result As Decimal = 0
@@ -538,7 +540,7 @@ Partial Public Class betfairTabPage
             Dim worst As Decimal = 0
             For Each row As DataRow In BetsData.Rows
                 If row("MarketId").ToString <> mkt Then Continue For
-                Dim pos As Decimal = getVal(row("Liability").ToString)
+                Dim pos As Decimal = If(My.Settings.maxLiabilityPerClick, 0D, getVal(row("Liability").ToString))
                 For i = 0 To req.selec.Length - 1
                     If String.IsNullOrEmpty(req.selec(i)) OrElse req.market(i) <> mkt Then Continue For
                     Dim stake As Decimal = getVal(req.betStake(i))
@@ -1317,6 +1319,8 @@ Partial Public Class betfairTabPage
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)
                     setColumnIfPresent(row, "index", BetsData.Rows.Count)
                     setColumnIfPresent(row, "Reverse bet", False.ToString)
+                    setColumnIfPresent(row, "Back Stake", If(My.Settings.defaultBackStake <> 0, My.Settings.defaultBackStake.ToString, ""))
+                    setColumnIfPresent(row, "Lay Stake", If(My.Settings.defaultLayStake <> 0, My.Settings.defaultLayStake.ToString, ""))
                     BetsData.Rows.Add(row)
                 Next
                 gridLastTradedPrice = Nothing
@@ -1330,6 +1334,8 @@ Partial Public Class betfairTabPage
             RaiseEvent marketLoaded()
             If Not IsNothing(marketLoadedFlag) Then marketLoadedFlag.Set()
             refreshBetsActive = True
+            ' The market's bets as they stand, which the order stream only sends again on a change.
+            requestBetsRefresh()
             If Not IsNothing(exchAPI.bfStream) And Not historicMarket Then exchAPI.bfStream.checkResubRequired()
             Return ""
         Catch ex As Exception
@@ -1392,6 +1398,37 @@ Partial Public Class betfairTabPage
         gridInterface.refreshCells()
         updateTotalMatched(marketMatched)
         RaiseEvent pricesDisplayUpdated(Me)
+    End Sub
+
+    ''' <summary>
+    ''' The market's state as a prices refresh read it. On a refresh of the same market as the last
+    ''' one, a market that suspends, one that turns in play, and the time secondsFromEventStartAlert
+    ''' before the event's start each play their sound once; a newly shown market only sets where
+    ''' it stands.
+    ''' </summary>
+    Public Sub marketStateRefreshed(ByVal decomp As DecompressedMarketPrices, ByVal sameMarket As Boolean)
+        Dim startDue As Boolean = (eventStart - Now).TotalSeconds <= My.Settings.secondsFromEventStartAlert
+        If sameMarket Then
+            If decomp.marketSuspended And Not suspendPlayed Then playAlert("Market suspended", My.Settings.suspendSoundEnabled, My.Settings.suspendWAV)
+            If decomp.marketInPlay And Not prevMarketInPlay Then playAlert("Market in play", My.Settings.marketInPlayWAVEnabled, My.Settings.marketInPlayWAV)
+            If startDue And Not countDownWAVPlayed Then playAlert("Event start", My.Settings.eventStartSoundEnabled, My.Settings.eventStartWAV)
+        End If
+        suspendPlayed = decomp.marketSuspended
+        prevMarketInPlay = decomp.marketInPlay
+        countDownWAVPlayed = startDue
+    End Sub
+
+    ''' <summary>
+    ''' Plays the sound of an alert that is enabled, while the tab's sound notifications are on
+    ''' (the status bar's sound panel switches them); the diagnostic log says it played or why not.
+    ''' </summary>
+    Public Sub playAlert(ByVal alert As String, ByVal enabled As Boolean, ByVal wavFile As String)
+        If Not enabled Then Exit Sub
+        If soundNotificationsEnabled Then
+            PlayWav(wavFile, Me, alert & " sound")
+        Else
+            logDiagnostic(Me, alert & " sound not played: the tab's sound notifications are off")
+        End If
     End Sub
 
     Private Sub setColumnIfPresent(ByVal row As DataRow, ByVal col As String, ByVal v As Object)
