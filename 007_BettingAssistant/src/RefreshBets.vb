@@ -53,6 +53,7 @@ Public Class RefreshBets
     Private nextFakeBetId As Long = -1
     Private unmatchedBets As New Hashtable
     Private disposed As Boolean
+    Private lastBetsShown As String
     ''' <summary>
     ''' The market of the last refresh that read its bets, whose matched bets the next one compares.
     ''' </summary>
@@ -248,10 +249,13 @@ Public Class RefreshBets
 
     ''' <summary>
     ''' Writes the bets to the tab, on its thread: each runner's profit if it wins, over the matched
-    ''' bets, to the Liability column; whether it has unmatched bets, and what its own bets make if
-    ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
+    ''' bets, to the Liability column, and the highest of them to highestProfit (what an auto
+    ''' cash-out level must stay under); whether it has unmatched bets, and what its own bets make
+    ''' if it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
     ''' BetsManData, one row a bet and state ("U" unmatched, "F" matched), and to the bets manager;
-    ''' and the level profit stakes that calcGreenUp works out from them.
+    ''' the level profit stakes that calcGreenUp works out from them, and the trades of trading
+    ''' mode (followTrades). Then it tells the tab's bet engines (betsUpdated), with whether the
+    ''' bets differ from those shown last.
     ''' </summary>
     Private Sub showInTab(ByVal bets As List(Of MUBet))
         Try
@@ -278,6 +282,7 @@ Public Class RefreshBets
                     End If
                 Next
                 row("Liability") = Format(profit, "0.00")
+                If r = 0 OrElse profit > tb.highestProfit Then tb.highestProfit = profit
             Next
             tb.gridUnmatched = unmatched
             tb.gridProfit = ifWins
@@ -289,8 +294,13 @@ Public Class RefreshBets
                                                          tb.runnerName(bet.selectionId), bet.handicap.ToString, bet.betType.ToString, bet.price.ToString, bet.size.ToString}, True)
             Next
             tb.BetsManData.EndLoadData()
+            tb.lastBetsRefreshMarketId = CInt(Val(tb.currentMarketId))
             tb.showBetsManData()
             tb.calcGreenUp()
+            tb.followTrades(bets)
+            Dim betsShown As String = String.Join(";", bets.Select(Function(b) b.betId & b.betStatus.ToString & b.size & "@" & b.price))
+            tb.raiseBetsUpdated(betsShown <> lastBetsShown)
+            lastBetsShown = betsShown
             If tb.gridInterface.grid.Columns.Count > 0 Then tb.gridInterface.refreshCells()
         Catch ex As Exception
             logDiagnostic(tb, "Bets into the tab:" & ex.ToString)

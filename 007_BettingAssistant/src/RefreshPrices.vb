@@ -39,6 +39,7 @@ Public Class RefreshPrices
                         tb.marketPricesDecomp = decomp
                         tb.marketStateRefreshed(decomp, currentMarketId = marketId)
                         currentMarketId = marketId
+                        tb.lastMarketIdRefreshed = marketId
                         shown = decomp
                         If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishPrices(tb)
                     Else

@@ -264,7 +264,7 @@ Partial Public Class betfairTabPage
         autoRefresh = autoRefreshTickBox.Checked
         fullStreamCheckBox = New MyCheckBox With {.Text = "Full stream", .Checked = My.Settings.fullStreamByDefault, .Visible = My.Settings.streamPrices}
         fullStreamingEnabled = fullStreamCheckBox.Checked
-        throttleUpDown = New NumericUpDown With {.Minimum = 0, .Maximum = 1000}
+        throttleUpDown = New CustomNumericUpDown With {.Minimum = 0, .Maximum = 1000}
         throttleChanged()
         verifyBetsCheckBox = New MyCheckBox With {.Text = "Verify bets"}
         tradingModeCheckBox = New CheckBox With {.Text = "Trading mode"}
@@ -292,8 +292,8 @@ Partial Public Class betfairTabPage
         fillKillDelay = New CustomNumericUpDown With {.DecimalPlaces = 1, .Minimum = 0, .Maximum = 3600, .Value = 5}
         addOptionsPage("Fill or kill", fillKillCheckBox, fillKillBfAPICheckBox, optionLabel("Delay (s)"), fillKillDelay)
 
-        backOffsetUpDown = New OffsetNumericUpDown
-        layOffsetUpDown = New OffsetNumericUpDown
+        backOffsetUpDown = New OffsetNumericUpDown With {.Minimum = -100}
+        layOffsetUpDown = New OffsetNumericUpDown With {.Minimum = -100}
         offsetRequestRightClickCB = New MyCheckBox With {.Text = "Right click"}
         addOptionsPage("Offset", optionLabel("Back"), backOffsetUpDown, optionLabel("Lay"), layOffsetUpDown, offsetRequestRightClickCB)
 
