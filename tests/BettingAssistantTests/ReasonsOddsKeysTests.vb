@@ -6,45 +6,27 @@ Imports Xunit
 
 ''' <summary>
 ''' The reasons of a tab's bets in the transaction log, odds below the ladder in an Excel trigger
-''' and the letter hot keys over the grid, through a tab on a market of the exchange stand-in. The
-''' tab sits in a main window of its own, the program's MainForm while a test runs, whose handle
-''' the transaction log needs.
+''' and the letter hot keys over the grid, through the market tab of a main window of its own on
+''' the exchange stand-in.
 ''' </summary>
 Public Class ReasonsOddsKeysTests
     Implements IDisposable
 
-    Private Const marketId As String = "1.170000001"
-    Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
-    Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
-    Private ReadOnly exchange As New ExchangeFixture
+    Private ReadOnly market As MarketTabFixture
     Private ReadOnly main As Main
     Private ReadOnly tb As betfairTabPage
 
     Public Sub New()
         AddHandler Application.ThreadException, AddressOf windowError
-        main = New Main With {.MyScale = New SizeF(1, 1)}
-        RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load"), EventHandler)
-        main.Show()
-        mainFormField.SetValue(Nothing, main)
-        exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
-        exchange.addRunner(marketId, 101, "Alpha")
-        exchange.addRunner(marketId, 102, "Bravo")
-        exchange.addOffer(marketId, 101, "BACK", 3.1, 50)
-        exchange.addOffer(marketId, 102, "BACK", 4.5, 50)
-        tb = New betfairTabPage(False, Nothing, 0, 0)
-        main.TabControl1.TabPages.Add(tb)
-        main.TabControl1.SelectedTab = tb
-        Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .isWinMarket = True}, "\Horse Racing\Newbury")
-        Assert.Equal("", tb.goMarket(node, False, False, False, Nothing))
+        market = New MarketTabFixture
+        main = Module1.MainForm
+        tb = market.tab
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        tb.closeMarket()
+        market.Dispose()
         Application.DoEvents()
-        main.Dispose()
         RemoveHandler Application.ThreadException, AddressOf windowError
-        mainFormField.SetValue(Nothing, previousMainForm)
-        exchange.Dispose()
     End Sub
 
     ''' <summary>An error of a control's drawing is written out and does not end the window.</summary>
