@@ -16,6 +16,7 @@ Public Class ProgramBehindTheCheck
     Public Const marketId As Integer = 170000001
     Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
     Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
+    Private ReadOnly listeners() As TraceListener = Trace.Listeners.Cast(Of TraceListener).ToArray
     Public ReadOnly exchange As New ExchangeFixture
     Public ReadOnly port As String = CStr(20000 + Process.GetCurrentProcess.Id Mod 10000)
     Public main As Main
@@ -50,11 +51,13 @@ Public Class ProgramBehindTheCheck
     End Sub
 
     ''' <summary>
-    ''' Closes the window without saving the settings, and gives MainForm back.
+    ''' Closes the window without saving the settings, and gives MainForm back and the trace
+    ''' listeners as they were.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         GetType(Main).GetField("closeSilently", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, True)
         main.Invoke(Sub() main.Close())
+        closeLogsSince(listeners)
         mainFormField.SetValue(Nothing, previousMainForm)
         exchange.Dispose()
     End Sub
@@ -69,6 +72,18 @@ Public Class ProgramBehindTheCheck
         main.selectMarketTreeFrm.Show()
         main.selectMarketTreeFrm.selectMarketTree.listMarkets(True)
         main.TabControl1.TabPages.Add(New betfairTabPage(False, Nothing, 0, 0))
+    End Sub
+
+    ''' <summary>
+    ''' Closes the diagnostic logs that the program's start opened since before was taken. Each
+    ''' start opens the same file, which a second log can't open under Mono: its error would keep
+    ''' each line from the trace listeners after it.
+    ''' </summary>
+    Public Shared Sub closeLogsSince(ByVal before() As TraceListener)
+        For Each l As Microsoft.VisualBasic.Logging.FileLogTraceListener In Trace.Listeners.OfType(Of Microsoft.VisualBasic.Logging.FileLogTraceListener).Where(Function(f) f.BaseFileName = "BA_Diagnostic" And Not before.Contains(f)).ToArray
+            Trace.Listeners.Remove(l)
+            l.Close()
+        Next
     End Sub
 
     Private Sub callPrivate(ByVal name As String)

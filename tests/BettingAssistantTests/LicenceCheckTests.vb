@@ -29,6 +29,7 @@ Public Class LicenceCheckTests
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "settings-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly savedFolder As String = PortableSettingsProvider.settingsFolder
     Private ReadOnly savedProfile As String = currentProfile
+    Private ReadOnly listeners() As TraceListener = Trace.Listeners.Cast(Of TraceListener).ToArray
     Private main As Main
 
     Public Sub New()
@@ -47,6 +48,7 @@ Public Class LicenceCheckTests
             main.Invoke(Sub() main.Close())
         End If
         mainFormField.SetValue(Nothing, previousMainForm)
+        ProgramBehindTheCheck.closeLogsSince(listeners)
         serviceSettings("BA_Launcher_raldador_Service1") = oldServiceURL
         currentProfile = savedProfile
         PortableSettingsProvider.settingsFolder = savedFolder
