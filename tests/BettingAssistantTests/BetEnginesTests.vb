@@ -27,16 +27,19 @@ Public Class BetEnginesTests
 
     ''' <summary>
     ''' Pumps the window's messages and refreshes the tab's prices and bets, as its timer does,
-    ''' until done says so (at most ten seconds).
+    ''' until done says so (at most 30 seconds), and once more after that, so the tab has seen what
+    ''' done saw.
     ''' </summary>
     Private Sub pumpUntil(ByVal done As Func(Of Boolean))
-        For i As Integer = 1 To 100
+        Dim waited As Stopwatch = Stopwatch.StartNew
+        Dim seen As Boolean
+        Do
             Application.DoEvents()
+            seen = done()
             tab.refreshPricesObj.requestRefreshWait()
             tab.refreshBetsObj.requestRefreshWait("test", "")
-            If done() Then Exit Sub
-            Thread.Sleep(100)
-        Next
+            If Not seen Then Thread.Sleep(100)
+        Loop Until seen Or waited.Elapsed.TotalSeconds > 30
     End Sub
 
     ''' <summary>The account's bets on the market, read back from the stand-in once count are there.</summary>

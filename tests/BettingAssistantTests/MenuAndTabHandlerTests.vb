@@ -14,6 +14,8 @@ Public Class MenuAndTabHandlerTests
     Private Const marketId As String = "1.170000001"
     Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly main As Main
+    ' The tabs a test opened, taken out of the window with their refresh off when it ends.
+    Private ReadOnly tabs As New List(Of betfairTabPage)
 
     Public Sub New(ByVal fixture As MainWindowFixture)
         main = fixture.main
@@ -27,15 +29,23 @@ Public Class MenuAndTabHandlerTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each tb As betfairTabPage In tabs
+            MarketTabTests.stopRefresh(tb)
+            main.TabControl1.TabPages.Remove(tb)
+        Next
         exchange.Dispose()
     End Sub
 
     ''' <summary>
-    ''' A tab showing the stand-in's market, with the best back prices in its grid's rows as the
-    ''' price display shows them (odds, line feed, money available).
+    ''' A tab of the main window showing the stand-in's market, with the best back prices in its
+    ''' grid's rows as the price display shows them (odds, line feed, money available). In the
+    ''' window, the bets refresh that the opening starts writes to the tab on the window's thread.
     ''' </summary>
     Private Function openMarketTab() As betfairTabPage
         Dim tb As New betfairTabPage(False, Nothing, 0, 0)
+        tabs.Add(tb)
+        main.TabControl1.TabPages.Add(tb)
+        main.TabControl1.SelectedTab = tb
         Dim nde As New eventTreeNode(New BetfairEvent With {.eventId = 170000001, .eventName = "2m Hcap Chase", .startTime = Now.AddHours(1)}, "\Horse Racing\GB\Newbury")
         nde.Text = "2m Hcap Chase"
         Assert.Equal("", tb.goMarket(nde, True, False, False, Nothing))
