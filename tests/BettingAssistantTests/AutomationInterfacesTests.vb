@@ -19,6 +19,8 @@ Public Class ProgramBehindTheCheck
     Private ReadOnly listeners() As TraceListener = Trace.Listeners.Cast(Of TraceListener).ToArray
     Public ReadOnly exchange As New ExchangeFixture
     Public ReadOnly port As String = CStr(20000 + Process.GetCurrentProcess.Id Mod 10000)
+    Private ReadOnly oldPort As String = Betting_Assistant.My.MySettings.Default.comPort
+    Private ReadOnly oldStreamAddress As String = Betting_Assistant.My.MySettings.Default.streamServiceAddress
     Public main As Main
 
     Public Sub New()
@@ -51,13 +53,15 @@ Public Class ProgramBehindTheCheck
     End Sub
 
     ''' <summary>
-    ''' Closes the window without saving the settings, and gives MainForm back and the trace
-    ''' listeners as they were.
+    ''' Closes the window without saving the settings, and gives MainForm back, and the trace
+    ''' listeners and the settings it changed as they were.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         GetType(Main).GetField("closeSilently", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, True)
         main.Invoke(Sub() main.Close())
         closeLogsSince(listeners)
+        Betting_Assistant.My.MySettings.Default.comPort = oldPort
+        Betting_Assistant.My.MySettings.Default("streamServiceAddress") = oldStreamAddress
         mainFormField.SetValue(Nothing, previousMainForm)
         exchange.Dispose()
     End Sub

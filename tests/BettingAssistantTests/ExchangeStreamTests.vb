@@ -15,6 +15,8 @@ Public Class ExchangeStreamTests
     Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
     Private ReadOnly oldAddress As String = settings.streamServiceAddress
+    Private ReadOnly oldStreamPrices As Boolean = settings.streamPrices
+    Private ReadOnly oldStreamOrders As Boolean = settings.streamOrders
     Private ReadOnly oldStream As PricesStream = exchAPI.bfStream
     Private ReadOnly oldOrderStream As BetfairOrderStream = exchAPI.bfOrderStream
     Private ReadOnly updated As New AutoResetEvent(False)
@@ -38,6 +40,8 @@ Public Class ExchangeStreamTests
         exchAPI.bfOrderStream = oldOrderStream
         exchange.Dispose()
         settings("streamServiceAddress") = oldAddress
+        settings.streamPrices = oldStreamPrices
+        settings.streamOrders = oldStreamOrders
     End Sub
 
     Private Shared Sub waitFor(ByVal condition As Func(Of Boolean))

@@ -51,8 +51,8 @@ Public Class MaxLiabilityTests
     Public Sub Dispose() Implements IDisposable.Dispose
         tab.Dispose()
         exchange.Dispose()
-        settings.Reload()
         PortableSettingsProvider.settingsFolder = savedFolder
+        settings.Reload()
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Module1.maximumLiability = 0
     End Sub

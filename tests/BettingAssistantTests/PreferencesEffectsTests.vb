@@ -45,8 +45,8 @@ Public Class PreferencesEffectsTests
             tb.Dispose()
         End If
         exchange.Dispose()
-        settings.Reload()
         PortableSettingsProvider.settingsFolder = savedFolder
+        settings.Reload()
         Directory.Delete(folder, True)
     End Sub
 
