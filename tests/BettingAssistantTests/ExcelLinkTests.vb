@@ -32,7 +32,7 @@ Public Class ExcelLinkTests
         exchange.addOffer(marketId, 102, "BACK", 4.5, 40)
         Directory.CreateDirectory(folder)
         File.WriteAllText(book, "Sheet1" & vbLf)
-        AddHandler Application.ThreadException, AddressOf windowError
+        WindowErrors.writeOut()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -41,7 +41,6 @@ Public Class ExcelLinkTests
             ' The closed tab's controls handle the messages still queued for them here.
             Application.DoEvents()
         End If
-        RemoveHandler Application.ThreadException, AddressOf windowError
         exchange.Dispose()
         Directory.Delete(folder, True)
     End Sub
@@ -56,12 +55,6 @@ Public Class ExcelLinkTests
         tb.connectExcel(New betfairTabPage.excelConnectionInfo With {.excelFileName = book, .excelWorkBook = bookName, .excelSheet = "Sheet1", .excelCell = "A1"})
         Return tb
     End Function
-
-    ''' <summary>An error of a control's drawing while the window's messages are handled is
-    ''' written out, and does not end the window.</summary>
-    Private Sub windowError(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
-        Console.WriteLine("Window error: " & e.Exception.Message)
-    End Sub
 
     ''' <summary>A refresh of the tab's prices, which then go to its sheet; the window's
     ''' messages are handled meanwhile, as the prices are shown on its thread.</summary>

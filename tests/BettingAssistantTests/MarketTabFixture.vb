@@ -20,6 +20,7 @@ Public Class MarketTabFixture
     Public ReadOnly tab As betfairTabPage
 
     Public Sub New()
+        WindowErrors.writeOut()
         exchange.addMarket(marketId, "2m Hcap Chase", 7, "Horse Racing", 30000001, "Newbury", Date.UtcNow.AddHours(1))
         exchange.addRunner(marketId, 101, "Alpha")
         exchange.addRunner(marketId, 102, "Bravo")

@@ -33,6 +33,8 @@ Public Class MenuAndTabHandlerTests
             MarketTabTests.stopRefresh(tb)
             main.TabControl1.TabPages.Remove(tb)
         Next
+        ' The bets refreshes that wait for the window's thread end here.
+        Application.DoEvents()
         exchange.Dispose()
     End Sub
 
@@ -132,6 +134,7 @@ Public Class MainWindowFixture
     Public ReadOnly main As New Main With {.MyScale = New SizeF(1, 1)}
 
     Public Sub New()
+        WindowErrors.writeOut()
         RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load"), EventHandler)
         main.Show()
     End Sub

@@ -16,6 +16,7 @@ Public Class PreferencesTests
     Private changedEvents As Integer
 
     Public Sub New()
+        WindowErrors.writeOut()
         PortableSettingsProvider.settingsFolder = folder
     End Sub
 

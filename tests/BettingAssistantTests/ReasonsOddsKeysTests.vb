@@ -17,7 +17,7 @@ Public Class ReasonsOddsKeysTests
     Private ReadOnly tb As betfairTabPage
 
     Public Sub New()
-        AddHandler Application.ThreadException, AddressOf windowError
+        WindowErrors.writeOut()
         market = New MarketTabFixture
         main = Module1.MainForm
         tb = market.tab
@@ -26,12 +26,6 @@ Public Class ReasonsOddsKeysTests
     Public Sub Dispose() Implements IDisposable.Dispose
         market.Dispose()
         Application.DoEvents()
-        RemoveHandler Application.ThreadException, AddressOf windowError
-    End Sub
-
-    ''' <summary>An error of a control's drawing is written out and does not end the window.</summary>
-    Private Sub windowError(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
-        Console.WriteLine("Window error: " & e.Exception.Message)
     End Sub
 
     ''' <summary>The window's messages are handled until the condition holds, for 30 s at most.</summary>

@@ -7,6 +7,10 @@ Imports Xunit
 ''' </summary>
 Public Class WindowsEntryPointsTests
 
+    Public Sub New()
+        WindowErrors.writeOut()
+    End Sub
+
     ''' <summary>
     ''' The market tree's panel: a tree taller than the panel fits the panel's width and keeps its
     ''' own vertical scroll bar in view, and opening a node refits it.
