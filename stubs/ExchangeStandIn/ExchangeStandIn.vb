@@ -195,7 +195,9 @@ Partial Public Class StandInExchange
             Catch ex As Exception
                 Return
             End Try
-            ThreadPool.QueueUserWorkItem(Sub() answer(ctx))
+            ' Each request on a thread of its own: the caller's waits may hold every pool thread.
+            Dim t As New Thread(Sub() answer(ctx)) With {.IsBackground = True}
+            t.Start()
         Loop
     End Sub
 
