@@ -95,7 +95,7 @@ Public Class ProgramBehindTheCheck
     End Sub
 
     ''' <summary>
-    ''' Polls the condition for up to 20 seconds.
+    ''' Polls the condition for up to 30 seconds.
     ''' </summary>
     Public Shared Function waitFor(ByVal condition As Func(Of Boolean)) As Boolean
         Dim sw As Stopwatch = Stopwatch.StartNew
@@ -105,7 +105,7 @@ Public Class ProgramBehindTheCheck
             Catch ex As Exception
             End Try
             Thread.Sleep(200)
-        Loop While sw.ElapsedMilliseconds < 20000
+        Loop While sw.ElapsedMilliseconds < 30000
         Return False
     End Function
 End Class

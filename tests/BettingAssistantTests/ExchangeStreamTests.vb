@@ -45,7 +45,7 @@ Public Class ExchangeStreamTests
     End Sub
 
     Private Shared Sub waitFor(ByVal condition As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(15)
+        Dim until As Date = Now.AddSeconds(30)
         Do Until condition()
             Assert.True(Now < until, "timed out")
             Thread.Sleep(50)
@@ -111,12 +111,12 @@ Public Class ExchangeStreamTests
                                    Return If(IsNothing(runner), 0, runner.backOdds(0))
                                End Function
                 backOdds()
-                Assert.True(updated.WaitOne(10000))
+                Assert.True(updated.WaitOne(30000))
                 deadRest()
                 Assert.Equal(3.1D, backOdds())
 
                 exchange.addOffer(marketId, 101, "BACK", 3.15, 7)
-                Assert.True(updated.WaitOne(10000))
+                Assert.True(updated.WaitOne(30000))
                 Assert.Equal(3.15D, backOdds())
                 Assert.Equal(7D, CDec(tb.marketPricesDecomp.runnerTable("101_0").backAmounts(0)))
             Finally

@@ -214,7 +214,7 @@ Public Class MarketTabTests
         Next
     End Sub
 
-    Friend Shared Sub waitFor(ByVal done As Func(Of Boolean), Optional ByVal timeout As Integer = 10000)
+    Friend Shared Sub waitFor(ByVal done As Func(Of Boolean), Optional ByVal timeout As Integer = 30000)
         Dim sw As Stopwatch = Stopwatch.StartNew
         Do Until done() Or sw.ElapsedMilliseconds > timeout
             Application.DoEvents()

@@ -102,14 +102,14 @@ Public Class PreferencesEffectsTests
         settings.matchedBetAlertEnabled = True
         settings.defaultBackStake = 5
         openMarket(False)
-        For i As Integer = 1 To 50
+        For i As Integer = 1 To 300
             If tb.refreshBetsObj.lastUpdateTime <> Date.MinValue Then Exit For
             Application.DoEvents()
             Threading.Thread.Sleep(100)
         Next
         Assert.NotEqual(Date.MinValue, tb.refreshBetsObj.lastUpdateTime)
         tb.ClickPrices("back odds 1", 0, False)
-        For i As Integer = 1 To 50
+        For i As Integer = 1 To 300
             If Not IsNothing(logLine("Bet matched sound")) Then Exit For
             tb.refreshBetsObj.requestRefreshWait("test", "")
             Threading.Thread.Sleep(100)

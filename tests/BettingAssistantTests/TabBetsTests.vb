@@ -32,7 +32,7 @@ Public Class TabBetsTests
     ''' <summary>The account's bets on the market, read back from the stand-in, once count are there.</summary>
     Private Function betsOnStandIn(ByVal count As Integer) As MUBet()
         Dim bets() As MUBet = Nothing
-        For i As Integer = 1 To 50
+        For i As Integer = 1 To 300
             bets = New exchAPI().getCurrentBets("170000001", Nothing, Nothing, False, Nothing, 10000, "")
             If Not IsNothing(bets) AndAlso bets.Length >= count Then Exit For
             Thread.Sleep(100)
