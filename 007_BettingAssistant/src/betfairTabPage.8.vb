@@ -194,6 +194,9 @@ Partial Public Class betfairTabPage
             While Not pricesHeaderRightPanel.Controls.Count = 0
                 control = pricesHeaderRightPanel.Controls(0)
                 pricesHeaderRightPanel.Controls.Remove(control)
+                ' Hidden out of its panel: a button paints with its parent's colour, and a sort
+                ' box emptied there has no item to paint.
+                If TypeOf (control) Is MyButton Or TypeOf (control) Is MyComboBox Then control.Visible = False
             End While
 
             While Not laddersContainer.panel1.Controls.Count = 0

@@ -96,8 +96,7 @@ Partial Class betfairTabPage
             closeAllButton.fixedForeColor = Color.Black
             closeAllToolTip.SetToolTip(closeAllButton, "Place bets to realise the profit displayed in the level profit column")
             pricesHeaderRightPanel.Controls.Add(closeAllButton)
-            ' Set up while out of its panel, the button can come back hidden when a second market
-            ' opens in the tab, so it is shown again.
+            ' removePricesControls hid it when a market opened before, so it is shown again.
             closeAllButton.Visible = True
 
 
@@ -317,6 +316,7 @@ Partial Class betfairTabPage
             gridSortOrder.SelectedIndex = runnerOrder
             ignoreSortOrderChange = False
             pricesHeaderRightPanel.Controls.Add(gridSortOrder)
+            gridSortOrder.Visible = True
 
 
             raceProgBar = New ProgressBar
