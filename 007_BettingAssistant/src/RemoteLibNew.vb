@@ -437,9 +437,10 @@ Public Class RemoteLibNew
 
     ''' <summary>
     ''' The grid row of the runner named horse on the tab (the runner details arrays share its
-    ''' index), or -1.
+    ''' index), or -1; -1 too while the tab has no race card, whose arrays are then unset.
     ''' </summary>
     Private Function runnerIndex(ByVal tP As betfairTabPage, ByVal horse As String) As Integer
+        If IsNothing(tP.horsePastForm) Then Return -1
         For i As Integer = 0 To tP.BetsData.Rows.Count - 1
             If tP.BetsData.Rows(i).Item("Selection").ToString = horse Then Return i
         Next
