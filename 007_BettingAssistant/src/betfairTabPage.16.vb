@@ -972,10 +972,12 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Handler of the cash-out monitor: takes this market's cash-out availability and level.
+    ''' Handler of the cash-out monitor: takes this market's cash-out availability and level. A
+    ''' change of availability is taken on the window's thread, unless the tab has closed by then.
     ''' </summary>
     Private Sub cashOutStatusChanged(ByVal marketId As String, ByVal cashoutActive As Boolean, ByVal cashoutLevel As Decimal, ByVal available As Boolean)
-        If marketId <> currentMarketId Then Exit Sub
+        If marketId <> currentMarketId Or closing Then Exit Sub
+        If available <> cashoutAvailable AndAlso MainForm.InvokeRequired Then MainForm.Invoke(Sub() cashOutStatusChanged(marketId, cashoutActive, cashoutLevel, available)) : Exit Sub
         cashoutAvailable = available
         If cashoutActive Then autoCashoutLevel = cashoutLevel Else autoCashoutLevel = 0
     End Sub
