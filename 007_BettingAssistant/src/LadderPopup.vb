@@ -800,6 +800,14 @@ Public Class LadderPopup
     End Sub
 
     Private Sub LiveStreamButton_Click(sender As Object, e As EventArgs) Handles LiveStreamButton.Click
+        showLiveStream(tb)
+    End Sub
+
+    ''' <summary>
+    ''' The live video of tab tb's market, as the settings choose to show it; the tab's own live
+    ''' stream button shows it the same way.
+    ''' </summary>
+    Friend Shared Sub showLiveStream(ByVal tb As betfairTabPage)
         Try
             If My.Settings.displayLiveVideoPopUpFromChromeBrowser Then
                 Dim blv As New BetfairLiveVideoChromePopUp
@@ -818,6 +826,14 @@ Public Class LadderPopup
     End Sub
 
     Private Sub ChartsButton_Click(sender As Object, e As EventArgs) Handles ChartsButton.Click
+        showCharts(tb, ladders, rowCount, colCount)
+    End Sub
+
+    ''' <summary>
+    ''' The price charts of all the runners of tab tb's market: first those of the ladders (rowCount
+    ''' by colCount from 1), then the others; the tab's charts button passes no ladders.
+    ''' </summary>
+    Friend Shared Sub showCharts(ByVal tb As betfairTabPage, ByVal ladders(,) As LadderPanel, ByVal rowCount As Int32, ByVal colCount As Int32)
         Try
             Dim sport As String = "horseracing"
             ' Event types not listed, including 3, keep "horseracing".

@@ -1351,8 +1351,8 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Fills the ladder interface with one ladder a runner of the market, side by side; each
-    ''' ladder follows the tab's prices.
+    ''' Fills the ladder interface with its buttons and one ladder a runner of the market, side by
+    ''' side below them; each ladder follows the tab's prices.
     ''' </summary>
     Private Sub createLadders()
         If IsNothing(marketDetails) Then Exit Sub
@@ -1364,17 +1364,18 @@ Partial Public Class betfairTabPage
         End While
         laddersContainer.Panel2Collapsed = True
         laddersContainer.Panel1.AutoScroll = True
+        Dim top As Integer = createLadderControls()
         Dim left As Integer = 0
         For i As Integer = 0 To marketDetails.runners.Length - 1
             Dim l As New myLadderGrid(Me, False)
-            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height, left, 0, False, False)
+            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height - top, left, top, False, False)
             lp.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left
             l.parentPanel = lp
             laddersContainer.Panel1.Controls.Add(lp)
             left += lp.Width
         Next
         laddersBeingCreated = False
-        For Each lp As LadderPanel In laddersContainer.Panel1.Controls
+        For Each lp As LadderPanel In laddersContainer.Panel1.Controls.OfType(Of LadderPanel)
             lp.lGrid.centerLadder = True
             lp.lGrid.pricesUpdated(Me)
         Next

@@ -226,6 +226,8 @@ Partial Public Class betfairTabPage
         quickPickPanel = New MyGroupBox With {.Dock = DockStyle.Fill, .Text = "Quick Pick (0)"}
         quickPickList = New MyListBox(Me) With {.Dock = DockStyle.Fill}
         quickPickPanel.Controls.Add(quickPickList)
+        marketFavsButton = New MyButton With {.Text = "Add to favourites", .Dock = DockStyle.Top, .Height = 22}
+        quickPickPanel.Controls.Add(marketFavsButton)
         leftPanel.Controls.Add(quickPickPanel)
         quickPickSplitter = New Splitter With {.Dock = DockStyle.Left}
 
@@ -286,7 +288,8 @@ Partial Public Class betfairTabPage
 
         altLevelProfitTickOffset = New OffsetNumericUpDown With {.Minimum = -100, .Maximum = 100, .Value = Math.Max(-100, Math.Min(100, My.Settings.altLevelProfitTickOffset))}
         altLevelProfitOffsetOpposing = New MyCheckBox With {.Text = "Opposing", .Checked = My.Settings.altLevelProfitOffsetOpposing}
-        addOptionsPage("Alt level profit", optionLabel("Ticks"), altLevelProfitTickOffset, altLevelProfitOffsetOpposing)
+        altLevelProfitVisible = New MyCheckBox With {.Text = "Show alt close", .Checked = My.Settings.altLevelProfitEnabled}
+        addOptionsPage("Alt level profit", optionLabel("Ticks"), altLevelProfitTickOffset, altLevelProfitOffsetOpposing, altLevelProfitVisible)
 
         overrideOddsCheckBox = New MyCheckBox With {.Text = "Override back odds"}
         overrideBackOddsTB = New MyTextBox
@@ -316,8 +319,30 @@ Partial Public Class betfairTabPage
 
         stopLossOptionsPanel = New StopLossOptionsPanel
         stopLossOptionsPanel.tb_ = Me
-        addOptionsPage("Stop loss", stopLossOptionsPanel)
+        ' The runners to pick from are those of the market shown when the list opens.
+        stopLossSelection = New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 160}
+        AddHandler stopLossSelection.DropDown, Sub()
+                                                   stopLossSelection.Items.Clear()
+                                                   For Each row As DataRow In BetsData.Rows
+                                                       stopLossSelection.Items.Add(row("Selection").ToString)
+                                                   Next
+                                               End Sub
+        stopLossSubmitButton = New Button With {.Text = "Add stop loss", .AutoSize = True}
+        addOptionsPage("Stop loss", stopLossOptionsPanel, stopLossSelection, stopLossSubmitButton)
     End Sub
+
+    ''' <summary>
+    ''' The buttons above the ladders: back to the grid, the runners' charts and the live video.
+    ''' Made anew with each set of ladders, as the grid's header makes its own; returns the height
+    ''' they take.
+    ''' </summary>
+    Private Function createLadderControls() As Integer
+        ladderToGridButton = New MyButton With {.Text = "Grid interface", .Left = 2, .Top = 2, .Width = 100, .Height = 20, .BackColor = Color.LightGray}
+        ladderChartsButton = New MyButton With {.Text = "Charts", .Left = 106, .Top = 2, .Width = 70, .Height = 20, .BackColor = Color.LightGray}
+        ladderLiveStreamButton = New MyButton With {.Text = "Live stream", .Left = 180, .Top = 2, .Width = 90, .Height = 20, .BackColor = Color.LightGray}
+        laddersContainer.Panel1.Controls.AddRange({ladderToGridButton, ladderChartsButton, ladderLiveStreamButton})
+        Return 24
+    End Function
 
     Private Shared Function optionLabel(ByVal caption As String) As Label
         Return New Label With {.Text = caption, .AutoSize = True, .Margin = New Padding(3, 6, 0, 0)}

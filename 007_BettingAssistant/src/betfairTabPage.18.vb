@@ -143,52 +143,14 @@ Partial Public Class betfairTabPage
     End Sub
 
     Private Sub ladderLiveStreamButton_Click(sender As Object, e As EventArgs) Handles ladderLiveStreamButton.Click
-        Try
-            If My.Settings.displayLiveVideoPopUpFromChromeBrowser Then
-                Dim blv As New BetfairLiveVideoChromePopUp
-                blv.showBetfairVideoPopUpDefaultBrowser(Me)
-            ElseIf My.Settings.externalBetfairLiveStreamForm Then
-                Dim blv As New LaunchExternalLiveStream(Me)
-            Else
-                Dim bst As New BetfairLiveStream.LiveStreamForm
-                bst.Show()
-                bst.showVideo(My.Settings.liveVideoZoomFactor, My.Settings.liveVideoScrollBars, currentMarketNode.bfEvent.eventId, currentMarketNode.bfEvent.parentId, marketDetails.eventTypeId, currentMarket)
-            End If
-        Catch ex As Exception
-            logDiagnostic(Nothing, ex.ToString, Nothing)
-        End Try
+        LadderPopup.showLiveStream(Me)
     End Sub
 
     ''' <summary>
     ''' The price charts of all the market's runners, in the market's order.
     ''' </summary>
     Private Sub ladderChartsButton_Click(sender As Object, e As EventArgs) Handles ladderChartsButton.Click
-        Try
-            Dim sport As String = "horseracing"
-            Select Case marketDetails.eventTypeId
-                Case 1 : sport = "soccer"
-                Case 2 : sport = "tennis"
-                Case 4 : sport = "cricket"
-                Case 4339 : sport = "greyhound"
-                Case 6422 : sport = "snooker"
-            End Select
-            Dim ids As New List(Of String)
-            For Each r As Runner In marketDetails.runners
-                ids.Add(r.selectionId.ToString)
-            Next
-            Dim hc As New HistoricalCharts
-            If historicMarket Then
-                hc.startUrl = "https://www.charts-vendor.example/bfcharts/historical_chart_all_runners.vbhtml?marketId=" & currentMarketId & "&order=" & String.Join(",", ids) & "&inPlay=1&sport=" & sport
-                hc.historicMarkets = True
-            Else
-                hc.startUrl = "https://www.charts-vendor.example/bfcharts/current_chart_all_runners.vbhtml?marketId=" & currentMarketId & "&order=" & String.Join(",", ids)
-            End If
-            hc.isChartsPopUp = True
-            hc.Text = currentMarket
-            hc.Show()
-        Catch ex As Exception
-            logDiagnostic(Me, "ladderChartsButton:" & ex.ToString)
-        End Try
+        LadderPopup.showCharts(Me, Nothing, 0, 0)
     End Sub
 
     Private Sub manualRefresh_Click(sender As Object, e As EventArgs) Handles manualRefreshButton.Click, manualRefreshIcon.Click, totalMatchedLabel.DoubleClick
@@ -702,10 +664,16 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Shows the market's favourites first: the grid sorted by best back price.
+    ''' Adds the market the tab shows to its favourites, the quick pick list, from which a click
+    ''' opens it again.
     ''' </summary>
     Private Sub marketFavsButton_Click(sender As Object, e As EventArgs) Handles marketFavsButton.Click
-        gridSortOrder.SelectedIndex = 1
+        If IsNothing(currentMarketNode) Then Exit Sub
+        For Each nde As eventTreeNode In quickPickList.Items
+            If nde.bfEvent.eventId = currentMarketNode.bfEvent.eventId Then Exit Sub
+        Next
+        quickPickList.addMarket(currentMarketNode)
+        checkQuickPickList(currentMarketId)
     End Sub
 
     ''' <summary>
