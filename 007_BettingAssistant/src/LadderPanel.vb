@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Panel that shows one runner's ladder (lGrid) in the ladder interface or the ladder popup: the
-''' runner's name above the ladder, the stake chosen from the presets beside it.
+''' runner's name and its profit if it wins above the ladder, the stake chosen from the presets
+''' below it.
 ''' </summary>
 Public Class LadderPanel
     Inherits Panel
@@ -28,6 +29,7 @@ Public Class LadderPanel
 
     Private WithEvents runnerLabel As LadderRunnerLabel
     Private stakeLabel As Label
+    Private profitLabel As LadderRunnerProfitLabel
     Private WithEvents runnerMenu As ContextMenuStrip
 
     ''' <summary>
@@ -53,11 +55,13 @@ Public Class LadderPanel
 
         runnerLabel = New LadderRunnerLabel With {.Dock = DockStyle.Top, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 20}
         stakeLabel = New Label With {.Dock = DockStyle.Bottom, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 18}
+        profitLabel = New LadderRunnerProfitLabel With {.Dock = DockStyle.Top, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 16}
         ' Sized from the ladder's own width before the ladder is docked into the panel, which
         ' would give it the panel's width.
         Width = grid.Width + 2
         grid.Dock = DockStyle.Fill
         Controls.Add(grid)
+        Controls.Add(profitLabel)
         Controls.Add(runnerLabel)
         Controls.Add(stakeLabel)
         Height = height_
@@ -84,6 +88,16 @@ Public Class LadderPanel
         lGrid.lastPriceMatched = 0
         lGrid.priceHistory.Clear()
         runnerLabel.Text = tb.marketDetails.runners(selecIndex).name
+    End Sub
+
+    ''' <summary>
+    ''' The runner's profit if it wins, over the matched bets of the market: green above nothing,
+    ''' red below, blank without bets.
+    ''' </summary>
+    Public Sub showProfit(ByVal profit As String)
+        If profitLabel.Text = profit Then Exit Sub
+        profitLabel.Text = profit
+        profitLabel.ForeColor = If(getVal(profit) < 0, Color.Red, Color.Green)
     End Sub
 
     Private Sub runnerLabel_Click(sender As Object, e As EventArgs) Handles runnerLabel.Click

@@ -31,6 +31,7 @@ Partial Public Class Preferences
             ' Grid
             GridFontAndSizeTB.Text = fontText(.gridFontName, .gridFontSize)
             HiliteFavsCB.Checked = .hiliteFavs
+            setChecked(CheckedListBox1, .gridCustomColumns)
             UseBetsManagerCB.Checked = .useNewBetsManager
             HighlightUnmatchedOdds.Checked = .hiliteGridUnmatchedOdds
             Prices3DEffect.Checked = .pricesGrid3DEffect
@@ -209,6 +210,7 @@ Partial Public Class Preferences
             .nettProfitAndLoss = nettProfitLossCheckBox.Checked
             If parseFont(GridFontAndSizeTB.Text, fontName, fontSize) Then .gridFontName = fontName : .gridFontSize = fontSize
             .hiliteFavs = HiliteFavsCB.Checked
+            .gridCustomColumns = checkedItems(CheckedListBox1)
             .useNewBetsManager = UseBetsManagerCB.Checked
             .hiliteGridUnmatchedOdds = HighlightUnmatchedOdds.Checked
             .pricesGrid3DEffect = Prices3DEffect.Checked

@@ -68,7 +68,8 @@ Public Class RefreshPrices
     ''' row, found by selection id and handicap, gets its best three back and lay prices as "odds"
     ''' &amp; vbLf &amp; "money available" ("" where there is no offer), its last price matched and
     ''' its total matched; gridLastTradedPrice and gridLastTradedIncrease follow the last price
-    ''' matched and the book percentages the best prices. Then the tab shows them.
+    ''' matched and the book percentages the best prices; the runner chart's history records them.
+    ''' Then the tab shows them.
     ''' </summary>
     Private Sub showPrices(ByVal decomp As DecompressedMarketPrices)
         If tb.closing Or tb.IsDisposed Then Return
@@ -104,6 +105,7 @@ Public Class RefreshPrices
             End If
             row("lastMatched") = sp.lastPriceMatched.ToString
             row("totalMatched") = sp.totalMatched.ToString
+            tb.recordChartPrice(r, sp)
             marketMatched += sp.totalMatched
         Next
         tb.backBookPerc = backBook

@@ -96,11 +96,43 @@ Public Class StandardGridPanel
         grid.addColumn("back stake", "Back stake", New backStakeCell, 60 * scale).Tag = "Back Stake"
         grid.addColumn("lay stake", "Lay stake", New layStakeCell, 60 * scale).Tag = "Lay Stake"
         grid.addColumn("profit", "Profit", New profitCell, 70 * scale)
+        addCustomColumns(scale)
         grid.greenUpCustomColumnVisible = False
         titleLabel.Text = tb.currentMarket
         grid.refreshCells(Nothing)
         updateTPDButton()
         setSize()
+    End Sub
+
+    ''' <summary>
+    ''' After its own columns, the grid shows those ticked in the Preferences' Display columns
+    ''' list (Custom Columns) that it has cells for, in the list's order.
+    ''' </summary>
+    Private Sub addCustomColumns(ByVal scale As Single)
+        If IsNothing(My.Settings.gridCustomColumns) Then Return
+        For Each item As String In My.Settings.gridCustomColumns
+            Select Case item
+                Case "Dutch" : grid.addColumn("dutch", "Dutch", New dutchCell, 120 * scale)
+                Case "Price History" : grid.addColumn("price history", "Price history", New priceHistoryCell, 120 * scale)
+                Case "WOM" : grid.addColumn("wom", "WOM", New womCell, 60 * scale)
+                Case "Inc/Dec Back Odds"
+                    grid.addColumn("dec b odds", "", New decBackOddsCell, 20 * scale)
+                    grid.addColumn("inc b odds", "", New incBackOddsCell, 20 * scale)
+                Case "Inc/Dec Lay Odds"
+                    grid.addColumn("dec l odds", "", New decLayOddsCell, 20 * scale)
+                    grid.addColumn("inc l odds", "", New incLayOddsCell, 20 * scale)
+                Case "Alt Back Stake" : grid.addColumn("alt back stake", "Alt back", New altBackStakeCell, 60 * scale)
+                Case "Alt Lay Stake" : grid.addColumn("alt lay stake", "Alt lay", New altLayStakeCell, 60 * scale)
+                Case "Lay @ 1000" : grid.addColumn("lay @ 1000", "Lay 1000", New lay1000Cell, 60 * scale)
+                Case "Projected SP" : grid.addColumn("sp", "SP", New spCell, 60 * scale)
+                Case "Level Profit" : grid.addColumn("level profit", "Level profit", New levelProfitCell, 80 * scale)
+                Case "Reduction Factor" : grid.addColumn("reduction factor", "R.F.", New reductionFactorCell, 50 * scale)
+                Case "Last Price Matched" : grid.addColumn("last price", "Last", New lastPriceCell, 60 * scale)
+                Case "Average Price Matched" : grid.addColumn("average price", "Average", New avgLastPriceCell, 60 * scale)
+                Case "Total Matched" : grid.addColumn("total matched", "Matched", New totalMatchedCell, 70 * scale)
+                Case "Horse Notes (First Line)" : grid.addColumn("horse notes", "Notes", New horseNotesCell, 120 * scale)
+            End Select
+        Next
     End Sub
 
     ''' <summary>
@@ -432,7 +464,8 @@ Public Class StandardGrid
 
     ''' <summary>
     ''' A click selects this grid in its coupon, then goes to the tab: the selection name opens
-    ''' its chart, a price places the bet, a stake cell opens the stake box.
+    ''' its chart, a price places the bet, a stake cell opens the stake box, the dutch cell ticks
+    ''' the runner, an odds step moves its offset, the level profit closes its position.
     ''' </summary>
     Protected Overrides Sub OnCellMouseClick(e As DataGridViewCellMouseEventArgs)
         MyBase.OnCellMouseClick(e)
@@ -445,8 +478,14 @@ Public Class StandardGrid
             tb.selectionClick(dataRowOf(e.RowIndex), rightClick)
         ElseIf name = "back stake" Or name = "lay stake" Then
             panel.editStake(e.RowIndex, e.ColumnIndex, Columns(e.ColumnIndex).Tag)
-        ElseIf name.StartsWith("back odds") Or name.StartsWith("lay odds") Then
+        ElseIf name.StartsWith("back odds") Or name.StartsWith("lay odds") Or name.StartsWith("alt ") Or name = "lay @ 1000" Then
             tb.ClickPrices(name, dataRowOf(e.RowIndex), rightClick)
+        ElseIf name = "dutch" Then
+            tb.dutchClick(dataRowOf(e.RowIndex))
+        ElseIf name.StartsWith("inc ") Or name.StartsWith("dec ") Then
+            tb.IncDecOddsClick(dataRowOf(e.RowIndex), name)
+        ElseIf name = "level profit" Then
+            tb.TakeLevelProfit(dataRowOf(e.RowIndex), False)
         End If
     End Sub
 End Class

@@ -47,6 +47,7 @@ Partial Public Class betfairTabPage
         AddHandler tennisScoresRefresher.scoresUpdated, AddressOf tennisScoresUpdated
         AddHandler refreshRaceDetailsObj.raceDetailsUpdated, AddressOf raceDetailsUpdated
         AddHandler CashoutMonitor.cashoutStatusChanged, AddressOf cashOutStatusChanged
+        AddHandler Preferences.preferencesChanged, AddressOf gridPreferencesChanged
 
         currentRefreshRate = refreshRate.Value
         refreshTimer.Interval = CInt(Math.Max(100D, refreshRate.Value * 1000D))
@@ -151,6 +152,15 @@ Partial Public Class betfairTabPage
                                           End Sub))
         Catch ex As Exception
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The grid of the market shown takes the columns the preferences now ask for.
+    ''' </summary>
+    Private Sub gridPreferencesChanged()
+        If closing Or IsDisposed Or currentMarketId = "" Or betfairInterfaceType <> 0 Then Exit Sub
+        gridInterface.initGrid()
+        resizeTableLayout()
     End Sub
 
     ''' <summary>

@@ -471,6 +471,31 @@ Partial Public Class betfairTabPage
 
 #End Region
 
+#Region "Price history of the runner chart"
+
+    ''' <summary>
+    ''' Records the prices of BetsData row r just refreshed for the runner chart: its last price
+    ''' matched and total matched at this time, in priceHistory(r), which keeps those of the
+    ''' last chartMaxHours hours. A refresh that changes neither adds nothing.
+    ''' </summary>
+    Public Sub recordChartPrice(ByVal r As Integer, ByVal sp As SelectionPrices)
+        Dim n As Integer = BetsData.Rows.Count
+        If IsNothing(priceHistory) OrElse priceHistory.Length < n Then ReDim Preserve priceHistory(n - 1)
+        If IsNothing(priceHistory(r)) Then priceHistory(r) = New ChartArrayList
+        Dim history As ChartArrayList = priceHistory(r)
+        Dim now_ As Date = If(historicMarket, historicTickTime, Now)
+        If history.Count > 0 Then
+            Dim last As chartPrice = history(history.Count - 1)
+            If last.price = sp.lastPriceMatched And last.matchedAmount = sp.totalMatched Then Exit Sub
+        End If
+        history.Add(New chartPrice With {.recordedTime = now_, .price = sp.lastPriceMatched, .matchedAmount = sp.totalMatched, .selectionId = sp.selectionId})
+        While history.Count > 0 AndAlso CType(history(0), chartPrice).recordedTime < now_.AddHours(-My.Settings.chartMaxHours)
+            history.RemoveAt(0)
+        End While
+    End Sub
+
+#End Region
+
 #Region "Dutching"
 
     ''' <summary>
@@ -596,6 +621,14 @@ Partial Public Class betfairTabPage
         If beingCreated Then Exit Sub
         calcDutch()
         If Not IsNothing(gridInterface) Then gridInterface.refreshCells()
+    End Sub
+
+    ''' <summary>
+    ''' A click on a runner's dutch tick ticks or unticks it, and the dutch is worked out again.
+    ''' </summary>
+    Public Sub dutchClick(ByVal r As Integer)
+        BetsData.Rows(r)("Dutch") = Not CBool(BetsData.Rows(r)("Dutch"))
+        dutchOption_Changed(Nothing, Nothing)
     End Sub
 
     ''' <summary>

@@ -208,9 +208,19 @@ Public Class myLadderGrid
 
             If lastPrice <> 0 And lastPrice <> lastPriceMatched Then recordPriceMove(lastPrice)
 
+            Dim backBets As New Hashtable, layBets As New Hashtable
+            Dim ifWins, ifLoses As Decimal
+            Dim hasBets As Boolean = readBets(tb_, backBets, layBets, ifWins, ifLoses)
+
             For i = 0 To ladderData.Rows.Count - 1
                 Dim row As DataRow = ladderData.Rows(i)
                 Dim price As Decimal = row("price")
+                Dim backBet As Decimal = If(backBets.ContainsKey(price), CDec(backBets(price)), 0D)
+                Dim layBet As Decimal = If(layBets.ContainsKey(price), CDec(layBets(price)), 0D)
+                If CDec(row("backStake")) <> backBet Then row("backStake") = backBet
+                If CDec(row("layStake")) <> layBet Then row("layStake") = layBet
+                ' The profit on every outcome once the runner's position is closed at this price.
+                CType(row("levelProfit"), LevelProfitCellValue).levelProfit = If(hasBets And price > 0, Format(ifLoses + (ifWins - ifLoses) / price, "0.00"), "")
                 Dim backAmt As Decimal = If(backPrices.ContainsKey(price), CDec(backPrices(price)), 0D)
                 Dim layAmt As Decimal = If(layPrices.ContainsKey(price), CDec(layPrices(price)), 0D)
                 If CDec(row("backMoneyAvail")) <> backAmt Then row("backMoneyAvail") = backAmt
@@ -241,6 +251,29 @@ Public Class myLadderGrid
             logDiagnostic(tb_, "Ladder price update error: " & ex.ToString, Nothing)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The runner's unmatched bets of the tab, their stakes summed by price for each side; what
+    ''' its matched bets make if it wins and if it loses; and its profit if it wins over the
+    ''' market's matched bets, shown above the ladder. False while it has no matched bets.
+    ''' </summary>
+    Private Function readBets(ByVal tb_ As betfairTabPage, ByVal backBets As Hashtable, ByVal layBets As Hashtable, ByRef ifWins As Decimal, ByRef ifLoses As Decimal) As Boolean
+        For Each bet As DataRow In tb_.BetsManData.Rows
+            If bet("Status").ToString <> "U" Or bet("SelectionId").ToString <> selecId.ToString Then Continue For
+            Dim side As Hashtable = If(bet("Type").ToString = "B", backBets, layBets)
+            Dim odds As Decimal = getVal(bet("Odds").ToString)
+            side(odds) = If(side.ContainsKey(odds), CDec(side(odds)), 0D) + getVal(bet("Stake").ToString)
+        Next
+        If IsNothing(tb_.gridProfit) Then Return False
+        For r = 0 To Math.Min(tb_.BetsData.Rows.Count, tb_.gridProfit.Length) - 1
+            If tb_.BetsData.Rows(r)("SelectionId").ToString <> selecId.ToString Then Continue For
+            ifWins = tb_.gridProfit(r)
+            ifLoses = tb_.gridLiability(r)
+            If Not IsNothing(parentPanel) Then parentPanel.showProfit(If(tb_.BetsData.Rows(r)("Liability").ToString = "", "", Format(getVal(tb_.BetsData.Rows(r)("Liability").ToString), "0.00")))
+            Return ifWins <> 0 Or ifLoses <> 0
+        Next
+        Return False
+    End Function
 
     Private Sub readLevels(ByVal levels As String, ByVal table As Hashtable)
         Dim f() As String = levels.Split("~")

@@ -11,4 +11,17 @@ Public Class LiveStreamFormTests
             Assert.Contains(form.Controls.Find("CloseButton", True), Function(c) c.Visible)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ShowVideoSendsItsBrowserToTheEventsVideoAndTheCloseButtonClosesTheForm()
+        Dim form As New BetfairLiveStream.LiveStreamForm()
+        form.showVideo(1.5, False, "28", "27", 4339, "Race 1")
+
+        Dim web As Microsoft.Web.WebView2.WinForms.WebView2 = CType(form.Controls.Find("webView2", True).Single, Microsoft.Web.WebView2.WinForms.WebView2)
+        Assert.Equal(String.Format(BetfairLiveStream.LiveStreamForm.videoAddressFormat, "28", "27", "Greyhounds"), web.Source.ToString)
+        Assert.True(web.Visible)
+
+        CType(form.Controls.Find("CloseButton", True).Single, Button).PerformClick()
+        Assert.True(form.IsDisposed)
+    End Sub
 End Class

@@ -341,5 +341,21 @@ Namespace My
             End Set
         End Property
 
+        ''' <summary>
+        ''' The columns ticked in the Preferences' Display columns list (Custom Columns), which the
+        ''' grid shows after its own; Nothing for none.
+        ''' </summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider))>
+        Public Property gridCustomColumns() As Global.System.Collections.Specialized.StringCollection
+            Get
+                Return CType(Me("gridCustomColumns"), Global.System.Collections.Specialized.StringCollection)
+            End Get
+            Set
+                Me("gridCustomColumns") = Value
+            End Set
+        End Property
+
     End Class
 End Namespace
