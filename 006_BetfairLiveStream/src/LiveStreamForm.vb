@@ -29,7 +29,7 @@ Public Class LiveStreamForm
         Me.Show()
         eventNameLabel.Text = currentMarket
         If IsNothing(webView2) Then
-            webView2 = New Microsoft.Web.WebView2.WinForms.WebView2 With {.Name = "webView2", .Dock = DockStyle.Fill, .Margin = New Padding(0)}
+            webView2 = New Microsoft.Web.WebView2.WinForms.WebView2 With {.Name = "webView2", .Dock = DockStyle.Fill, .Margin = New Padding(0), .Visible = False}
             TableLayoutPanel1.Controls.Add(webView2, 0, 1)
         End If
         webView2.ZoomFactor = zf
@@ -49,6 +49,14 @@ Public Class LiveStreamForm
             Case Else : Return sportTypeEnum.Other
         End Select
     End Function
+
+    ''' <summary>
+    ''' The browser shows once its core has started; without the WebView2 runtime it never does,
+    ''' and the window keeps only its title bar.
+    ''' </summary>
+    Private Sub webView2_CoreWebView2InitializationCompleted(sender As Object, e As CoreWebView2InitializationCompletedEventArgs) Handles webView2.CoreWebView2InitializationCompleted
+        webView2.Visible = e.IsSuccess
+    End Sub
 
     ''' <summary>
     ''' Without scroll bars the page is shown cut to the window.

@@ -57,22 +57,30 @@ Partial Public Class Chart
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         RemoveHandler BetfairChartWebView.chartImageRetrieved, AddressOf bfChartImageRetrieved
+        tabPage = Nothing
         If disposing And Not IsNothing(bfChartView) Then bfChartView.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 
     ''' <summary>
-    ''' The tab page whose price history is drawn.
+    ''' The tab page whose price history is drawn, again each time the tab shows new prices.
     ''' </summary>
     Public Property tabPage As betfairTabPage
         Get
             Return tb
         End Get
         Set(value As betfairTabPage)
+            If Not IsNothing(tb) Then RemoveHandler tb.pricesDisplayUpdated, AddressOf tabPricesShown
             tb = value
             If IsNothing(tb) Then priceHistory = Nothing Else priceHistory = tb.priceHistory
+            If Not IsNothing(tb) Then AddHandler tb.pricesDisplayUpdated, AddressOf tabPricesShown
         End Set
     End Property
+
+    Private Sub tabPricesShown(ByVal tb_ As betfairTabPage)
+        If graphType = 0 Or graphType = 4 Or IsDisposed Then Exit Sub
+        refreshChart(Nothing)
+    End Sub
 
     ''' <summary>
     ''' Shows the exchange's chart as chance in percent instead of price.

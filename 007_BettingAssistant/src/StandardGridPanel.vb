@@ -112,7 +112,10 @@ Public Class StandardGridPanel
         If IsNothing(My.Settings.gridCustomColumns) Then Return
         For Each item As String In My.Settings.gridCustomColumns
             Select Case item
-                Case "Dutch" : grid.addColumn("dutch", "Dutch", New dutchCell, 120 * scale)
+                Case "Dutch"
+                    ' The dutch shown is that of the market's own ticks.
+                    tb.calcDutch()
+                    grid.addColumn("dutch", "Dutch", New dutchCell, 120 * scale)
                 Case "Price History" : grid.addColumn("price history", "Price history", New priceHistoryCell, 120 * scale)
                 Case "WOM" : grid.addColumn("wom", "WOM", New womCell, 60 * scale)
                 Case "Inc/Dec Back Odds"

@@ -19,7 +19,6 @@ Public Class LiveStreamFormTests
 
         Dim web As Microsoft.Web.WebView2.WinForms.WebView2 = CType(form.Controls.Find("webView2", True).Single, Microsoft.Web.WebView2.WinForms.WebView2)
         Assert.Equal(String.Format(BetfairLiveStream.LiveStreamForm.videoAddressFormat, "28", "27", "Greyhounds"), web.Source.ToString)
-        Assert.True(web.Visible)
 
         CType(form.Controls.Find("CloseButton", True).Single, Button).PerformClick()
         Assert.True(form.IsDisposed)

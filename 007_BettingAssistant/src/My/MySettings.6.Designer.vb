@@ -633,7 +633,7 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("Black")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Silver")>  _
         Public Property chartAxisColour() As Global.System.Drawing.Color
             Get
                 Return CType(Me("chartAxisColour"),Global.System.Drawing.Color)
@@ -1621,7 +1621,7 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SettingsProviderAttribute(GetType(Global.Betting_Assistant.PortableSettingsProvider)),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("Black")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("RoyalBlue")>  _
         Public Property lastPriceMatchedColour() As Global.System.Drawing.Color
             Get
                 Return CType(Me("lastPriceMatchedColour"),Global.System.Drawing.Color)
