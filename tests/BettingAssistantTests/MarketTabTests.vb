@@ -140,17 +140,17 @@ Public Class MarketTabTests
         Return control(Of T)(tb, caption)
     End Function
 
-    Private Shared Function control(Of T As Control)(ByVal page As betfairTabPage, ByVal caption As String) As T
+    Friend Shared Function control(Of T As Control)(ByVal page As Control, ByVal caption As String) As T
         Dim found As New List(Of T)
         findControls(page, caption, found)
         Return found.Single
     End Function
 
-    Private Shared Sub stopRefresh(ByVal page As betfairTabPage)
+    Friend Shared Sub stopRefresh(ByVal page As betfairTabPage)
         control(Of CheckBox)(page, "Auto refresh").Checked = False
     End Sub
 
-    Private Shared Sub findControls(Of T As Control)(ByVal parent As Control, ByVal caption As String, ByVal found As List(Of T))
+    Friend Shared Sub findControls(Of T As Control)(ByVal parent As Control, ByVal caption As String, ByVal found As List(Of T))
         For Each c As Control In parent.Controls
             If TypeOf c Is T AndAlso c.Text = caption Then found.Add(CType(c, T)) Else findControls(c, caption, found)
         Next
@@ -203,7 +203,7 @@ Public Class MarketTabTests
         Return form
     End Function
 
-    Private Shared Sub click(ByVal c As Control)
+    Friend Shared Sub click(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
     End Sub
 
@@ -214,7 +214,7 @@ Public Class MarketTabTests
         Next
     End Sub
 
-    Private Shared Sub waitFor(ByVal done As Func(Of Boolean), Optional ByVal timeout As Integer = 10000)
+    Friend Shared Sub waitFor(ByVal done As Func(Of Boolean), Optional ByVal timeout As Integer = 10000)
         Dim sw As Stopwatch = Stopwatch.StartNew
         Do Until done() Or sw.ElapsedMilliseconds > timeout
             Application.DoEvents()
@@ -222,13 +222,13 @@ Public Class MarketTabTests
         Loop
     End Sub
 
-    Private Shared Sub findLadders(ByVal parent As Control, ByVal found As List(Of LadderPanel))
+    Friend Shared Sub findLadders(ByVal parent As Control, ByVal found As List(Of LadderPanel))
         For Each c As Control In parent.Controls
             If TypeOf c Is LadderPanel Then found.Add(CType(c, LadderPanel)) Else findLadders(c, found)
         Next
     End Sub
 
-    Private Shared Function money(ByVal ladder As myLadderGrid, ByVal price As Decimal, ByVal column As String) As Decimal
+    Friend Shared Function money(ByVal ladder As myLadderGrid, ByVal price As Decimal, ByVal column As String) As Decimal
         Return CDec(ladder.ladderData.Select("price = " & price.ToString(Globalization.CultureInfo.InvariantCulture))(0)(column))
     End Function
 End Class
