@@ -329,14 +329,14 @@ Partial Public Class betfairTabPage
 
         stopLossOptionsPanel = New StopLossOptionsPanel
         stopLossOptionsPanel.tb_ = Me
-        ' The runners to pick from are those of the market shown when the list opens.
+        ' The runners to pick from are those of the market loaded last.
         stopLossSelection = New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 160}
-        AddHandler stopLossSelection.DropDown, Sub()
-                                                   stopLossSelection.Items.Clear()
-                                                   For Each row As DataRow In BetsData.Rows
-                                                       stopLossSelection.Items.Add(row("Selection").ToString)
-                                                   Next
-                                               End Sub
+        AddHandler marketLoaded, Sub()
+                                     stopLossSelection.Items.Clear()
+                                     For Each row As DataRow In BetsData.Rows
+                                         stopLossSelection.Items.Add(row("Selection").ToString)
+                                     Next
+                                 End Sub
         stopLossSubmitButton = New Button With {.Text = "Add stop loss", .AutoSize = True}
         addOptionsPage("Stop loss", stopLossOptionsPanel, stopLossSelection, stopLossSubmitButton)
     End Sub

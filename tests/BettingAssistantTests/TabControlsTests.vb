@@ -89,7 +89,6 @@ Public Class TabControlsTests
 
         Dim submit As Button = control(Of Button)("Add stop loss")
         Dim runners As ComboBox = submit.Parent.Controls.OfType(Of ComboBox).Single
-        GetType(ComboBox).GetMethod("OnDropDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(runners, {EventArgs.Empty})
         Assert.Equal({"Delta", "Echo"}, runners.Items.Cast(Of String))
         runners.SelectedIndex = 1
         MarketTabTests.click(submit)
