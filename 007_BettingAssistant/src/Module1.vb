@@ -475,8 +475,9 @@ Public Module Module1
     ''' The ladder price for odds that may lie between two prices. direction 0 takes the nearer
     ''' price (the higher one at the midpoint), 1 the price at or below and 2 the price at or
     ''' above; roundNearest takes the nearer price whatever the direction. Odds below 1.01 give 0
-    ''' when rounding down and 1.01 otherwise; odds above 1000 give 1000. Asian markets use ticks of
-    ''' 0.01, line markets their own ticks of lineInterval from lineMin to lineMax.
+    ''' when rounding down, stay as they are when rounding up (so that a check of the odds can
+    ''' refuse them) and give 1.01 to the nearer price; odds above 1000 give 1000. Asian markets
+    ''' use ticks of 0.01, line markets their own ticks of lineInterval from lineMin to lineMax.
     ''' </summary>
     Public Function getNearestOdds(ByVal odds As Decimal, ByVal direction As Integer, ByVal asianMarket As Boolean,
                                    Optional ByVal roundNearest As Boolean = False, Optional ByVal lineMarket As Boolean = False,
@@ -488,7 +489,7 @@ Public Module Module1
             If line > lineMax Then Return lineMax
             Return line
         End If
-        If odds < ladderMin Then Return If(direction = 1, 0D, ladderMin)
+        If odds < ladderMin Then Return If(direction = 1, 0D, If(direction = 2, odds, ladderMin))
         If odds >= ladderMax Then Return ladderMax
         If asianMarket Then Return roundToTick(odds, ladderMin, asianTick, direction)
 
@@ -617,14 +618,26 @@ Public Module Module1
     End Function
 
     ''' <summary>
-    ''' Plays a .wav file without waiting for it to end. A missing or unreadable file plays nothing.
+    ''' Plays a .wav file without waiting for it to end, and writes to the diagnostic log (for the
+    ''' market of tb, as what) that it played or why not: a missing or unreadable file, one that is
+    ''' no WAV file, or no sound device (under Unix the sound devices are /dev/snd).
     ''' </summary>
-    Public Sub PlayWav(ByVal fileName As String)
+    Public Sub PlayWav(ByVal fileName As String, Optional ByVal tb As Object = Nothing, Optional ByVal what As String = "Sound")
+        Dim reason As String = ""
         Try
-            Dim player As New Media.SoundPlayer(fileName)
-            player.Play()
+            Dim data() As Byte = IO.File.ReadAllBytes(fileName)
+            If data.Length < 12 OrElse Text.Encoding.ASCII.GetString(data, 0, 4) <> "RIFF" OrElse Text.Encoding.ASCII.GetString(data, 8, 4) <> "WAVE" Then
+                reason = "no WAV file"
+            ElseIf Environment.OSVersion.Platform = PlatformID.Unix AndAlso Not IO.Directory.Exists("/dev/snd") Then
+                reason = "no sound device"
+            Else
+                Dim player As New Media.SoundPlayer(fileName)
+                player.Play()
+            End If
         Catch ex As Exception
+            reason = ex.Message
         End Try
+        logDiagnostic(tb, what & If(reason = "", " played: ", " not played (" & reason & "): ") & fileName)
     End Sub
 
 #End Region

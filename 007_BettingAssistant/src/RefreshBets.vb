@@ -53,6 +53,11 @@ Public Class RefreshBets
     Private nextFakeBetId As Long = -1
     Private unmatchedBets As New Hashtable
     Private disposed As Boolean
+    Private lastBetsShown As String
+    ''' <summary>
+    ''' The market of the last refresh that read its bets, whose matched bets the next one compares.
+    ''' </summary>
+    Private matchedMarketId As String = ""
 
     Public Sub New(ByVal tb_ As betfairTabPage)
         tb = tb_
@@ -107,6 +112,7 @@ Public Class RefreshBets
     Public Sub requestRefreshWait(ByVal requestedBy As String, ByVal detail As String)
         If disposed Then Exit Sub
         Dim newlyCancelled As New Hashtable
+        Dim newlyMatched As Boolean = False
         Dim shown As List(Of MUBet) = Nothing
         SyncLock refreshSync
             Try
@@ -140,10 +146,13 @@ Public Class RefreshBets
                 Next
 
                 Dim nowUnmatched As New Hashtable
+                Dim wasMatched As Hashtable = If(marketId = matchedMarketId, matchedBets.Clone, Nothing)
+                matchedMarketId = marketId
                 matchedBets.Clear()
                 For Each bet As MUBet In all
                     If bet.betStatus = BetStatusEnum.M Then
                         matchedBets(bet.betId) = bet
+                        newlyMatched = newlyMatched Or (Not IsNothing(wasMatched) AndAlso (Not wasMatched.ContainsKey(bet.betId) OrElse bet.size > wasMatched(bet.betId).size))
                     ElseIf bet.betStatus = BetStatusEnum.U Then
                         nowUnmatched(bet.betId) = bet
                     End If
@@ -176,6 +185,7 @@ Public Class RefreshBets
             If Not IsNothing(MainForm) Then tabIndex = MainForm.TabControl1.TabPages.IndexOf(tb)
             RaiseEvent cancelledBetsChanged(newlyCancelled, tabIndex)
         End If
+        If newlyMatched Then tb.playAlert("Bet matched", My.Settings.matchedBetAlertEnabled, My.Settings.matchedBetAlertWAV)
     End Sub
 
     ''' <summary>
@@ -239,10 +249,13 @@ Public Class RefreshBets
 
     ''' <summary>
     ''' Writes the bets to the tab, on its thread: each runner's profit if it wins, over the matched
-    ''' bets, to the Liability column; whether it has unmatched bets, and what its own bets make if
-    ''' it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
+    ''' bets, to the Liability column, and the highest of them to highestProfit (what an auto
+    ''' cash-out level must stay under); whether it has unmatched bets, and what its own bets make
+    ''' if it wins and if it loses, to gridUnmatched, gridProfit and gridLiability; the bets to
     ''' BetsManData, one row a bet and state ("U" unmatched, "F" matched), and to the bets manager;
-    ''' and the level profit stakes that calcGreenUp works out from them.
+    ''' the level profit stakes that calcGreenUp works out from them, and the trades of trading
+    ''' mode (followTrades). Then it tells the tab's bet engines (betsUpdated), with whether the
+    ''' bets differ from those shown last.
     ''' </summary>
     Private Sub showInTab(ByVal bets As List(Of MUBet))
         Try
@@ -269,6 +282,7 @@ Public Class RefreshBets
                     End If
                 Next
                 row("Liability") = Format(profit, "0.00")
+                If r = 0 OrElse profit > tb.highestProfit Then tb.highestProfit = profit
             Next
             tb.gridUnmatched = unmatched
             tb.gridProfit = ifWins
@@ -280,8 +294,13 @@ Public Class RefreshBets
                                                          tb.runnerName(bet.selectionId), bet.handicap.ToString, bet.betType.ToString, bet.price.ToString, bet.size.ToString}, True)
             Next
             tb.BetsManData.EndLoadData()
+            tb.lastBetsRefreshMarketId = CInt(Val(tb.currentMarketId))
             tb.showBetsManData()
             tb.calcGreenUp()
+            tb.followTrades(bets)
+            Dim betsShown As String = String.Join(";", bets.Select(Function(b) b.betId & b.betStatus.ToString & b.size & "@" & b.price))
+            tb.raiseBetsUpdated(betsShown <> lastBetsShown)
+            lastBetsShown = betsShown
             If tb.gridInterface.grid.Columns.Count > 0 Then tb.gridInterface.refreshCells()
         Catch ex As Exception
             logDiagnostic(tb, "Bets into the tab:" & ex.ToString)

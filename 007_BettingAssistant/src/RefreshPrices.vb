@@ -37,7 +37,9 @@ Public Class RefreshPrices
                         Dim decomp As New DecompressedMarketPrices
                         decomp.decompressMarketPrices(prices, tb, tb.asianMarket)
                         tb.marketPricesDecomp = decomp
+                        tb.marketStateRefreshed(decomp, currentMarketId = marketId)
                         currentMarketId = marketId
+                        tb.lastMarketIdRefreshed = marketId
                         shown = decomp
                         If Not IsNothing(MainForm) AndAlso Not IsNothing(MainForm.server) Then MainForm.server.publishPrices(tb)
                     Else

@@ -425,8 +425,9 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' The worst loss of the market if the bet were matched: the most negative of the positions
     ''' (the grid's "Liability" column, the profit if that selection wins) after the bet, as a
-    ''' positive amount; 0 when no outcome loses. The bet's row is found by selecId when it is not
-    ''' 0, else it is row r. An SP lay counts its stake as the liability.
+    ''' positive amount; 0 when no outcome loses. With the maximum liability per click, the positions
+    ''' start at 0, so the bet's own worst loss counts. The bet's row is found by selecId when it is
+    ''' not 0, else it is row r. An SP lay counts its stake as the liability.
     ''' </summary>
     Public Function getMaxLiability(ByVal r As Integer, ByVal bidType As String, ByVal odds As Decimal, ByVal stake As Decimal, ByVal spBet As Boolean, ByVal selecId As Long) As Decimal
         Try
@@ -443,7 +444,7 @@ Partial Public Class betfairTabPage
             If spBet And bidType = "L" Then winAmount = stake
             Dim worst As Decimal = 0
             For i = 0 To BetsData.Rows.Count - 1
-                Dim pos As Decimal = getVal(BetsData.Rows(i)("Liability").ToString)
+                Dim pos As Decimal = If(My.Settings.maxLiabilityPerClick, 0D, getVal(BetsData.Rows(i)("Liability").ToString))
                 If bidType = "B" Then
                     If i = betRow Then pos += winAmount Else pos -= stake
                 Else
@@ -477,7 +478,8 @@ Partial Public Class betfairTabPage
     ''' the results; otherwise the results are returned (and passed to callBack when one is given).
     ''' betPlacedMessage goes to the last-action line unless silent; recordBets keeps the new bet
     ''' refs in recordedBetRefs. The results hold one slot per bet placed, with keys(k) for bet k.
-    ''' desc(i) is the bet's reason in the transaction log. Unless ignoreMaxLiability, bets whose
+    ''' desc(k) is the reason in the transaction log of the k-th bet placed, counted from 0 (with
+    ''' slot 0 empty, the bet of slot i has desc(i - 1)). Unless ignoreMaxLiability, bets whose
     ''' worst loss together passes the maximum liability are all refused, as a single bet is.
     ''' </summary>
     Public Function multiBet(ByVal desc() As String, ByVal market() As String, ByVal subMarket() As String, ByVal selec() As String, ByVal selecName() As String, ByVal betType() As String, ByVal betOdds() As String, ByVal betStake() As String,
@@ -528,7 +530,8 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' The worst loss of a multi-bet if all its bets were matched: for each of its markets, the
     ''' most negative of the grid's positions (its "Liability" column) with the market's bets
-    ''' applied together, as getMaxLiability does for one bet; the largest over the markets.
+    ''' applied together, as getMaxLiability does for one bet (per click, from positions of 0); the
+    ''' largest over the markets.
     ''' </summary>
     Private Function getMultiBetMaxLiability(ByVal req As MultiBetRequest) As Decimal
         Dim result As Decimal = 0
@@ -538,7 +541,7 @@ Partial Public Class betfairTabPage
             Dim worst As Decimal = 0
             For Each row As DataRow In BetsData.Rows
                 If row("MarketId").ToString <> mkt Then Continue For
-                Dim pos As Decimal = getVal(row("Liability").ToString)
+                Dim pos As Decimal = If(My.Settings.maxLiabilityPerClick, 0D, getVal(row("Liability").ToString))
                 For i = 0 To req.selec.Length - 1
                     If String.IsNullOrEmpty(req.selec(i)) OrElse req.market(i) <> mkt Then Continue For
                     Dim stake As Decimal = getVal(req.betStake(i))
@@ -615,7 +618,7 @@ Partial Public Class betfairTabPage
                     slots.Add(k)
                 Next
                 Dim resp As PlaceBetsResp = api.placeBets(bets.ToArray, False, 0, ausMarket, Me, 30000)
-                Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(k) arrayItem(req.desc, betSlots(k))).ToArray, CInt(api.responseTime))
+                Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(k) arrayItem(req.desc, k)).ToArray, CInt(api.responseTime))
                 res.errorCode = resp.errorCode
                 If Not IsNothing(resp.betResults) Then
                     For k = 0 To Math.Min(resp.betResults.Length, slots.Count) - 1
@@ -1274,8 +1277,9 @@ Partial Public Class betfairTabPage
     ''' <summary>
     ''' Opens a market of the tree in this tab: reads it from the exchange (or takes marketResp),
     ''' sets the tab's market fields, fills the table's rows, builds the grid or the ladders,
-    ''' raises marketLoaded and has the price stream subscribe to it (a live market). Returns ""
-    ''' on success, else the reason; "COM goMarket node not found" when there is no node.
+    ''' raises marketLoaded and has the price stream (a live market) and the cash-out monitor
+    ''' subscribe to it. Returns "" on success, else the reason; "COM goMarket node not found" when
+    ''' there is no node.
     ''' </summary>
     Public Function goMarket(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
         If IsNothing(nde) OrElse IsNothing(nde.bfEvent) Then Return "COM goMarket node not found"
@@ -1292,11 +1296,14 @@ Partial Public Class betfairTabPage
             marketDetails = marketResp.market
             currentMarketNode = nde
             pendingMarketId = ""
+            CashoutMonitor.unsubscribe(currentMarketId, Me)
             currentMarketId = marketDetails.marketId.ToString
+            CashoutMonitor.subscribe(currentMarketId)
             currentMarket = nde.Text
             If Not IsNothing(nde.path) Then marketPath = nde.path
             numberOfWinners = CByte(marketDetails.numberOfWinners)
             bspMarket = marketDetails.bspMarket
+            keepBetMarket = marketDetails.turnInPlay
             eventStart = marketDetails.marketTime
             hasSilks = marketDetails.hasSilks
             numberOfRunners = marketDetails.runners.Length
@@ -1313,6 +1320,8 @@ Partial Public Class betfairTabPage
                     setColumnIfPresent(row, "SubMarket", rn.handicap.ToString)
                     setColumnIfPresent(row, "index", BetsData.Rows.Count)
                     setColumnIfPresent(row, "Reverse bet", False.ToString)
+                    setColumnIfPresent(row, "Back Stake", If(My.Settings.defaultBackStake <> 0, My.Settings.defaultBackStake.ToString, ""))
+                    setColumnIfPresent(row, "Lay Stake", If(My.Settings.defaultLayStake <> 0, My.Settings.defaultLayStake.ToString, ""))
                     BetsData.Rows.Add(row)
                 Next
                 gridLastTradedPrice = Nothing
@@ -1326,6 +1335,8 @@ Partial Public Class betfairTabPage
             RaiseEvent marketLoaded()
             If Not IsNothing(marketLoadedFlag) Then marketLoadedFlag.Set()
             refreshBetsActive = True
+            ' The market's bets as they stand, which the order stream only sends again on a change.
+            requestBetsRefresh()
             If Not IsNothing(exchAPI.bfStream) And Not historicMarket Then exchAPI.bfStream.checkResubRequired()
             Return ""
         Catch ex As Exception
@@ -1389,6 +1400,37 @@ Partial Public Class betfairTabPage
         gridInterface.refreshCells()
         updateTotalMatched(marketMatched)
         RaiseEvent pricesDisplayUpdated(Me)
+    End Sub
+
+    ''' <summary>
+    ''' The market's state as a prices refresh read it. On a refresh of the same market as the last
+    ''' one, a market that suspends, one that turns in play, and the time secondsFromEventStartAlert
+    ''' before the event's start each play their sound once; a newly shown market only sets where
+    ''' it stands.
+    ''' </summary>
+    Public Sub marketStateRefreshed(ByVal decomp As DecompressedMarketPrices, ByVal sameMarket As Boolean)
+        Dim startDue As Boolean = (eventStart - Now).TotalSeconds <= My.Settings.secondsFromEventStartAlert
+        If sameMarket Then
+            If decomp.marketSuspended And Not suspendPlayed Then playAlert("Market suspended", My.Settings.suspendSoundEnabled, My.Settings.suspendWAV)
+            If decomp.marketInPlay And Not prevMarketInPlay Then playAlert("Market in play", My.Settings.marketInPlayWAVEnabled, My.Settings.marketInPlayWAV)
+            If startDue And Not countDownWAVPlayed Then playAlert("Event start", My.Settings.eventStartSoundEnabled, My.Settings.eventStartWAV)
+        End If
+        suspendPlayed = decomp.marketSuspended
+        prevMarketInPlay = decomp.marketInPlay
+        countDownWAVPlayed = startDue
+    End Sub
+
+    ''' <summary>
+    ''' Plays the sound of an alert that is enabled, while the tab's sound notifications are on
+    ''' (the status bar's sound panel switches them); the diagnostic log says it played or why not.
+    ''' </summary>
+    Public Sub playAlert(ByVal alert As String, ByVal enabled As Boolean, ByVal wavFile As String)
+        If Not enabled Then Exit Sub
+        If soundNotificationsEnabled Then
+            PlayWav(wavFile, Me, alert & " sound")
+        Else
+            logDiagnostic(Me, alert & " sound not played: the tab's sound notifications are off")
+        End If
     End Sub
 
     Private Sub setColumnIfPresent(ByVal row As DataRow, ByVal col As String, ByVal v As Object)

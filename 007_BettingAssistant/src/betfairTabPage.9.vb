@@ -555,4 +555,20 @@ Partial Class betfairTabPage
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Raised by the bets refresh once the bets are in BetsManData, for the tab's bet engines
+    ''' (TickOffset).
+    ''' </summary>
+    Public Sub raiseBetsUpdated(ByVal betsChanged As Boolean)
+        RaiseEvent betsUpdated(Me, betsChanged)
+    End Sub
+
+    ''' <summary>
+    ''' The status bar's tick offset panel follows the top-level page's Ticks, as its stop loss
+    ''' panel follows the Stop loss page.
+    ''' </summary>
+    Private Sub tickOffset_OnValueChanged(sender As Object, e As EventArgs) Handles tickOffset.OnValueChanged
+        If Not beingCreated AndAlso IsNothing(parentTabPage) Then MainForm.StatusBarPanel4.Text = If(tickOffset.Value = 0, "Tick offset: off", "Tick offset: " & tickOffset.Value.ToString)
+    End Sub
+
 End Class
