@@ -478,7 +478,8 @@ Partial Public Class betfairTabPage
     ''' the results; otherwise the results are returned (and passed to callBack when one is given).
     ''' betPlacedMessage goes to the last-action line unless silent; recordBets keeps the new bet
     ''' refs in recordedBetRefs. The results hold one slot per bet placed, with keys(k) for bet k.
-    ''' desc(i) is the bet's reason in the transaction log. Unless ignoreMaxLiability, bets whose
+    ''' desc(k) is the reason in the transaction log of the k-th bet placed, counted from 0 (with
+    ''' slot 0 empty, the bet of slot i has desc(i - 1)). Unless ignoreMaxLiability, bets whose
     ''' worst loss together passes the maximum liability are all refused, as a single bet is.
     ''' </summary>
     Public Function multiBet(ByVal desc() As String, ByVal market() As String, ByVal subMarket() As String, ByVal selec() As String, ByVal selecName() As String, ByVal betType() As String, ByVal betOdds() As String, ByVal betStake() As String,
@@ -617,7 +618,7 @@ Partial Public Class betfairTabPage
                     slots.Add(k)
                 Next
                 Dim resp As PlaceBetsResp = api.placeBets(bets.ToArray, False, 0, ausMarket, Me, 30000)
-                Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(k) arrayItem(req.desc, betSlots(k))).ToArray, CInt(api.responseTime))
+                Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(k) arrayItem(req.desc, k)).ToArray, CInt(api.responseTime))
                 res.errorCode = resp.errorCode
                 If Not IsNothing(resp.betResults) Then
                     For k = 0 To Math.Min(resp.betResults.Length, slots.Count) - 1
@@ -1363,8 +1364,8 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Fills the ladder interface with one ladder a runner of the market, side by side; each
-    ''' ladder follows the tab's prices.
+    ''' Fills the ladder interface with its buttons and one ladder a runner of the market, side by
+    ''' side below them; each ladder follows the tab's prices.
     ''' </summary>
     Private Sub createLadders()
         If IsNothing(marketDetails) Then Exit Sub
@@ -1376,17 +1377,18 @@ Partial Public Class betfairTabPage
         End While
         laddersContainer.Panel2Collapsed = True
         laddersContainer.Panel1.AutoScroll = True
+        Dim top As Integer = createLadderControls()
         Dim left As Integer = 0
         For i As Integer = 0 To marketDetails.runners.Length - 1
             Dim l As New myLadderGrid(Me, False)
-            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height, left, 0, False, False)
+            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height - top, left, top, False, False)
             lp.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left
             l.parentPanel = lp
             laddersContainer.Panel1.Controls.Add(lp)
             left += lp.Width
         Next
         laddersBeingCreated = False
-        For Each lp As LadderPanel In laddersContainer.Panel1.Controls
+        For Each lp As LadderPanel In laddersContainer.Panel1.Controls.OfType(Of LadderPanel)
             lp.lGrid.centerLadder = True
             lp.lGrid.pricesUpdated(Me)
         Next
