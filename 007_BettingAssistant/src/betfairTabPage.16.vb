@@ -978,7 +978,7 @@ Partial Public Class betfairTabPage
     ''' </summary>
     Private Sub cashOutStatusChanged(ByVal marketId As String, ByVal cashoutActive As Boolean, ByVal cashoutLevel As Decimal, ByVal available As Boolean)
         If marketId <> currentMarketId Or closing Then Exit Sub
-        If available <> cashoutAvailable AndAlso MainForm.InvokeRequired Then MainForm.Invoke(Sub() cashOutStatusChanged(marketId, cashoutActive, cashoutLevel, available)) : Exit Sub
+        If available <> cashoutAvailable AndAlso MainForm.InvokeRequired Then MainForm.Invoke(Sub() If Not IsDisposed Then cashOutStatusChanged(marketId, cashoutActive, cashoutLevel, available)) : Exit Sub
         cashoutAvailable = available
         If cashoutActive Then autoCashoutLevel = cashoutLevel Else autoCashoutLevel = 0
     End Sub
