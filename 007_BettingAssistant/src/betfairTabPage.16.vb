@@ -973,10 +973,12 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Handler of the cash-out monitor: takes this market's cash-out availability and level.
+    ''' Handler of the cash-out monitor: takes this market's cash-out availability and level. A
+    ''' change of availability is taken on the window's thread, unless the tab has closed by then.
     ''' </summary>
     Private Sub cashOutStatusChanged(ByVal marketId As String, ByVal cashoutActive As Boolean, ByVal cashoutLevel As Decimal, ByVal available As Boolean)
-        If marketId <> currentMarketId Then Exit Sub
+        If marketId <> currentMarketId Or closing Then Exit Sub
+        If available <> cashoutAvailable AndAlso MainForm.InvokeRequired Then MainForm.Invoke(Sub() If Not IsDisposed Then cashOutStatusChanged(marketId, cashoutActive, cashoutLevel, available)) : Exit Sub
         cashoutAvailable = available
         If cashoutActive Then autoCashoutLevel = cashoutLevel Else autoCashoutLevel = 0
     End Sub
@@ -1362,8 +1364,8 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Fills the ladder interface with one ladder a runner of the market, side by side; each
-    ''' ladder follows the tab's prices.
+    ''' Fills the ladder interface with its buttons and one ladder a runner of the market, side by
+    ''' side below them; each ladder follows the tab's prices.
     ''' </summary>
     Private Sub createLadders()
         If IsNothing(marketDetails) Then Exit Sub
@@ -1375,17 +1377,18 @@ Partial Public Class betfairTabPage
         End While
         laddersContainer.Panel2Collapsed = True
         laddersContainer.Panel1.AutoScroll = True
+        Dim top As Integer = createLadderControls()
         Dim left As Integer = 0
         For i As Integer = 0 To marketDetails.runners.Length - 1
             Dim l As New myLadderGrid(Me, False)
-            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height, left, 0, False, False)
+            Dim lp As New LadderPanel(i, l, Me, i, laddersContainer.Panel1.ClientSize.Height - top, left, top, False, False)
             lp.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left
             l.parentPanel = lp
             laddersContainer.Panel1.Controls.Add(lp)
             left += lp.Width
         Next
         laddersBeingCreated = False
-        For Each lp As LadderPanel In laddersContainer.Panel1.Controls
+        For Each lp As LadderPanel In laddersContainer.Panel1.Controls.OfType(Of LadderPanel)
             lp.lGrid.centerLadder = True
             lp.lGrid.pricesUpdated(Me)
         Next
