@@ -41,8 +41,7 @@ Public Class MarketFiltersTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If main.TennisScoresMenuItem.Checked Then main.TennisScoresMenuItem.PerformClick()
-        MarketTabTests.stopRefresh(tb)
-        main.TabControl1.TabPages.Remove(tb)
+        MarketTabTests.closeTab(tb)
         main.selectMarketTreeFrm.Close()
         main.selectMarketTreeFrm = oldTreeForm
         exchange.Dispose()

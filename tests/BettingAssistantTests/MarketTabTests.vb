@@ -32,9 +32,7 @@ Public Class MarketTabTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' The tab stays undisposed, so its refresh is turned off: later tests pump its timer.
-        stopRefresh(tb)
-        main.TabControl1.TabPages.Remove(tb)
+        closeTab(tb)
         exchange.Dispose()
     End Sub
 
@@ -150,6 +148,17 @@ Public Class MarketTabTests
         control(Of CheckBox)(page, "Auto refresh").Checked = False
     End Sub
 
+    ''' <summary>
+    ''' Takes the tab out of its window and disposes it, as closing it does, so its refresh and its
+    ''' handlers of the order and price streams end with the test; the window's messages still
+    ''' queued for it are handled here.
+    ''' </summary>
+    Friend Shared Sub closeTab(ByVal page As betfairTabPage)
+        page.Parent.Controls.Remove(page)
+        page.Dispose()
+        Application.DoEvents()
+    End Sub
+
     Friend Shared Sub findControls(Of T As Control)(ByVal parent As Control, ByVal caption As String, ByVal found As List(Of T))
         For Each c As Control In parent.Controls
             If TypeOf c Is T AndAlso c.Text = caption Then found.Add(CType(c, T)) Else findControls(c, caption, found)
@@ -187,8 +196,7 @@ Public Class MarketTabTests
             Dim opened As betfairTabPage = CType(main.TabControl1.TabPages(tabs), betfairTabPage)
             Assert.Equal("170000001", opened.currentMarketId)
             Assert.Equal(3, opened.gridInterface.grid.RowCount)
-            stopRefresh(opened)
-            main.TabControl1.TabPages.Remove(opened)
+            closeTab(opened)
         Finally
             form.Close()
         End Try

@@ -14,7 +14,7 @@ Public Class MenuAndTabHandlerTests
     Private Const marketId As String = "1.170000001"
     Private ReadOnly exchange As New ExchangeFixture
     Private ReadOnly main As Main
-    ' The tabs a test opened, taken out of the window with their refresh off when it ends.
+    ' The tabs a test opened, closed when it ends.
     Private ReadOnly tabs As New List(Of betfairTabPage)
 
     Public Sub New(ByVal fixture As MainWindowFixture)
@@ -29,12 +29,7 @@ Public Class MenuAndTabHandlerTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each tb As betfairTabPage In tabs
-            MarketTabTests.stopRefresh(tb)
-            main.TabControl1.TabPages.Remove(tb)
-        Next
-        ' The bets refreshes that wait for the window's thread end here.
-        Application.DoEvents()
+        tabs.ForEach(AddressOf MarketTabTests.closeTab)
         exchange.Dispose()
     End Sub
 
