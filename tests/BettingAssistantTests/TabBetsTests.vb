@@ -34,7 +34,7 @@ Public Class TabBetsTests
         Dim bets() As MUBet = Nothing
         For i As Integer = 1 To 300
             bets = New exchAPI().getCurrentBets("170000001", Nothing, Nothing, False, Nothing, 10000, "")
-            If Not IsNothing(bets) AndAlso bets.Length >= count Then Exit For
+            If If(bets, New MUBet() {}).Length >= count Then Exit For
             Thread.Sleep(100)
         Next
         Return If(bets, New MUBet() {})
