@@ -137,6 +137,7 @@ Public Class ExchangeStreamTests
         exchAPI.bfStream.start()
         waitFor(Function() pricesStreamConnected)
         Dim mainForm As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim previousMain As Object = mainForm.GetValue(Nothing)
         Dim main As New Main
         mainForm.SetValue(Nothing, main)
         Try
@@ -151,7 +152,7 @@ Public Class ExchangeStreamTests
             waitFor(Function() exchAPI.bfStream.getMarketDepthString("170000001").Contains("2.8~6~"))
         Finally
             main.Dispose()
-            mainForm.SetValue(Nothing, Nothing)
+            mainForm.SetValue(Nothing, previousMain)
         End Try
     End Sub
 

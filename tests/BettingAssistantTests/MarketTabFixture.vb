@@ -14,7 +14,7 @@ Public Class MarketTabFixture
 
     Public Const marketId As String = "1.170000001"
     Public ReadOnly exchange As New ExchangeFixture
-    Private Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
+    Friend Shared ReadOnly mainFormField As FieldInfo = GetType(Module1).GetField("mainFormInstance", BindingFlags.Static Or BindingFlags.NonPublic)
     Private ReadOnly previousMainForm As Object = mainFormField.GetValue(Nothing)
     Private ReadOnly main As Main
     Public ReadOnly tab As betfairTabPage

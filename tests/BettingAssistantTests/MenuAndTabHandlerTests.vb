@@ -125,17 +125,21 @@ Public Class MainWindowFixture
     Implements IDisposable
 
     ' The program finds its main window once (Module1.MainForm), so the test classes share one;
-    ' the scale is the one Main_Load sets.
+    ' the scale is the one Main_Load sets. It is MainForm while they run, and the window before
+    ' it is MainForm again once it is closed.
     Public ReadOnly main As New Main With {.MyScale = New SizeF(1, 1)}
+    Private ReadOnly previousMainForm As Object = MarketTabFixture.mainFormField.GetValue(Nothing)
 
     Public Sub New()
         WindowErrors.writeOut()
         RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, "Main_Load"), EventHandler)
         main.Show()
+        MarketTabFixture.mainFormField.SetValue(Nothing, main)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         main.Dispose()
+        MarketTabFixture.mainFormField.SetValue(Nothing, previousMainForm)
     End Sub
 
 End Class
