@@ -203,10 +203,11 @@ Partial Public Class betfairTabPage
                 control = laddersContainer.panel1.Controls(0)
                 laddersContainer.panel1.Controls.Remove(control)
                 ' Only LadderPanel instances are disposed. Every other control is just detached
-                ' from its parent.
+                ' from its parent (a button hidden, as in the header above).
                 If TypeOf (control) Is LadderPanel Then
                     control.Dispose()
                 End If
+                If TypeOf (control) Is MyButton Then control.Visible = False
             End While
             While Not laddersContainer.panel2.Controls.Count = 0
                 control = laddersContainer.panel2.Controls(0)

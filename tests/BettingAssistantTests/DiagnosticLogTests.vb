@@ -42,8 +42,11 @@ Public Class DiagnosticLogTabTests
         Loop
     End Sub
 
-    <Fact>
-    Public Sub a_second_market_in_a_tab_and_closing_the_tab_paint_without_error()
+    ' With the ladders, the buttons above them are taken out with the ladders when the tab closes.
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub a_second_market_in_a_tab_and_closing_the_tab_paint_without_error(ByVal ladders As Boolean)
         Dim tb As New betfairTabPage(False, Nothing, 0, 0)
         main.TabControl1.TabPages.Add(tb)
         For Each m As Integer In {170000001, 170000002}
@@ -51,6 +54,8 @@ Public Class DiagnosticLogTabTests
             Assert.Equal("", tb.goMarket(node, True, False, False, Nothing))
             handleMessages()
         Next
+        If ladders Then tb.switchInterfaceClicked(False)
+        handleMessages()
         tb.closeMarket()
         handleMessages()
         Assert.Empty(windowErrors)
