@@ -190,8 +190,8 @@ Partial Public Class Preferences
     End Sub
 
     ''' <summary>
-    ''' OK: writes the controls back to the settings and the program's globals, saves the settings
-    ''' and flags the stream settings that changed.
+    ''' OK: writes the controls back to the settings and the program's globals, saves the settings,
+    ''' flags the stream settings that changed and tells the open windows that the preferences changed.
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim fontName As String = Nothing, fontSize As Single
@@ -347,13 +347,7 @@ Partial Public Class Preferences
         applyPreferenceValues()
         streamPricesChanged = StreamPricesCB.Checked <> streamPricesInitial Or StreamConflationMs.Value <> streamConflateMsInitial
         streamOrdersChanged = StreamOrdersCB.Checked <> streamOrdersInitial
-    End Sub
-
-    ''' <summary>
-    ''' Once the dialog has closed by OK, tells the open windows that the preferences changed.
-    ''' </summary>
-    Private Sub Preferences_Closed(sender As Object, e As EventArgs) Handles Me.Closed
-        If DialogResult = DialogResult.OK Then RaiseEvent preferencesChanged()
+        RaiseEvent preferencesChanged()
     End Sub
 
     Private Shared Sub setUD(ud As NumericUpDown, value As Decimal)
