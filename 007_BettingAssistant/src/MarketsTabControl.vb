@@ -20,6 +20,17 @@ Public Class MarketsTabControl
     End Sub
 
     ''' <summary>
+    ''' A right click on a tab opens the context menu of its page.
+    ''' </summary>
+    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        MyBase.OnMouseUp(e)
+        If e.Button <> MouseButtons.Right Then Return
+        For i As Integer = 0 To TabCount - 1
+            If GetTabRect(i).Contains(e.Location) AndAlso Not IsNothing(TabPages(i).ContextMenu) Then TabPages(i).ContextMenu.Show(Me, e.Location)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' The main form draws no tabs of its own (its DrawMode is OwnerDrawFixed): each tab shows its
     ''' page's caption, the selected one in bold.
     ''' </summary>

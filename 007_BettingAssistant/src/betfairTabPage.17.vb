@@ -200,6 +200,11 @@ Partial Public Class betfairTabPage
     Private Sub createControls()
         SuspendLayout()
 
+        ' The tab's context menu, which a right click on its tab opens (MarketsTabControl).
+        closeMenuItem = New MyMenuItem With {.Text = "Close"}
+        ctxMenu = New ContextMenu({closeMenuItem})
+        ContextMenu = ctxMenu
+
         ' Prices area
         mainFillPanel = New CollapsibleGroupBox With {.Dock = DockStyle.Fill, .Text = ""}
         pricesPanel = New ToolStripContainer With {.Dock = DockStyle.Fill}

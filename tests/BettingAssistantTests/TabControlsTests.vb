@@ -87,6 +87,14 @@ Public Class TabControlsTests
         Assert.Equal(0, tb.betfairInterfaceType)
     End Sub
 
+    ' The Close item of the menu that a right click on the tab opens closes the tab.
+    <Fact>
+    Public Sub the_tabs_context_menu_closes_it()
+        tb.ContextMenu.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Close").PerformClick()
+        Assert.True(tb.IsDisposed)
+        Assert.DoesNotContain(tb, MainForm.TabControl1.TabPages.Cast(Of TabPage))
+    End Sub
+
     ' The Display columns list of the preferences asks for the dutch column. A back dutch of
     ' Alpha at 3.0 and Bravo at 2.0 for a profit of 10: the stakes return 10 / (1 - 1/3 - 1/2) = 60
     ' on either, 20 on Alpha and 30 on Bravo.
