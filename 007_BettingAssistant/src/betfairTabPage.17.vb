@@ -334,7 +334,10 @@ Partial Public Class betfairTabPage
         fieldBetEnableFillOrKill = New MyCheckBox With {.Text = "Fill or kill"}
         stakeInput = New MyTextBox
         backFieldButton = New MyButton With {.Text = "Back field", .Width = 90, .BackColor = My.Settings.backOddsColor}
-        addOptionsPage("Field bets", optionLabel("Stake"), stakeInput, backFieldButton, fieldBetEnableTickOffset, fieldBetEnableStopLoss, fieldBetEnableFillOrKill)
+        oddsInput = New MyTextBox
+        button1 = New MyButton With {.Text = "Lay field", .Width = 90, .BackColor = My.Settings.layOddsColor}
+        addOptionsPage("Field bets", optionLabel("Stake"), stakeInput, backFieldButton, optionLabel("Lay odds"), oddsInput, button1,
+                       fieldBetEnableTickOffset, fieldBetEnableStopLoss, fieldBetEnableFillOrKill)
 
         dutchBackRadio = New MyRadioButton With {.Text = "Back", .Checked = True, .AutoSize = True}
         dutchLayRadio = New MyRadioButton With {.Text = "Lay", .AutoSize = True}
