@@ -363,7 +363,8 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' The buttons above the ladders: back to the grid, the runners' charts and the live video.
+    ''' The buttons above the ladders: back to the grid, the runners' charts, the live video, cancel
+    ''' all, hedge all and cross matching.
     ''' Made anew with each set of ladders, as the grid's header makes its own; returns the height
     ''' they take.
     ''' </summary>
@@ -371,7 +372,11 @@ Partial Public Class betfairTabPage
         ladderToGridButton = New MyButton With {.Text = "Grid interface", .Left = 2, .Top = 2, .Width = 100, .Height = 20, .BackColor = Color.LightGray}
         ladderChartsButton = New MyButton With {.Text = "Charts", .Left = 106, .Top = 2, .Width = 70, .Height = 20, .BackColor = Color.LightGray}
         ladderLiveStreamButton = New MyButton With {.Text = "Live stream", .Left = 180, .Top = 2, .Width = 90, .Height = 20, .BackColor = Color.LightGray}
-        laddersContainer.Panel1.Controls.AddRange({ladderToGridButton, ladderChartsButton, ladderLiveStreamButton})
+        ladderCancelAllButton = New MyButton With {.Text = "Cancel all", .Left = 274, .Top = 2, .Width = 80, .Height = 20, .BackColor = Color.LightGray}
+        ladderCloseAllLabel = New Label With {.Text = "Hedge all", .Left = 358, .Top = 2, .Width = 70, .Height = 20, .BackColor = Color.LightGray,
+                                              .BorderStyle = BorderStyle.FixedSingle, .TextAlign = ContentAlignment.MiddleCenter}
+        ladderXMButton = New MyButton With {.Text = "Cross matching", .Left = 432, .Top = 2, .Width = 110, .Height = 20, .BackColor = Color.LightGray}
+        laddersContainer.Panel1.Controls.AddRange({ladderToGridButton, ladderChartsButton, ladderLiveStreamButton, ladderCancelAllButton, ladderCloseAllLabel, ladderXMButton})
         Return 24
     End Function
 
