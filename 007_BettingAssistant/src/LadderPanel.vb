@@ -56,6 +56,11 @@ Public Class LadderPanel
         runnerLabel = New LadderRunnerLabel With {.Dock = DockStyle.Top, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 20}
         stakeLabel = New Label With {.Dock = DockStyle.Bottom, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 18}
         profitLabel = New LadderRunnerProfitLabel With {.Dock = DockStyle.Top, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 16}
+        ' A ladder of the tab shows its runner's profit in the tab's label of that ladder.
+        If Not popUp Then
+            ReDim Preserve tb.ladderRunnerProfit(panelIndex)
+            tb.ladderRunnerProfit(panelIndex) = profitLabel
+        End If
         ' Sized from the ladder's own width before the ladder is docked into the panel, which
         ' would give it the panel's width.
         Width = grid.Width + 2
