@@ -156,10 +156,13 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' The grid of the market shown takes the columns the preferences now ask for.
+    ''' The Full stream box shows while prices stream, and the grid of the market shown takes the
+    ''' columns the preferences now ask for.
     ''' </summary>
     Private Sub gridPreferencesChanged()
-        If closing Or IsDisposed Or currentMarketId = "" Or betfairInterfaceType <> 0 Then Exit Sub
+        If closing Or IsDisposed Then Exit Sub
+        fullStreamCheckBox.Visible = My.Settings.streamPrices
+        If currentMarketId = "" Or betfairInterfaceType <> 0 Then Exit Sub
         gridInterface.initGrid()
         resizeTableLayout()
     End Sub
