@@ -7,6 +7,11 @@ Partial Public Class Preferences
     ''' </summary>
     Private selecToolTipFont As Font
 
+    ''' <summary>
+    ''' Set once OK has saved the settings, and once the dialog has closed.
+    ''' </summary>
+    Private okSaved, dialogClosed As Boolean
+
 #Region "Load and save"
 
     ''' <summary>
@@ -190,8 +195,9 @@ Partial Public Class Preferences
     End Sub
 
     ''' <summary>
-    ''' OK: writes the controls back to the settings and the program's globals, saves the settings,
-    ''' flags the stream settings that changed and tells the open windows that the preferences changed.
+    ''' OK: writes the controls back to the settings and the program's globals, saves the settings
+    ''' and flags the stream settings that changed. If the dialog has already closed (Mono closes
+    ''' it before OK's Click), it tells the open windows that the preferences changed.
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim fontName As String = Nothing, fontSize As Single
@@ -347,7 +353,17 @@ Partial Public Class Preferences
         applyPreferenceValues()
         streamPricesChanged = StreamPricesCB.Checked <> streamPricesInitial Or StreamConflationMs.Value <> streamConflateMsInitial
         streamOrdersChanged = StreamOrdersCB.Checked <> streamOrdersInitial
-        RaiseEvent preferencesChanged()
+        okSaved = True
+        If dialogClosed Then RaiseEvent preferencesChanged()
+    End Sub
+
+    ''' <summary>
+    ''' Once the dialog has closed after OK has saved (.NET closes it after OK's Click), tells the
+    ''' open windows that the preferences changed; Cancel changes nothing.
+    ''' </summary>
+    Private Sub Preferences_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+        dialogClosed = True
+        If okSaved Then RaiseEvent preferencesChanged()
     End Sub
 
     Private Shared Sub setUD(ud As NumericUpDown, value As Decimal)
@@ -411,17 +427,17 @@ Partial Public Class Preferences
     End Sub
 
     ''' <summary>
-    ''' Preview of the event start sound.
+    ''' Preview of the event start sound, or of the matched bet sound.
     ''' </summary>
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
-        PlayWav(eventStartWAV.Text)
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click, Button8.Click
+        PlayWav(If(sender Is Button8, MatchedBetAlertWAV, eventStartWAV).Text)
     End Sub
 
     ''' <summary>
-    ''' Browse for the event start sound.
+    ''' Browse for the event start sound, or for the matched bet sound.
     ''' </summary>
-    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
-        browseWAV(eventStartWAV)
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click, Button9.Click
+        browseWAV(If(sender Is Button9, MatchedBetAlertWAV, eventStartWAV))
     End Sub
 
     ''' <summary>
