@@ -192,12 +192,13 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Adds a stop loss on the selection chosen in the stop loss box to the stop loss bets window.
+    ''' Adds a stop loss on the selection chosen in the stop loss box to the stop loss bets window,
+    ''' inactive, so the user sets its odds before making it active.
     ''' </summary>
     Private Sub stopLossSubmitButton_Click(sender As Object, e As EventArgs) Handles stopLossSubmitButton.Click
         If stopLossSelection.SelectedIndex = -1 Then Exit Sub
         If IsNothing(stopLBetsForm) Then stopLBetsForm = New StopLossBetsForm(Me)
-        stopLBetsForm.addSelection(stopLossSelection.SelectedIndex, True)
+        stopLBetsForm.addSelection(stopLossSelection.SelectedIndex, False)
         stopLBetsForm.Show()
         setStopLossButtonActive(True)
     End Sub
