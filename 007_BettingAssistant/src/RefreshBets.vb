@@ -39,6 +39,11 @@ Public Class RefreshBets
     Public profitAndLossSync As New Object
     Public lastUpdateTime As Date
     ''' <summary>
+    ''' The bet ids of each placement whose bets are cancelled once one of them is matched (their
+    ''' reason says "cancel after matched"); read under its own lock.
+    ''' </summary>
+    Public cancelAfterMatched As New List(Of List(Of Long))
+    ''' <summary>
     ''' What the market makes on every outcome once every selection is greened up, and whether
     ''' any green-up bet reaches the minimum stake.
     ''' </summary>
@@ -165,6 +170,15 @@ Public Class RefreshBets
                         newlyCancelled(entry.Key) = bet
                     End If
                 Next
+                SyncLock cancelAfterMatched
+                    For Each placement As List(Of Long) In cancelAfterMatched.ToArray
+                        If Not placement.Any(Function(id) matchedBets.ContainsKey(id)) Then Continue For
+                        cancelAfterMatched.Remove(placement)
+                        For Each id As Long In placement.Where(Function(b) nowUnmatched.ContainsKey(b) And Not matchedBets.ContainsKey(b))
+                            tb.cancelBetByRef(id.ToString, "Cancel after matched", False, Nothing)
+                        Next
+                    Next
+                End SyncLock
                 unmatchedBets = nowUnmatched
                 cancelledBets.Clear()
                 For Each entry As DictionaryEntry In newlyCancelled

@@ -584,6 +584,7 @@ Partial Public Class betfairTabPage
         End If
         Try
             Dim markets As New List(Of String)
+            Dim cancelAfterMatched As New List(Of Long)
             For k = 0 To betSlots.Count - 1
                 Dim i As Integer = betSlots(k)
                 If Not IsNothing(req.keys) AndAlso k < req.keys.Length Then res.key(k) = req.keys(k)
@@ -629,10 +630,16 @@ Partial Public Class betfairTabPage
                                 recordedBetRefs.Add(resp.betResults(k).betId.ToString)
                             End If
                             startBetFollowUp(req, betSlots(slots(k)), resp.betResults(k).betId)
+                            If arrayItem(req.desc, slots(k)) Like "*, cancel after matched*" Then cancelAfterMatched.Add(resp.betResults(k).betId)
                         End If
                     Next
                 End If
             Next
+            If cancelAfterMatched.Count > 0 Then
+                SyncLock refreshBetsObj.cancelAfterMatched
+                    refreshBetsObj.cancelAfterMatched.Add(cancelAfterMatched)
+                End SyncLock
+            End If
             If Not req.silent And req.betPlacedMessage <> "" Then setLastActionLabelText(req.betPlacedMessage, Color.White)
         Catch ex As Exception
             logDiagnostic(Me, "multiBet:" & ex.ToString)
