@@ -1280,12 +1280,14 @@ Partial Public Class betfairTabPage
     ''' Opens a market of the tree in this tab: reads it from the exchange (or takes marketResp),
     ''' sets the tab's market fields, fills the table's rows, builds the grid or the ladders,
     ''' raises marketLoaded and has the price stream (a live market) and the cash-out monitor
-    ''' subscribe to it. Returns "" on success, else the reason; "COM goMarket node not found" when
-    ''' there is no node.
+    ''' subscribe to it. With clearCoupon the coupon's further markets are closed; without it a
+    ''' tab that shows a market adds this one to its coupon (addCouponPage). Returns "" on
+    ''' success, else the reason; "COM goMarket node not found" when there is no node.
     ''' </summary>
     Public Function goMarket(ByVal nde As eventTreeNode, ByVal clearCoupon As Boolean, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
         If IsNothing(nde) OrElse IsNothing(nde.bfEvent) Then Return "COM goMarket node not found"
         If InvokeRequired Then Return CStr(Invoke(New goMarketDeleg(AddressOf goMarket), nde, clearCoupon, autoSelected, switchInterfaceOnCoupon, marketResp))
+        If Not clearCoupon And IsNothing(parentTabPage) And currentMarketId <> "" Then Return addCouponPage(nde, autoSelected, switchInterfaceOnCoupon, marketResp)
         last_clearCoupon = clearCoupon
         last_autoSelected = autoSelected
         last_switchInterfaceOnCoupon = switchInterfaceOnCoupon
@@ -1294,6 +1296,7 @@ Partial Public Class betfairTabPage
         Try
             If IsNothing(marketResp) Then marketResp = New BetfairAPI(False).getMarket(nde.bfEvent.eventId, "", ausMarket, 30000)
             If IsNothing(marketResp) OrElse IsNothing(marketResp.market) Then Return "Market not found: " & marketResp?.errorCode.ToString
+            If clearCoupon Then clearCouponPages()
             bfGetMarketResp = marketResp
             marketDetails = marketResp.market
             currentMarketNode = nde
@@ -1349,6 +1352,32 @@ Partial Public Class betfairTabPage
             marketLoading = False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Opens a further market of this tab's coupon in a page of TabControl2 (the grid interface
+    ''' first, with switchInterfaceOnCoupon), whose grid joins this tab's grids as the next row.
+    ''' A market that does not open leaves no page.
+    ''' </summary>
+    Private Function addCouponPage(ByVal nde As eventTreeNode, ByVal autoSelected As Boolean, ByVal switchInterfaceOnCoupon As Boolean, ByVal marketResp As GetMarketResp) As String
+        If switchInterfaceOnCoupon And betfairInterfaceType = 1 Then switchInterfaceClicked(False)
+        Dim page As New betfairTabPage(historicMarket, Me, TabControl2.TabCount + 1, 0)
+        TabControl2.TabPages.Add(page)
+        ' A handle of its own, so its refreshes show its prices on the window's thread.
+        page.CreateHandle()
+        Dim res As String = page.goMarket(nde, True, autoSelected, False, marketResp)
+        If res = "" Then pricesPanelTableLayoutPanel.addGrid(page.gridInterface) Else page.closeMarket()
+        Return res
+    End Function
+
+    ''' <summary>
+    ''' Closes the further markets of this tab's coupon; the tab's own market is the selected row.
+    ''' </summary>
+    Private Sub clearCouponPages()
+        While TabControl2.TabCount > 0
+            CType(TabControl2.TabPages(0), betfairTabPage).closeMarket()
+        End While
+        selectedLayoutRow = 0
+    End Sub
 
     ''' <summary>
     ''' Builds the market's view in the interface shown: the grid's columns and rows, sized
@@ -1464,7 +1493,7 @@ Partial Public Class betfairTabPage
                 Dim start As Date = CDate(nde.bfEvent.startTime)
                 If start < Now Then Continue For
                 If nde.bfEvent.eventId.ToString <> currentMarketId And (start - Now).TotalMinutes <= selectMarketOffset Then
-                    goMarket(nde, False, True, False, Nothing)
+                    goMarket(nde, True, True, False, Nothing)
                 End If
                 Exit For
             Next
@@ -1538,12 +1567,13 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Closes this tab: tells listeners, removes it from the main tab control and disposes it.
+    ''' Closes this tab: tells listeners, removes it from the main tab control (a market of a
+    ''' coupon from its tab's TabControl2) and disposes it.
     ''' </summary>
     Public Sub closeMarket()
         closing = True
         RaiseEvent tabClosing()
-        MainForm.TabControl1.TabPages.Remove(Me)
+        If IsNothing(parentTabPage) Then MainForm.TabControl1.TabPages.Remove(Me) Else parentTabPage.TabControl2.TabPages.Remove(Me)
         Dispose()
     End Sub
 

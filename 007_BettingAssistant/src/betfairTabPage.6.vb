@@ -268,11 +268,12 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Removes handlers and releases the Excel link, timers and controls. An exception at any step
-    ''' skips all remaining steps and is not reported.
+    ''' Closes the further markets of the coupon, removes handlers and releases the Excel link,
+    ''' timers and controls. An exception at any step skips all remaining steps and is not reported.
     ''' </summary>
     Private Sub stopAll()
         Try
+            clearCouponPages()
             RedirectMessageFilter.RemoveMessageFilter()
             If Not IsNothing(autoCloseTimer) Then autoCloseTimer.Dispose()
             closeAllToolTip.Dispose()
