@@ -1302,6 +1302,7 @@ Partial Public Class betfairTabPage
             currentMarketNode = nde
             pendingMarketId = ""
             CashoutMonitor.unsubscribe(currentMarketId, Me)
+            If currentMarketId <> marketDetails.marketId.ToString Then clearChartData()
             currentMarketId = marketDetails.marketId.ToString
             CashoutMonitor.subscribe(currentMarketId)
             currentMarket = nde.Text
