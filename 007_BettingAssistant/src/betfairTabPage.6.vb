@@ -268,8 +268,8 @@ Partial Public Class betfairTabPage
     End Sub
 
     ''' <summary>
-    ''' Closes the further markets of the coupon, removes handlers and releases the Excel link,
-    ''' timers and controls. An exception at any step skips all remaining steps and is not reported.
+    ''' Removes handlers and releases the Excel link, timers and controls. An exception at any step
+    ''' skips all remaining steps and is not reported.
     ''' </summary>
     Private Sub stopAll()
         Try
