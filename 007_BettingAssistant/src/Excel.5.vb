@@ -442,11 +442,9 @@ Partial Public Class Excel
                                                 betParams.trigBetDescription(betNo - 1) = "Excel trigger:" & w0 & ", Odds:" & betParams.trigOdds(betNo) & " Stake:" & betParams.trigStake(betNo) & " Tick offset:" & betParams.trigTickOffset(betNo) & " Fill or kill:" & betParams.trigFillKill(betNo)
                                                 logD("Excel bet triggered:" & w0 & ", Odds:" & betParams.trigOdds(betNo) & ", Stake:" & betParams.trigStake(betNo) & ", Selection:" & betParams.selecName(betNo))
                                             Else
-                                                ' A pair rejected for its odds is named in the
-                                                ' status; any other rejected pair leaves it blank.
-                                                ' Either way no trigger time is written below.
+                                                ' Any rejected pair leaves the status blank, which
+                                                ' also means no trigger time is written below.
                                                 wCellsT1(r + 1, 1) = ""
-                                                If newOdd < CDec(1.01) Or newOdd > CDec(1000) Then wCellsT1(r + 1, 1) = "ERROR_INVALID_ODDS"
                                             End If
                                         Next
                                     Else
@@ -521,7 +519,6 @@ Partial Public Class Excel
                                                 logD("Excel bet triggered:" & w0 & ", Odds:" & betParams.trigOdds(betNo) & ", Stake:" & betParams.trigStake(betNo) & ", Selection:" & betParams.selecName(betNo))
                                             Else
                                                 wCellsT1(r + 1, 1) = ""
-                                                If newOdd < CDec(1.01) Or newOdd > CDec(1000) Then wCellsT1(r + 1, 1) = "ERROR_INVALID_ODDS"
                                             End If
                                         Next
                                     Else

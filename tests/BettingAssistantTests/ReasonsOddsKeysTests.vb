@@ -48,10 +48,10 @@ Public Class ReasonsOddsKeysTests
         Assert.All(refs, Sub(r) Assert.Contains("COM server", reasons(r)))
     End Sub
 
-    ' "BACK 0 5" typed into the first runner's trigger cells (Q5:S5) is refused with its reason in
-    ' the bet ref cell (T5), and no bet reaches the exchange.
+    ' "BACK 0 5" typed into the first runner's trigger cells (Q5:S5) is refused: the bet ref cell
+    ' (T5) stays blank, and no bet reaches the exchange.
     <Fact>
-    Public Sub an_excel_trigger_with_odds_below_the_ladder_is_refused_on_the_sheet()
+    Public Sub an_excel_trigger_with_odds_below_the_ladder_places_no_bet()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "ReasonsOddsKeysTests_" & Guid.NewGuid.ToString("N"))
         Dim bookName As String = "Triggers_" & Guid.NewGuid.ToString("N") & ".xlsx"
         Dim sheet As String = Path.Combine(folder, bookName & ".Sheet1.txt")
@@ -70,7 +70,7 @@ Public Class ReasonsOddsKeysTests
                 tb.requestRefresh()
                 waitFor(Function() tb.xl.excelUpdateComplete.WaitOne(20))
             Next
-            Assert.Equal("ERROR_INVALID_ODDS", File.ReadAllLines(sheet)(4).Split(CChar(vbTab))(19))
+            Assert.Equal("", File.ReadAllLines(sheet)(4).Split(CChar(vbTab))(19))
             Assert.Empty(If(New exchAPI().getCurrentBets("170000001", Nothing, Nothing, False, Nothing, 10000, ""), New MUBet() {}))
         Finally
             Directory.Delete(folder, True)
