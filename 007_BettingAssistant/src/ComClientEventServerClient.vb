@@ -74,7 +74,7 @@ Class ComClientEventServerClient
                 End If
             End While
         Catch ex As IO.IOException
-            If ex.HResult = -2147024664 OrElse TryCast(ex.InnerException, Net.Sockets.SocketException)?.SocketErrorCode = Net.Sockets.SocketError.Shutdown Then
+            If ex.HResult = -2147024664 Then
                 logDiagnostic(Nothing, String.Format("Broken pipe. Probably client disconnected. {0}", pipeName), Nothing)
             Else
                 logDiagnostic(Nothing, ex.ToString, Nothing)

@@ -57,7 +57,7 @@ Public Class ComClientComClass
                 End If
             End While
         Catch e As IOException
-            If e.HResult = -2147024664 OrElse TryCast(e.InnerException, Net.Sockets.SocketException)?.SocketErrorCode = Net.Sockets.SocketError.Shutdown Then
+            If e.HResult = -2147024664 Then
                 logDiagnostic(Nothing, String.Format("Broken pipe. Probably client disconnected on thread:{0}.", thrName))
             Else
                 logDiagnostic(Nothing, e.ToString)

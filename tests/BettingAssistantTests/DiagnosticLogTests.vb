@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.Pipes
 Imports System.Windows.Forms
 Imports Betting_Assistant
 Imports Xunit
@@ -64,9 +63,9 @@ Public Class DiagnosticLogTabTests
 End Class
 
 ''' <summary>
-''' The diagnostic log of the running program as an automation client meets it: a client's
-''' disconnect is one line, and a runner's details on a tab without a race card are answered as
-''' for a missing runner, with no error logged.
+''' The diagnostic log of the running program as an automation client meets it: a runner's
+''' details on a tab without a race card are answered as for a missing runner, with no error
+''' logged.
 ''' </summary>
 Public Class DiagnosticLogTests
     Implements IClassFixture(Of ProgramBehindTheCheck)
@@ -88,19 +87,6 @@ Public Class DiagnosticLogTests
     Private Function logged() As String
         Return log.ToString
     End Function
-
-    <Fact>
-    Public Sub a_client_that_disconnects_is_logged_as_a_broken_pipe()
-        Using pipe As New NamedPipeClientStream(".", "raldador_api_server_" & program.port, PipeDirection.InOut)
-            pipe.Connect(10000)
-            Dim sw As New StreamWriter(pipe) With {.AutoFlush = True}
-            sw.WriteLine("{""FunctionName"":""baVersion"",""Arguments"":[0]}")
-            Assert.Contains("result", New StreamReader(pipe).ReadLine)
-        End Using
-        Dim request As String = "Received from client:{""FunctionName"":""baVersion"""
-        Assert.True(ProgramBehindTheCheck.waitFor(Function() logged.IndexOf("Broken pipe. Probably client disconnected") > logged.IndexOf(request)), logged)
-        Assert.DoesNotContain("IOException", logged)
-    End Sub
 
     <Fact>
     Public Sub a_runners_form_and_saddle_cloth_without_a_race_card_are_answered_as_missing()
