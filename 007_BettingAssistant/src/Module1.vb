@@ -619,21 +619,15 @@ Public Module Module1
 
     ''' <summary>
     ''' Plays a .wav file without waiting for it to end, and writes to the diagnostic log (for the
-    ''' market of tb, as what) that it played or why not: a missing or unreadable file, one that is
-    ''' no WAV file, or no sound device (under Unix the sound devices are /dev/snd).
+    ''' market of tb, as what) that it played or why not. The file is loaded before it plays, as
+    ''' under Mono an error of the load that Play starts ends the program.
     ''' </summary>
     Public Sub PlayWav(ByVal fileName As String, Optional ByVal tb As Object = Nothing, Optional ByVal what As String = "Sound")
         Dim reason As String = ""
         Try
-            Dim data() As Byte = IO.File.ReadAllBytes(fileName)
-            If data.Length < 12 OrElse Text.Encoding.ASCII.GetString(data, 0, 4) <> "RIFF" OrElse Text.Encoding.ASCII.GetString(data, 8, 4) <> "WAVE" Then
-                reason = "no WAV file"
-            ElseIf Environment.OSVersion.Platform = PlatformID.Unix AndAlso Not IO.Directory.Exists("/dev/snd") Then
-                reason = "no sound device"
-            Else
-                Dim player As New Media.SoundPlayer(fileName)
-                player.Play()
-            End If
+            Dim player As New Media.SoundPlayer(fileName)
+            player.Load()
+            player.Play()
         Catch ex As Exception
             reason = ex.Message
         End Try
