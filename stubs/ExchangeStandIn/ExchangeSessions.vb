@@ -178,8 +178,9 @@ Partial Public Class StandInExchange
 
     ''' <summary>
     ''' Seeds the stand-in from a plain seed file: "M marketId|name|eventTypeId|eventTypeName|eventId|eventName|minutesToStart"
-    ''' with, optionally, "|countryCode|venue|competitionId|competitionName|marketType|IN_PLAY"
-    ''' (any may be empty; IN_PLAY marks the market in play), "R marketId|selectionId|name",
+    ''' with, optionally, "|countryCode|venue|competitionId|competitionName|marketType|IN_PLAY|NO_TURN_IN_PLAY|BSP"
+    ''' (any may be empty; IN_PLAY marks the market in play, NO_TURN_IN_PLAY one that does not turn
+    ''' in play, BSP a starting price market), "R marketId|selectionId|name",
     ''' "O marketId|selectionId|BACK/LAY|price|size", "S eventId|home|away|sets|games|points" (a
     ''' tennis score, each part "home-away") and "X currencyCode|rate from GBP" lines; blank lines
     ''' and lines starting with # are skipped.
@@ -191,13 +192,15 @@ Partial Public Class StandInExchange
             Select Case line(0)
                 Case "M"c
                     Dim m As StandInMarket = addMarket(f(0), f(1), CInt(f(2)), f(3), CInt(f(4)), f(5), Date.UtcNow.AddMinutes(Double.Parse(f(6), CultureInfo.InvariantCulture)))
-                    ReDim Preserve f(12)
+                    ReDim Preserve f(14)
                     m.countryCode = If(f(7), "")
                     m.venue = If(f(8), "")
                     m.competitionId = CInt(Val(f(9)))
                     m.competitionName = If(f(10), "")
                     m.marketType = If(f(11), "")
                     m.inPlay = (f(12) = "IN_PLAY")
+                    m.turnInPlayEnabled = (f(13) <> "NO_TURN_IN_PLAY")
+                    m.bspMarket = (f(14) = "BSP")
                 Case "R"c : addRunner(f(0), CLng(f(1)), f(2))
                 Case "S"c : setScore(CInt(f(0)), f(1), f(2), f(3), f(4), f(5))
                 Case "O"c : addOffer(f(0), CLng(f(1)), f(2), Double.Parse(f(3), CultureInfo.InvariantCulture), Double.Parse(f(4), CultureInfo.InvariantCulture))
