@@ -56,9 +56,12 @@ Public Class BetEnginesTests
         tab.ClickPrices("back odds 1", 0, False)
     End Sub
 
+    ' The ticks are typed into the box, which takes them once the user moves on to the next box.
     <Fact>
     Public Sub a_matched_back_with_two_ticks_gets_its_lay_two_ticks_below()
-        tab.tickOffset.Value = 2
+        tab.tickOffset.Select()
+        tab.tickOffset.Text = "2"
+        tab.AutoGreenCB.Select()
         backAlpha()
 
         Dim bets() As MUBet = betsOnStandIn(2)
@@ -111,14 +114,6 @@ Public Class BetEnginesTests
         backAlpha()
 
         Assert.Equal(BetPersistenceTypeEnum.IP, betsOnStandIn(1)(0).betPersistenceType)
-    End Sub
-
-    <Fact>
-    Public Sub a_number_typed_into_a_spin_box_is_taken_when_the_box_is_left()
-        tab.tickOffset.Text = "3"
-        GetType(Control).GetMethod("OnLeave", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tab.tickOffset, {EventArgs.Empty})
-
-        Assert.Equal(3D, tab.tickOffset.Value)
     End Sub
 
     ' In trading mode a back of 5 matched at 3.0 is closed by a lay of 5 * 3.0 / 3.2 = 4.69 at the

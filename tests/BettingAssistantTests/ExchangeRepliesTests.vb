@@ -5,7 +5,7 @@ Imports Xunit
 ''' The program's exchange layer (exchAPI) reading the exchange's replies: the status it gives a
 ''' bet, the market id and the account's balance, against the exchange stand-in.
 ''' </summary>
-Public Class ExchangeStandInTests
+Public Class ExchangeRepliesTests
     Implements IDisposable
 
     Private Const marketId As String = "1.170000001"

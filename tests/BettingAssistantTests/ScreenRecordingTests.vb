@@ -4,48 +4,74 @@ Imports Betting_Assistant
 Imports Xunit
 
 ''' <summary>
-''' Screen recording: the record key's code finds the screen recorder (the stand-in recorder of
-''' stubs/, run as a program of its own) and hands it the record and stop commands.
+''' Screen recording as a user starts it: with "R Starts/Stops Screen Recording" on and a market
+''' opened from the market tree, R (its key message, as the window's message loop hands it to the
+''' key filter) has the screen recorder (the stand-in recorder of stubs/, run as a program of its
+''' own) record the main window into a file named after the market, and R again stops it. The
+''' message boxes that the key shows are answered with their OK button.
 ''' </summary>
 Public Class ScreenRecordingTests
     Implements IClassFixture(Of ProgramBehindTheCheck)
+    Implements IDisposable
 
-    Private ReadOnly program As ProgramBehindTheCheck
+    Private ReadOnly main As Main
+    Private ReadOnly settings As Betting_Assistant.My.MySettings = Betting_Assistant.My.MySettings.Default
+    Private ReadOnly saved As Boolean = settings.recordHotKeyEnabled
+    Private recorder As Process
 
-    Public Sub New(ByVal program_ As ProgramBehindTheCheck)
-        program = program_
+    Public Sub New(ByVal program As ProgramBehindTheCheck)
+        main = program.main
     End Sub
 
-    Private Function callMain(ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Dim m As MethodInfo = GetType(Main).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic)
-        Return program.main.Invoke(Function() m.Invoke(program.main, args))
+    Public Sub Dispose() Implements IDisposable.Dispose
+        settings.recordHotKeyEnabled = saved
+        If Not IsNothing(recorder) AndAlso Not recorder.HasExited Then recorder.Kill()
+    End Sub
+
+    Private Sub pressR()
+        main.Invoke(Sub()
+                        Dim ok As New Timer With {.Interval = 200}
+                        AddHandler ok.Tick, Sub()
+                                                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToArray
+                                                    f.Controls.OfType(Of Button).Single(Function(b) b.Text = "OK").PerformClick()
+                                                Next
+                                            End Sub
+                        ok.Start()
+                        Dim keys As IMessageFilter = CType(GetType(Main).GetField("_globalKeyEvents", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), IMessageFilter)
+                        keys.PreFilterMessage(Message.Create(main.Handle, &H100, New IntPtr(Windows.Forms.Keys.R), IntPtr.Zero))
+                        ok.Dispose()
+                    End Sub)
+    End Sub
+
+    ''' <summary>The recorder's next line on its terminal, waited for 30 s at most.</summary>
+    Private Function recorderSays() As String
+        Dim line As Threading.Tasks.Task(Of String) = recorder.StandardOutput.ReadLineAsync
+        Assert.True(line.Wait(30000), "the recorder said nothing")
+        Return line.Result
     End Function
 
-    Private Function recorderProcess() As Process
-        Return CType(GetType(Main).GetField("raldadorRecordProcess", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(program.main), Process)
-    End Function
-
-    ' Without the recorder the program finds no recorder process (and says the recorder is not
-    ' installed); with it running, a start reaches it with the file name and the window's place
-    ' and size, and a stop ends the recording.
+    ' The file is named after the market as the tree shows it, its start time first: "14:30 2m Hcap
+    ' Chase" gives "1430_2m_Hcap_Chase.mp4" in the Videos folder.
     <Fact>
-    Public Sub record_and_stop_commands_reach_the_running_recorder()
-        callMain("findRaldadorRecordProcess")
-        Assert.Null(recorderProcess())
-
-        Dim file As String = Path.Combine(Path.GetTempPath(), "1430_2m_Hcap_Chase.mp4")
-        Dim recorder As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(RaldadorRecordIRemote.IRaldadorRecord).Assembly.Location & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+    Public Sub r_records_the_main_window_into_a_file_named_after_the_market_and_r_again_stops_it()
+        settings.recordHotKeyEnabled = True
+        Dim node As eventTreeNode = main.selectMarketTreeFrm.selectMarketTree.getNodeByMarketId(ProgramBehindTheCheck.marketId, True)
+        main.Invoke(Sub() CType(main.TabControl1.SelectedTab, betfairTabPage).goMarket(node, True, False, False, node.marketResp))
+        Dim file As String = Environment.GetFolderPath(Environment.SpecialFolder.MyVideos) & "\" & node.bfEvent.startTime.Value.ToString("HHmm") & "_2m_Hcap_Chase.mp4"
+        recorder = Process.Start(New ProcessStartInfo("mono", """" & GetType(RaldadorRecordIRemote.IRaldadorRecord).Assembly.Location & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Try
-            recorder.StandardOutput.ReadLine() ' it serves once it has said so
-            callMain("findRaldadorRecordProcess")
-            Assert.Equal(recorder.Id, recorderProcess().Id)
-            Assert.True(CBool(callMain("startScreenRecording", file, "", 22, 30, 1014, 442, 0, 0, 0, 0, 10, "Display 0", "")))
-            Assert.StartsWith("placeholder of a screen recording: screen Display 0, x 22, y 30, width 1014, height 442", IO.File.ReadAllText(file))
-            Assert.True(CBool(callMain("startScreenRecording", "", "", 0, 0, 0, 0, 0, 0, 0, 0, 0, "", "")))
-            Assert.Contains("stopped", IO.File.ReadAllText(file))
+            recorderSays() ' it serves once it has said so
+            pressR()
+            Dim place As String = CStr(main.Invoke(Function()
+                                                       Dim screen As Screen = Screen.FromControl(main)
+                                                       Return String.Format("screen {0} at {1},{2} size {3}x{4}", screen.DeviceName, main.Left - screen.Bounds.X, main.Top - screen.Bounds.Y, main.Width, main.Height)
+                                                   End Function))
+            Assert.EndsWith("record " & file & " " & place, recorderSays)
+            recorderSays() ' the recording's limit
+            pressR()
+            Assert.EndsWith("stopped " & file.Replace("\"c, Path.DirectorySeparatorChar), recorderSays)
         Finally
-            If Not recorder.HasExited Then recorder.Kill()
-            IO.File.Delete(file)
+            IO.File.Delete(file.Replace("\"c, Path.DirectorySeparatorChar))
         End Try
     End Sub
 
