@@ -20,13 +20,17 @@ Public Class MarketsTabControl
     End Sub
 
     ''' <summary>
-    ''' A right click on a tab opens the context menu of its page.
+    ''' A right click on a tab opens the context menu of its page; a Close on it has taken the
+    ''' page out by the time the menu returns, so no other tab is looked at.
     ''' </summary>
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
         MyBase.OnMouseUp(e)
         If e.Button <> MouseButtons.Right Then Return
         For i As Integer = 0 To TabCount - 1
-            If GetTabRect(i).Contains(e.Location) AndAlso Not IsNothing(TabPages(i).ContextMenu) Then TabPages(i).ContextMenu.Show(Me, e.Location)
+            If GetTabRect(i).Contains(e.Location) AndAlso Not IsNothing(TabPages(i).ContextMenu) Then
+                TabPages(i).ContextMenu.Show(Me, e.Location)
+                Return
+            End If
         Next
     End Sub
 
