@@ -206,7 +206,11 @@ Partial Public Class betfairTabPage
 
 #Region "Markets and quick pick"
 
+    ''' <summary>
+    ''' Lists the markets again and shows the market tree, which its X hides.
+    ''' </summary>
     Private Sub marketsRefreshButton_Click(sender As Object, e As EventArgs) Handles marketsRefreshButton.Click
+        MainForm.selectMarketTreeFrm.Show()
         listMarkets(True, Nothing)
     End Sub
 
