@@ -288,17 +288,17 @@ Partial Public Class Main
 
     ''' <summary>
     ''' The status bar shows the figures of the selected tab, the menu its options, and the market
-    ''' tree stands in its place.
+    ''' tree stands in its place once the tab is laid out (a first tab is selected while it is added).
     ''' </summary>
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         Try
             Dim tb As betfairTabPage = selectedTabPage
             If IsNothing(tb) Then Exit Sub
             BetfairBalance.updateDisplay()
-            positionMarketTreeForm()
             tb.positionMarketTree()
             MenuItem41.Checked = (tb.betfairInterfaceType = 0)
             MenuItem42.Checked = (tb.betfairInterfaceType = 1)
+            BeginInvoke(New MethodInvoker(AddressOf positionMarketTreeForm))
         Catch ex As Exception
         End Try
     End Sub
