@@ -942,10 +942,12 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Coupon Markets, Tennis: In Play Match Odds (MenuItem141), with scores (MenuItem142).
+    ''' Coupon Markets, Tennis: In Play Match Odds (MenuItem141), with scores (MenuItem142), which
+    ''' turns Tennis Scores on to learn the matches that have scores.
     ''' </summary>
     Private Sub MenuItem141_Click(sender As Object, e As EventArgs) Handles MenuItem141.Click, MenuItem142.Click
         If IsNothing(selectMarketTreeFrm) Then Exit Sub
+        If sender Is MenuItem142 AndAlso IsNothing(exchAPI.betfairTennisScores) Then TennisScoresMenuItem.PerformClick()
         openCouponMarkets(selectMarketTreeFrm.selectMarketTree.getAllInPlayTennis(sender Is MenuItem142, FilterCouponMarketsByTime.Checked, couponFromTime, couponToTime))
     End Sub
 
@@ -1281,6 +1283,7 @@ Partial Public Class Main
         If IsNothing(exchAPI.betfairTennisScores) Then
             exchAPI.betfairTennisScores = New tennisScoresRefresher
         Else
+            exchAPI.betfairTennisScores.stop()
             exchAPI.betfairTennisScores = Nothing
         End If
         TennisScoresMenuItem.Checked = Not IsNothing(exchAPI.betfairTennisScores)

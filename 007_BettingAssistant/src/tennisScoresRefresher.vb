@@ -35,8 +35,24 @@ Partial Public Class tennisScoresRefresher
 
     Private availableEventsTimer As Timer
 
+    ''' <summary>
+    ''' Reads the events that have scores at once, and again every minute.
+    ''' </summary>
     Public Sub New()
-        availableEventsTimer = New Timer(AddressOf refreshAvailableEvents, Nothing, 0, 60000)
+        refreshAvailableEvents(Nothing)
+        availableEventsTimer = New Timer(AddressOf refreshAvailableEvents, Nothing, 60000, 60000)
+    End Sub
+
+    ''' <summary>
+    ''' Stops reading the available events and polling the matches.
+    ''' </summary>
+    Public Sub [stop]()
+        availableEventsTimer.Dispose()
+        SyncLock matches.SyncRoot
+            For Each m As matchScore In matches.Values
+                If Not IsNothing(m.pollTimer) Then m.pollTimer.Dispose()
+            Next
+        End SyncLock
     End Sub
 
     Private Sub refreshAvailableEvents(ByVal state As Object)
