@@ -288,17 +288,17 @@ Partial Public Class Main
 
     ''' <summary>
     ''' The status bar shows the figures of the selected tab, the menu its options, and the market
-    ''' tree stands in its place.
+    ''' tree stands in its place once the tab is laid out (a first tab is selected while it is added).
     ''' </summary>
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         Try
             Dim tb As betfairTabPage = selectedTabPage
             If IsNothing(tb) Then Exit Sub
             BetfairBalance.updateDisplay()
-            positionMarketTreeForm()
             tb.positionMarketTree()
             MenuItem41.Checked = (tb.betfairInterfaceType = 0)
             MenuItem42.Checked = (tb.betfairInterfaceType = 1)
+            BeginInvoke(New MethodInvoker(AddressOf positionMarketTreeForm))
         Catch ex As Exception
         End Try
     End Sub
@@ -942,10 +942,12 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Coupon Markets, Tennis: In Play Match Odds (MenuItem141), with scores (MenuItem142).
+    ''' Coupon Markets, Tennis: In Play Match Odds (MenuItem141), with scores (MenuItem142), which
+    ''' turns Tennis Scores on to learn the matches that have scores.
     ''' </summary>
     Private Sub MenuItem141_Click(sender As Object, e As EventArgs) Handles MenuItem141.Click, MenuItem142.Click
         If IsNothing(selectMarketTreeFrm) Then Exit Sub
+        If sender Is MenuItem142 AndAlso IsNothing(exchAPI.betfairTennisScores) Then TennisScoresMenuItem.PerformClick()
         openCouponMarkets(selectMarketTreeFrm.selectMarketTree.getAllInPlayTennis(sender Is MenuItem142, FilterCouponMarketsByTime.Checked, couponFromTime, couponToTime))
     End Sub
 
@@ -1281,6 +1283,7 @@ Partial Public Class Main
         If IsNothing(exchAPI.betfairTennisScores) Then
             exchAPI.betfairTennisScores = New tennisScoresRefresher
         Else
+            exchAPI.betfairTennisScores.stop()
             exchAPI.betfairTennisScores = Nothing
         End If
         TennisScoresMenuItem.Checked = Not IsNothing(exchAPI.betfairTennisScores)
