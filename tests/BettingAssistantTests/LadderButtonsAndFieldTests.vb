@@ -8,19 +8,7 @@ Imports Xunit
 ''' exchange stand-in (MarketTabFixture: Alpha offered at 3.0 and 3.2, Bravo at 2.0 and 2.1).
 ''' </summary>
 Public Class LadderButtonsAndFieldTests
-    Implements IDisposable
-
-    Private ReadOnly fixture As New MarketTabFixture
-    Private ReadOnly tb As betfairTabPage = fixture.tab
-
-    Public Sub New()
-        MarketTabTests.stopRefresh(tb)
-        tb.refreshPricesObj.requestRefreshWait()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        fixture.Dispose()
-    End Sub
+    Inherits StoppedMarketTabTests
 
     Private Function control(Of T As Control)(ByVal caption As String) As T
         Return MarketTabTests.control(Of T)(tb, caption)

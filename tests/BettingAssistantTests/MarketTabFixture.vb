@@ -47,3 +47,23 @@ Public Class MarketTabFixture
     End Sub
 
 End Class
+
+''' <summary>
+''' Tests on a market tab whose own refresh is stopped once it has read the prices.
+''' </summary>
+Public MustInherit Class StoppedMarketTabTests
+    Implements IDisposable
+
+    Protected ReadOnly fixture As New MarketTabFixture
+    Protected ReadOnly tb As betfairTabPage = fixture.tab
+
+    Public Sub New()
+        MarketTabTests.stopRefresh(tb)
+        tb.refreshPricesObj.requestRefreshWait()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        fixture.Dispose()
+    End Sub
+
+End Class

@@ -9,19 +9,7 @@ Imports Xunit
 ''' and 3.2, Bravo at 2.0 and 2.1), with the tab's own refresh stopped.
 ''' </summary>
 Public Class StopLossAndCancelAfterMatchTests
-    Implements IDisposable
-
-    Private ReadOnly fixture As New MarketTabFixture
-    Private ReadOnly tb As betfairTabPage = fixture.tab
-
-    Public Sub New()
-        MarketTabTests.stopRefresh(tb)
-        tb.refreshPricesObj.requestRefreshWait()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        fixture.Dispose()
-    End Sub
+    Inherits StoppedMarketTabTests
 
     ''' <summary>The account's bets on the market, read back from the stand-in once there are count.</summary>
     Private Function betsOnStandIn(ByVal count As Integer) As MUBet()
