@@ -66,12 +66,6 @@ Public Class TabsTreeAndTennisTests
         GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {e})
     End Sub
 
-    Private Shared Function find(Of T As Control)(ByVal tb As betfairTabPage, ByVal caption As String) As T
-        Dim found As New List(Of T)
-        MarketTabTests.findControls(tb, caption, found)
-        Return found.Single
-    End Function
-
     ' A right click on the first of two tabs and Close on its menu closes that tab; the other
     ' stays. Close is clicked as the menu pops up, and the menu, emptied, waits for no choice.
     <Fact>
@@ -93,9 +87,9 @@ Public Class TabsTreeAndTennisTests
     <Fact>
     Public Sub the_tree_comes_back_after_its_X_and_stands_in_its_place_in_a_new_page()
         Dim tb As betfairTabPage = newPage()
-        raise(find(Of Label)(tb, "X"), "OnClick", EventArgs.Empty)
+        raise(MarketTabTests.control(Of Label)(tb, "X"), "OnClick", EventArgs.Empty)
         Assert.False(main.selectMarketTreeFrm.Visible)
-        raise(find(Of MyButton)(tb, "Refresh tree"), "OnClick", EventArgs.Empty)
+        raise(MarketTabTests.control(Of MyButton)(tb, "Refresh tree"), "OnClick", EventArgs.Empty)
         Assert.True(main.selectMarketTreeFrm.Visible)
 
         MarketTabTests.closeTab(tb)
