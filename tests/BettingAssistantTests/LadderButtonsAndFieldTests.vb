@@ -83,5 +83,8 @@ Public Class LadderButtonsAndFieldTests
 
         Dim bets() As MUBet = betsOnStandIn(Function(b) b.Length = 2)
         Assert.Equal({"101 L 1.5 2", "102 L 1.5 2"}, bets.Select(Function(b) b.selectionId & " " & b.betType.ToString & " " & b.price & " " & b.size).OrderBy(Function(s) s))
+        ' The placement ends by telling the user, before the tab's window may close.
+        MarketTabTests.waitFor(Function() MainForm.LastAction.Panels(0).Text.Contains("Layed field"))
+        Assert.Contains("Layed field @ odds 1.5 for ", MainForm.LastAction.Panels(0).Text)
     End Sub
 End Class
