@@ -585,6 +585,8 @@ Partial Public Class betfairTabPage
         Try
             Dim markets As New List(Of String)
             Dim cancelAfterMatched As New List(Of Long)
+            ' The first error of the replies: the request's, else that of a refused bet.
+            Dim refusal As String = ""
             For k = 0 To betSlots.Count - 1
                 Dim i As Integer = betSlots(k)
                 If Not IsNothing(req.keys) AndAlso k < req.keys.Length Then res.key(k) = req.keys(k)
@@ -621,6 +623,7 @@ Partial Public Class betfairTabPage
                 Dim resp As PlaceBetsResp = api.placeBets(bets.ToArray, False, 0, ausMarket, Me, 30000)
                 Dim t As New UpdateTransCount(resp, bets.ToArray, Me, slots.Select(Function(k) arrayItem(req.desc, k)).ToArray, CInt(api.responseTime))
                 res.errorCode = resp.errorCode
+                If resp.errorCode <> PlaceBetsErrorEnum.OK And refusal = "" Then refusal = resp.errorCode.ToString
                 If Not IsNothing(resp.betResults) Then
                     For k = 0 To Math.Min(resp.betResults.Length, slots.Count) - 1
                         res.bets(slots(k)) = resp.betResults(k)
@@ -631,6 +634,8 @@ Partial Public Class betfairTabPage
                             End If
                             startBetFollowUp(req, betSlots(slots(k)), resp.betResults(k).betId)
                             If arrayItem(req.desc, slots(k)) Like "*, cancel after matched*" Then cancelAfterMatched.Add(resp.betResults(k).betId)
+                        ElseIf refusal = "" Then
+                            refusal = resp.betResults(k).resultCode.ToString
                         End If
                     Next
                 End If
@@ -640,7 +645,11 @@ Partial Public Class betfairTabPage
                     refreshBetsObj.cancelAfterMatched.Add(cancelAfterMatched)
                 End SyncLock
             End If
-            If Not req.silent And req.betPlacedMessage <> "" Then setLastActionLabelText(req.betPlacedMessage, Color.White)
+            If Not req.silent And refusal <> "" Then
+                setLastActionLabelText("Bets not placed: " & refusal, Color.Red)
+            ElseIf Not req.silent And req.betPlacedMessage <> "" Then
+                setLastActionLabelText(req.betPlacedMessage, Color.White)
+            End If
         Catch ex As Exception
             logDiagnostic(Me, "multiBet:" & ex.ToString)
             If Not req.silent Then setLastActionLabelText("Bets not placed: " & ex.Message, Color.Red)
