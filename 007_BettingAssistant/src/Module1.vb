@@ -476,8 +476,10 @@ Public Module Module1
     ''' price (the higher one at the midpoint), 1 the price at or below and 2 the price at or
     ''' above; roundNearest takes the nearer price whatever the direction. Odds below 1.01 give 0
     ''' when rounding down, stay as they are when rounding up (so that a check of the odds can
-    ''' refuse them) and give 1.01 to the nearer price; odds above 1000 give 1000. Asian markets
-    ''' use ticks of 0.01, line markets their own ticks of lineInterval from lineMin to lineMax.
+    ''' refuse them) and give 1.01 to the nearer price; odds above 1000 stay as they are when
+    ''' rounding down or up (so that the same check refuses them) and give 1000 to the nearer
+    ''' price. Asian markets use ticks of 0.01, line markets their own ticks of lineInterval from
+    ''' lineMin to lineMax.
     ''' </summary>
     Public Function getNearestOdds(ByVal odds As Decimal, ByVal direction As Integer, ByVal asianMarket As Boolean,
                                    Optional ByVal roundNearest As Boolean = False, Optional ByVal lineMarket As Boolean = False,
@@ -490,7 +492,7 @@ Public Module Module1
             Return line
         End If
         If odds < ladderMin Then Return If(direction = 1, 0D, If(direction = 2, odds, ladderMin))
-        If odds >= ladderMax Then Return ladderMax
+        If odds > ladderMax Then Return If(direction = 1 Or direction = 2, odds, ladderMax)
         If asianMarket Then Return roundToTick(odds, ladderMin, asianTick, direction)
 
         ' The last price at or below the odds, then the one after it.

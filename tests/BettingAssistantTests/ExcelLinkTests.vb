@@ -73,6 +73,26 @@ Public Class ExcelLinkTests
         Return File.ReadAllLines(book & ".Sheet1.txt").Select(Function(l) l.Split(CChar(vbTab)).ToList).ToList
     End Function
 
+    ''' <summary>A linked tab with triggered betting on, once its prices are on the sheet.</summary>
+    Private Sub triggeredTab()
+        linkedTab()
+        tb.enableTriggeredBetting = True
+        refresh(tb)
+    End Sub
+
+    ''' <summary>A trigger typed into the trigger cells (Q:S) of the sheet's row r, counted
+    ''' from 0.</summary>
+    Private Sub typeTrigger(ByVal r As Integer, ByVal command As String, ByVal odds As String, ByVal stake As String)
+        Dim rows = sheetRows()
+        While rows(r).Count < 19
+            rows(r).Add("")
+        End While
+        rows(r)(16) = command
+        rows(r)(17) = odds
+        rows(r)(18) = stake
+        File.WriteAllLines(book & ".Sheet1.txt", rows.Select(Function(row) String.Join(vbTab, row)))
+    End Sub
+
     <Fact>
     Public Sub logging_a_market_writes_its_runners_and_prices_into_the_sheet()
         linkedTab()
@@ -93,23 +113,26 @@ Public Class ExcelLinkTests
     ' exchange, and its ref comes back into the bet ref cell (T5).
     <Fact>
     Public Sub a_back_trigger_typed_into_the_sheet_places_its_bet()
-        linkedTab()
-        tb.enableTriggeredBetting = True
-        refresh(tb)
-        Dim rows = sheetRows()
-        While rows(4).Count < 19
-            rows(4).Add("")
-        End While
-        rows(4)(16) = "BACK"
-        rows(4)(17) = "3"
-        rows(4)(18) = "10"
-        File.WriteAllLines(book & ".Sheet1.txt", rows.Select(Function(r) String.Join(vbTab, r)))
+        triggeredTab()
+        typeTrigger(4, "BACK", "3", "10")
         refresh(tb)
         Dim ref As String = sheetRows()(4)(19)
         Dim bets As GetBetResp() = New exchAPI().getBets({ref}, False)
         Assert.Equal(101, bets(0).bet.selectionId)
         Assert.Equal(BetTypeEnum.B, bets(0).bet.betType)
         Assert.Equal(10.0, bets(0).bet.requestedSize)
+    End Sub
+
+    ' Odds above the ladder's 1000 are refused on both sides: the bet ref cells stay blank and
+    ' nothing is placed.
+    <Fact>
+    Public Sub back_and_lay_triggers_above_1000_place_nothing()
+        triggeredTab()
+        typeTrigger(4, "BACK", "2000", "1")
+        typeTrigger(5, "LAY", "2000", "1")
+        refresh(tb)
+        Assert.Equal({"", ""}, sheetRows().Skip(4).Select(Function(r) r(19)))
+        Assert.Empty(If(New exchAPI().getCurrentBets("170000001", Nothing, Nothing, False, Nothing, 10000, ""), New MUBet() {}))
     End Sub
 
     ' Log Current Bets: the market's bets are listed on the sheet's MyBets sheet.
