@@ -556,10 +556,10 @@ Public Module Module1
     ''' <summary>
     ''' The lowest lay odds at which a bet of this stake reaches the minimum payout, so that it is
     ''' accepted below the minimum stake: stake * (odds - 1) &gt;= sessMinPayout, rounded up to the
-    ''' ladder.
+    ''' ladder, and at most its top.
     ''' </summary>
     Public Function calcMinStakeLayOdds(ByVal stake As Decimal, ByVal asianMarket As Boolean) As Decimal
-        Return getNearestOdds(sessMinPayout / stake + 1, 2, asianMarket)
+        Return Math.Min(getNearestOdds(sessMinPayout / stake + 1, 2, asianMarket), ladderMax)
     End Function
 
 #End Region
