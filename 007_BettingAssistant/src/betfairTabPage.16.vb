@@ -1576,12 +1576,27 @@ Partial Public Class betfairTabPage
 
     ''' <summary>
     ''' Closes this tab: tells listeners, removes it from the main tab control (a market of a
-    ''' coupon from its tab's TabControl2) and disposes it.
+    ''' coupon from its tab's TabControl2, the rows after it moving up one) and disposes it.
     ''' </summary>
     Public Sub closeMarket()
         closing = True
         RaiseEvent tabClosing()
-        If IsNothing(parentTabPage) Then MainForm.TabControl1.TabPages.Remove(Me) Else parentTabPage.TabControl2.TabPages.Remove(Me)
+        If IsNothing(parentTabPage) Then
+            ' The tab control takes the focus off a page it removes by its old selected index, so
+            ' the focus leaves the page first.
+            If ContainsFocus Then MainForm.TabControl1.Focus()
+            MainForm.TabControl1.TabPages.Remove(Me)
+        Else
+            With parentTabPage
+                .TabControl2.TabPages.Remove(Me)
+                For i As Integer = 0 To .TabControl2.TabCount - 1
+                    CType(.TabControl2.TabPages(i), betfairTabPage).layoutRow = i + 1
+                Next
+                ' The selected row stays on its market, or on the row now in this one's place.
+                Dim row As Integer = Math.Min(If(layoutRow < .selectedLayoutRow, .selectedLayoutRow - 1, .selectedLayoutRow), .TabControl2.TabCount)
+                If row > 0 Then CType(.TabControl2.TabPages(row - 1), betfairTabPage).gridInterface.selectCouponMarket(False) Else .selectedLayoutRow = 0
+            End With
+        End If
         Dispose()
     End Sub
 
