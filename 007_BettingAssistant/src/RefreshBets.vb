@@ -203,6 +203,16 @@ Public Class RefreshBets
     End Sub
 
     ''' <summary>
+    ''' Works the green-up bets out again from the prices a prices refresh has just read, under
+    ''' the lock of the bets refresh, which changes matchedBets.
+    ''' </summary>
+    Public Sub pricesRefreshed()
+        SyncLock refreshSync
+            calcGreenUpBets()
+        End SyncLock
+    End Sub
+
+    ''' <summary>
     ''' For each selection with matched bets: win is what it makes if it wins, lose if it loses.
     ''' A selection that makes more on winning is greened up by laying (win - lose) / lay odds at
     ''' the best lay price, otherwise by backing (lose - win) / back odds at the best back price;

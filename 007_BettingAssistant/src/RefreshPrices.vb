@@ -53,6 +53,7 @@ Public Class RefreshPrices
         ' Shown outside the lock: the tab's thread may be waiting for the lock itself.
         If Not IsNothing(shown) Then
             Try
+                If Not IsNothing(tb.refreshBetsObj) Then tb.refreshBetsObj.pricesRefreshed()
                 showPrices(shown)
             Catch ex As Exception
                 logDiagnostic(tb, "Prices display error" & vbCrLf & ex.ToString)
@@ -71,7 +72,7 @@ Public Class RefreshPrices
     ''' &amp; vbLf &amp; "money available" ("" where there is no offer), its last price matched and
     ''' its total matched; gridLastTradedPrice and gridLastTradedIncrease follow the last price
     ''' matched and the book percentages the best prices; the runner chart's history records them.
-    ''' Then the tab shows them.
+    ''' The level profit columns are worked out again from them. Then the tab shows them.
     ''' </summary>
     Private Sub showPrices(ByVal decomp As DecompressedMarketPrices)
         If tb.closing Or tb.IsDisposed Then Return
@@ -112,6 +113,7 @@ Public Class RefreshPrices
         Next
         tb.backBookPerc = backBook
         tb.layBookPerc = layBook
+        tb.calcGreenUp()
         tb.pricesShown(marketMatched)
     End Sub
 

@@ -181,11 +181,14 @@ Public Class myLadderGrid
     ''' </summary>
     Public Sub pricesUpdated(ByVal tb_ As betfairTabPage)
         Try
-            If IsNothing(tb_.marketPricesDecomp) OrElse IsNothing(tb_.marketPricesDecomp.runnerInfo) Then Exit Sub
+            If IsNothing(tb_.marketPricesDecomp) Then Exit Sub
+            ' The cross-matched prices when both the setting and the tab's flag are on, as in the grid.
+            Dim runners() As String = If(My.Settings.crossMatching And tb_.isCrossMatched, tb_.marketPricesDecomp.runnerInfoV, tb_.marketPricesDecomp.runnerInfo)
+            If IsNothing(runners) Then Exit Sub
             Dim backPrices As New Hashtable, layPrices As New Hashtable
             Dim found As Boolean = False
             Dim lastPrice As Decimal, traded As Decimal
-            For Each r1 As String In tb_.marketPricesDecomp.runnerInfo
+            For Each r1 As String In runners
                 Dim r() As String = r1.Split("|")
                 Dim sp() As String = r(0).Split("~")
                 If Val(sp(0)) <> selecId Then Continue For
