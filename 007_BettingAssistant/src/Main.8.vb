@@ -295,7 +295,7 @@ Partial Public Class Main
             Dim tb As betfairTabPage = selectedTabPage
             If IsNothing(tb) Then Exit Sub
             BetfairBalance.updateDisplay()
-            StatusBarPanel4.Text = If(tb.tickOffset.Value = 0, "Tick offset: off", "Tick offset: " & tb.tickOffset.Value.ToString)
+            tb.showTickOffsetInStatusBar()
             StatusBarPanel5.Text = If(tb.stopLossOptionsPanel.stopLoss <> 0, "Stop loss: " & tb.stopLossOptionsPanel.stopLoss, "Stop loss: off")
             tb.positionMarketTree()
             MenuItem41.Checked = (tb.betfairInterfaceType = 0)

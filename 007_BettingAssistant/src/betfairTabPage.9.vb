@@ -568,7 +568,14 @@ Partial Class betfairTabPage
     ''' panel follows the Stop loss page.
     ''' </summary>
     Private Sub tickOffset_OnValueChanged(sender As Object, e As EventArgs) Handles tickOffset.OnValueChanged
-        If Not beingCreated AndAlso IsNothing(parentTabPage) Then MainForm.StatusBarPanel4.Text = If(tickOffset.Value = 0, "Tick offset: off", "Tick offset: " & tickOffset.Value.ToString)
+        If Not beingCreated AndAlso IsNothing(parentTabPage) Then showTickOffsetInStatusBar()
+    End Sub
+
+    ''' <summary>
+    ''' Writes this page's Ticks to the status bar's tick offset panel.
+    ''' </summary>
+    Friend Sub showTickOffsetInStatusBar()
+        MainForm.StatusBarPanel4.Text = If(tickOffset.Value = 0, "Tick offset: off", "Tick offset: " & tickOffset.Value.ToString)
     End Sub
 
 End Class
