@@ -228,8 +228,11 @@ Public Class StandardGridPanel
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Closes this row's market; on the top row of a coupon only the tab's own market goes.
+    ''' </summary>
     Public Sub closeMarket()
-        tb.closeMarket()
+        If IsNothing(tb.parentTabPage) And tb.TabControl2.TabCount > 0 Then tb.closeCouponTopMarket() Else tb.closeMarket()
     End Sub
 
     ''' <summary>

@@ -1594,6 +1594,11 @@ Partial Public Class betfairTabPage
             ' The tab control takes the focus off a page it removes by its old selected index, so
             ' the focus leaves the page first.
             If ContainsFocus Then MainForm.TabControl1.Focus()
+            ' A neighbouring tab is selected before the selected one goes, or else the tab control
+            ' keeps its index and the page then at that index stays blank.
+            With MainForm.TabControl1
+                If .SelectedTab Is Me And .TabCount > 1 Then .SelectedIndex = If(.SelectedIndex = 0, 1, .SelectedIndex - 1)
+            End With
             MainForm.TabControl1.TabPages.Remove(Me)
         Else
             With parentTabPage
@@ -1607,6 +1612,24 @@ Partial Public Class betfairTabPage
             End With
         End If
         Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Closes the tab's own market of its coupon: the next row's market takes its place, the rows
+    ''' after it move up one, and the top row is the selected one.
+    ''' </summary>
+    Friend Sub closeCouponTopMarket()
+        Dim nextRow As betfairTabPage = CType(TabControl2.TabPages(0), betfairTabPage)
+        Dim nde As eventTreeNode = nextRow.currentMarketNode
+        nextRow.closeMarket()
+        CashoutMonitor.unsubscribe(currentMarketId, Me)
+        currentMarketId = ""
+        goMarket(nde, False, last_autoSelected, False, Nothing)
+        ' The market's grid controls were built again with its own grid only; the rows follow it.
+        For Each page As betfairTabPage In TabControl2.TabPages
+            pricesPanelTableLayoutPanel.addGrid(page.gridInterface)
+        Next
+        resizeTableLayout()
     End Sub
 
     ''' <summary>
