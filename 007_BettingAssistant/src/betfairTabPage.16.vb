@@ -1595,9 +1595,9 @@ Partial Public Class betfairTabPage
             ' the focus leaves the page first.
             If ContainsFocus Then MainForm.TabControl1.Focus()
             ' A neighbouring tab is selected before the selected one goes, or else the tab control
-            ' keeps its index and the page then at that index stays blank.
+            ' keeps its index and the page then at that index stays blank; the only tab leaves none.
             With MainForm.TabControl1
-                If .SelectedTab Is Me And .TabCount > 1 Then .SelectedIndex = If(.SelectedIndex = 0, 1, .SelectedIndex - 1)
+                If .SelectedTab Is Me Then .SelectedIndex = If(.TabCount = 1, -1, If(.SelectedIndex = 0, 1, .SelectedIndex - 1))
             End With
             MainForm.TabControl1.TabPages.Remove(Me)
         Else

@@ -73,7 +73,13 @@ Public Class TabsCloseAndStatusBarTests
     Public Sub the_only_tab_closes_from_its_menu_with_the_focus_in_its_grid()
         tb.gridInterface.grid.Focus()
         Assert.True(tb.ContainsFocus)
-        tb.ContextMenu.MenuItems(0).PerformClick()
+        ' The menu's window takes the focus from the page, which stays the window's active control.
+        Using menuWindow As New Form
+            menuWindow.Show()
+            menuWindow.Focus()
+            Application.DoEvents()
+            tb.ContextMenu.MenuItems(0).PerformClick()
+        End Using
         Application.DoEvents()
         Assert.Equal(-1, main.TabControl1.SelectedIndex)
         main.newTabPage(False)
