@@ -34,6 +34,7 @@ Public Class StopLossBetsForm
         lines.AutoScroll = True
         Controls.Add(lines)
         AddHandler tb.pricesDisplayUpdated, AddressOf pricesDisplayUpdated
+        AddHandler Disposed, Sub() RemoveHandler tb.pricesDisplayUpdated, AddressOf pricesDisplayUpdated
     End Sub
 
     ''' <summary>

@@ -1318,7 +1318,12 @@ Partial Public Class betfairTabPage
             currentMarketNode = nde
             pendingMarketId = ""
             CashoutMonitor.unsubscribe(currentMarketId, Me)
-            If currentMarketId <> marketDetails.marketId.ToString Then clearChartData()
+            If currentMarketId <> marketDetails.marketId.ToString Then
+                clearChartData()
+                ' The stop losses of the market shown before go with their window.
+                stopLBetsForm?.Dispose()
+                stopLBetsForm = Nothing
+            End If
             currentMarketId = marketDetails.marketId.ToString
             CashoutMonitor.subscribe(currentMarketId)
             currentMarket = nde.Text

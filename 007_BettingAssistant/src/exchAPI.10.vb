@@ -993,11 +993,7 @@ Partial Public Class exchAPI
                     cr.betId = CLng(Val(CStr(rep("instruction")("betId"))))
                     cr.sizeCancelled = jsonDouble(rep("sizeCancelled"))
                     If CStr(rep("status")) = "SUCCESS" Then
-                        If IsNothing(rep("instruction")("sizeReduction")) Then
-                            cr.resultCode = CancelBetsResultEnum.REMAINING_CANCELLED
-                        Else
-                            cr.resultCode = CancelBetsResultEnum.OK
-                        End If
+                        cr.resultCode = CancelBetsResultEnum.REMAINING_CANCELLED
                     ElseIf CStr(rep("errorCode")) = "BET_TAKEN_OR_LAPSED" Then
                         cr.resultCode = CancelBetsResultEnum.TAKEN_OR_LAPSED
                     Else

@@ -123,6 +123,23 @@ Public Class ExcelLinkTests
         Assert.Equal(10.0, bets(0).bet.requestedSize)
     End Sub
 
+    ' A back of 0.5, below the exchange's minimum of 1, is placed through the placeholder of the
+    ' minimum stake, and the ref of the bet of 0.5 comes back into the bet ref cell.
+    <Fact>
+    Public Sub a_back_trigger_below_the_minimum_stake_places_its_bet()
+        setSessionCurrency("GBP", Nothing)
+        Try
+            triggeredTab()
+            typeTrigger(4, "BACK", "3.1", "0.5")
+            refresh(tb)
+            Dim bets As GetBetResp() = New exchAPI().getBets({sheetRows()(4)(19)}, False)
+            Assert.Equal(0.5, bets(0).bet.requestedSize)
+        Finally
+            sessMinStake = 0
+            sessMinPayout = 0
+        End Try
+    End Sub
+
     ' Odds above the ladder's 1000 are refused on both sides: the bet ref cells stay blank and
     ' nothing is placed.
     <Fact>

@@ -70,4 +70,42 @@ Public Class StopLossAndCancelAfterMatchTests
         Assert.Equal(BetStatusEnum.M, left.betStatus)
     End Sub
 
+    ' An active stop loss on Alpha at 1.01, then another market opened in the tab and its first
+    ' runner, Foxtrot, backed for 10 at 5 (laid at 5.5): the old line closes nothing there, and
+    ' Add stop loss for Foxtrot shows its line alone, not yet active, as in a new tab.
+    <Fact>
+    Public Sub another_market_opened_in_the_tab_takes_the_stop_losses_of_the_last_away()
+        Dim add As Button = MarketTabTests.control(Of Button)(tb, "Add stop loss")
+        Dim selection As ComboBox = add.Parent.Controls.OfType(Of ComboBox).Single
+        selection.SelectedIndex = 0
+        MarketTabTests.click(add)
+        Dim alpha As CheckBox = MarketTabTests.control(Of CheckBox)(tb.stopLBetsForm, "Active")
+        alpha.Parent.Controls.OfType(Of NumericUpDown).Single.Value = 1.01D
+        alpha.Checked = True
+
+        fixture.exchange.addMarket("1.170000005", "2m Nov Hrd", 7, "Horse Racing", 30000005, "Ascot", Date.UtcNow.AddHours(1))
+        fixture.exchange.addRunner("1.170000005", 501, "Foxtrot")
+        fixture.exchange.addRunner("1.170000005", 502, "Golf")
+        fixture.exchange.addOffer("1.170000005", 501, "BACK", 5.0, 100)
+        fixture.exchange.addOffer("1.170000005", 501, "LAY", 5.5, 100)
+        Dim node As New eventTreeNode(New BetfairEvent With {.eventId = 170000005, .eventName = "2m Nov Hrd"}, "Horse Racing\Ascot")
+        Assert.Equal("", tb.goMarket(node, True, False, False, Nothing))
+        tb.refreshPricesObj.requestRefreshWait()
+        tb.stdPresetStakesClick(New MyButton With {.Name = "PresetBackStake0", .Text = "10"}, EventArgs.Empty)
+        tb.ClickPrices("back odds 1", 0, False)
+        Dim bets() As MUBet = {}
+        MarketTabTests.waitFor(Function()
+                                   tb.refreshBetsObj.requestRefreshWait("test", "")
+                                   tb.refreshPricesObj.requestRefreshWait()
+                                   bets = If(New exchAPI().getCurrentBets("170000005", Nothing, Nothing, False, Nothing, 10000, ""), bets)
+                                   Return bets.Length > 1
+                               End Function, 3000)
+        Assert.Single(bets)
+        selection.SelectedIndex = 0
+        MarketTabTests.click(add)
+
+        Assert.False(MarketTabTests.control(Of CheckBox)(tb.stopLBetsForm, "Active").Checked)
+        MarketTabTests.control(Of Label)(tb.stopLBetsForm, "Foxtrot")
+    End Sub
+
 End Class

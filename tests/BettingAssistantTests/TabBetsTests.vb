@@ -55,6 +55,25 @@ Public Class TabBetsTests
         Assert.Equal(7.0, bets(0).size)
     End Sub
 
+    ' A back of 0.5, below the exchange's minimum of 1: a placeholder of 1 at 1000 is cut to 0.5
+    ' and moved to the clicked price, where it stands as the account's bet.
+    <Fact>
+    Public Sub a_back_below_the_minimum_stake_is_placed_at_the_clicked_price()
+        setSessionCurrency("GBP", Nothing)
+        Try
+            showPrices(0, "3", "3.2")
+            clickPresetStake("Back", "0.5")
+
+            tab.ClickPrices("back odds 1", 0, False)
+
+            MarketTabTests.waitFor(Function() betsOnStandIn(1).Any(Function(b) b.price = 3.0 And b.size = 0.5))
+            Assert.Equal({"101 B 3 0.5"}, betsOnStandIn(1).Select(Function(b) b.selectionId & " " & b.betType.ToString & " " & b.price & " " & b.size))
+        Finally
+            sessMinStake = 0
+            sessMinPayout = 0
+        End Try
+    End Sub
+
     ' Lays of 10 at 3.2 on Alpha and at 2.1 on Bravo: Alpha winning loses 22 and gains 10, Bravo
     ' winning loses 11 and gains 10. Closing lays Bravo (-1 + 12) / 2.1 = 5.23, which leaves
     ' about -6.76 on both.
