@@ -1421,6 +1421,7 @@ Partial Public Class betfairTabPage
     Private Sub createLadders()
         If IsNothing(marketDetails) Then Exit Sub
         laddersBeingCreated = True
+        ReDim ladderRunnerUpdated(marketDetails.runners.Length - 1)
         While laddersContainer.Panel1.Controls.Count > 0
             Dim old As Control = laddersContainer.Panel1.Controls(0)
             laddersContainer.Panel1.Controls.Remove(old)

@@ -201,6 +201,8 @@ Public Class myLadderGrid
                 Exit For
             Next
             If Not found Then Exit Sub
+            ' The tab's Back field backs the runners whose ladders have shown their prices.
+            If Not popUpLadder Then tb_.ladderRunnerUpdated(selectionIndex) = True
 
             Dim backs As List(Of Decimal) = sortedKeys(backPrices, True)
             Dim lays As List(Of Decimal) = sortedKeys(layPrices, False)

@@ -72,17 +72,26 @@ Public Class LadderButtonsAndFieldTests
         Assert.False(tb.isCrossMatched)
     End Sub
 
-    <Fact>
-    Public Sub lay_field_lays_each_runner_at_the_odds_and_stake_given()
-        For Each box As String() In {({"Stake", "2"}), ({"Lay odds", "1.5"})}
+    ''' <summary>The odds box and Stake filled and the field's button clicked: the bets placed.</summary>
+    Private Function fieldBets(ByVal oddsBox As String, ByVal odds As String, ByVal button As String) As IEnumerable(Of String)
+        For Each box As String() In {({"Stake", "2"}), ({oddsBox, odds})}
             Dim caption As Label = control(Of Label)(box(0))
             caption.Parent.Controls(caption.Parent.Controls.IndexOf(caption) + 1).Text = box(1)
         Next
+        MarketTabTests.click(control(Of Button)(button))
+        Return betsOnStandIn(Function(b) b.Length = 2).Select(Function(b) b.selectionId & " " & b.betType.ToString & " " & b.price & " " & b.size).OrderBy(Function(s) s)
+    End Function
 
-        MarketTabTests.click(control(Of Button)("Lay field"))
+    ' Shown as ladders, the tab backs each runner whose ladder has shown its prices.
+    <Fact>
+    Public Sub back_field_in_the_ladders_backs_each_runner()
+        showLadders()
+        Assert.Equal({"101 B 5 2", "102 B 5 2"}, fieldBets("Back odds", "5", "Back field"))
+    End Sub
 
-        Dim bets() As MUBet = betsOnStandIn(Function(b) b.Length = 2)
-        Assert.Equal({"101 L 1.5 2", "102 L 1.5 2"}, bets.Select(Function(b) b.selectionId & " " & b.betType.ToString & " " & b.price & " " & b.size).OrderBy(Function(s) s))
+    <Fact>
+    Public Sub lay_field_lays_each_runner_at_the_odds_and_stake_given()
+        Assert.Equal({"101 L 1.5 2", "102 L 1.5 2"}, fieldBets("Lay odds", "1.5", "Lay field"))
         ' The placement ends by telling the user, before the tab's window may close.
         MarketTabTests.waitFor(Function() MainForm.LastAction.Panels(0).Text.Contains("Layed field"))
         Assert.Contains("Layed field @ odds 1.5 for ", MainForm.LastAction.Panels(0).Text)
