@@ -74,10 +74,8 @@ Public Class LadderButtonsAndFieldTests
 
     ''' <summary>The odds box and Stake filled and the field's button clicked: the bets placed.</summary>
     Private Function fieldBets(ByVal oddsBox As String, ByVal odds As String, ByVal button As String) As IEnumerable(Of String)
-        For Each box As String() In {({"Stake", "2"}), ({oddsBox, odds})}
-            Dim caption As Label = control(Of Label)(box(0))
-            caption.Parent.Controls(caption.Parent.Controls.IndexOf(caption) + 1).Text = box(1)
-        Next
+        MarketTabTests.typeBeside(tb, "Stake", "2")
+        MarketTabTests.typeBeside(tb, oddsBox, odds)
         MarketTabTests.click(control(Of Button)(button))
         Return betsOnStandIn(Function(b) b.Length = 2).Select(Function(b) b.selectionId & " " & b.betType.ToString & " " & b.price & " " & b.size).OrderBy(Function(s) s)
     End Function

@@ -144,6 +144,12 @@ Public Class MarketTabTests
         Return found.Single
     End Function
 
+    ''' <summary>Types text into the box that follows the label caption on the page.</summary>
+    Friend Shared Sub typeBeside(ByVal page As Control, ByVal caption As String, ByVal text As String)
+        Dim label As Label = control(Of Label)(page, caption)
+        label.Parent.Controls(label.Parent.Controls.IndexOf(label) + 1).Text = text
+    End Sub
+
     Friend Shared Sub stopRefresh(ByVal page As betfairTabPage)
         control(Of CheckBox)(page, "Auto refresh").Checked = False
     End Sub

@@ -12,10 +12,8 @@ Public Class RefusedLayFieldTests
     ' With the lay odds left empty the bets go at odds 0, which the exchange refuses.
     <Fact>
     Public Sub a_refused_lay_field_says_that_its_bets_were_not_placed()
-        For Each box As String() In {({"Stake", "2"}), ({"Lay odds", ""})}
-            Dim caption As Label = MarketTabTests.control(Of Label)(tb, box(0))
-            caption.Parent.Controls(caption.Parent.Controls.IndexOf(caption) + 1).Text = box(1)
-        Next
+        MarketTabTests.typeBeside(tb, "Stake", "2")
+        MarketTabTests.typeBeside(tb, "Lay odds", "")
 
         MarketTabTests.click(MarketTabTests.control(Of Button)(tb, "Lay field"))
 

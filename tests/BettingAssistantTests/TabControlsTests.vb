@@ -111,8 +111,7 @@ Public Class TabControlsTests
             Dim e As New DataGridViewCellMouseEventArgs(grid.Columns("dutch").Index, r, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
             GetType(DataGridView).GetMethod("OnCellMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {e})
         Next
-        Dim profitLabel As Label = control(Of Label)("Profit")
-        profitLabel.Parent.Controls(profitLabel.Parent.Controls.IndexOf(profitLabel) + 1).Text = "10"
+        MarketTabTests.typeBeside(tb, "Profit", "10")
 
         MarketTabTests.click(control(Of Button)("Place dutch bets"))
 
