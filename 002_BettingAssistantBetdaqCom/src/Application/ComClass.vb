@@ -208,8 +208,11 @@ Public Class ComClass
             Dim cnfFileName As String = assemblyDirectory() & "\ServerPort.config"
             If File.Exists(cnfFileName) Then
                 FileOpen(1, cnfFileName, OpenMode.Input, OpenAccess.Read)
-                serverPort = LineInput(1)
-                FileClose(1)
+                Try
+                    serverPort = LineInput(1)
+                Finally
+                    FileClose(1)
+                End Try
             Else
                 'File not found, use default values
                 serverPort = "9000"
@@ -504,8 +507,14 @@ Public Class ComClass
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function layField(ByVal odds As Double, ByVal stake As Double) As String()
-        Dim al As ArrayList = callAPIFunction("layField", odds, stake, serverIP, tabIndex)
-        Return al.ToArray(GetType(String))
+        Try
+            Dim al As ArrayList = callAPIFunction("layField", odds, stake, serverIP, tabIndex)
+            Return al.ToArray(GetType(String))
+        Catch ex As Exception
+            logDiagnostic(ex.ToString, thisInstance)
+            Dim res(0) As String
+            Return res
+        End Try
     End Function
 
     ''' <summary>
@@ -516,8 +525,14 @@ Public Class ComClass
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function backField(ByVal odds As Double, ByVal stake As Double) As String()
-        Dim al As ArrayList = callAPIFunction("backField", odds, stake, serverIP, tabIndex)
-        Return al.ToArray(GetType(String))
+        Try
+            Dim al As ArrayList = callAPIFunction("backField", odds, stake, serverIP, tabIndex)
+            Return al.ToArray(GetType(String))
+        Catch ex As Exception
+            logDiagnostic(ex.ToString, thisInstance)
+            Dim res(0) As String
+            Return res
+        End Try
     End Function
 
     ''' <summary>
@@ -612,52 +627,52 @@ Public Class ComClass
                     If unit(21) = "0" Or (unit(21) = "1" And inclNonRunners) Then
                         index += 1
                         ReDim Preserve prceList(index)
-                        prceList(i) = New Price
-                        prceList(i).selection = unit(0)
-                        prceList(i).backOdds3 = getVal(unit(1))
-                        prceList(i).backMoney3 = getVal(unit(2))
-                        prceList(i).backOdds2 = getVal(unit(3))
-                        prceList(i).backMoney2 = getVal(unit(4))
-                        prceList(i).backOdds1 = getVal(unit(5))
-                        prceList(i).backMoney1 = getVal(unit(6))
-                        prceList(i).layOdds1 = getVal(unit(7))
-                        prceList(i).layMoney1 = getVal(unit(8))
-                        prceList(i).layOdds2 = getVal(unit(9))
-                        prceList(i).layMoney2 = getVal(unit(10))
-                        prceList(i).layOdds3 = getVal(unit(11))
-                        prceList(i).layMoney3 = getVal(unit(12))
-                        prceList(i).liability = getVal(unit(13))
-                        prceList(i).reductionFactor = getVal(unit(14))
-                        prceList(i).lastMatched = getVal(unit(15))
-                        prceList(i).totalMatched = getVal(unit(16))
-                        prceList(i).averagePriceMatched = getVal(unit(17))
+                        prceList(index) = New Price
+                        prceList(index).selection = unit(0)
+                        prceList(index).backOdds3 = getVal(unit(1))
+                        prceList(index).backMoney3 = getVal(unit(2))
+                        prceList(index).backOdds2 = getVal(unit(3))
+                        prceList(index).backMoney2 = getVal(unit(4))
+                        prceList(index).backOdds1 = getVal(unit(5))
+                        prceList(index).backMoney1 = getVal(unit(6))
+                        prceList(index).layOdds1 = getVal(unit(7))
+                        prceList(index).layMoney1 = getVal(unit(8))
+                        prceList(index).layOdds2 = getVal(unit(9))
+                        prceList(index).layMoney2 = getVal(unit(10))
+                        prceList(index).layOdds3 = getVal(unit(11))
+                        prceList(index).layMoney3 = getVal(unit(12))
+                        prceList(index).liability = getVal(unit(13))
+                        prceList(index).reductionFactor = getVal(unit(14))
+                        prceList(index).lastMatched = getVal(unit(15))
+                        prceList(index).totalMatched = getVal(unit(16))
+                        prceList(index).averagePriceMatched = getVal(unit(17))
                         ' Any text other than "False" reads as True, including an empty field.
                         If unit(18) = "False" Then
-                            prceList(i).inPlay = False
+                            prceList(index).inPlay = False
                         Else
-                            prceList(i).inPlay = True
+                            prceList(index).inPlay = True
                         End If
                         If unit(19) = "False" Then
-                            prceList(i).suspended = False
+                            prceList(index).suspended = False
                         Else
-                            prceList(i).suspended = True
+                            prceList(index).suspended = True
                         End If
                         If unit(20) = "False" Then
-                            prceList(i).closed = False
+                            prceList(index).closed = False
                         Else
-                            prceList(i).closed = True
+                            prceList(index).closed = True
                         End If
-                        prceList(i).timeOfWithdrawal = unit(22)
+                        prceList(index).timeOfWithdrawal = unit(22)
                         If unit(21) = "0" Then
-                            prceList(i).nonRunner = False
+                            prceList(index).nonRunner = False
                         Else
-                            prceList(i).nonRunner = True
+                            prceList(index).nonRunner = True
                         End If
-                        prceList(i).marketId = unit(23)
-                        prceList(i).numberOfWinners = getVal(unit(24))
-                        prceList(i).inPlayDelay = getVal(unit(25))
-                        prceList(i).selectionId = getVal(unit(26))
-                        prceList(i).sp = getVal(unit(27))
+                        prceList(index).marketId = unit(23)
+                        prceList(index).numberOfWinners = getVal(unit(24))
+                        prceList(index).inPlayDelay = getVal(unit(25))
+                        prceList(index).selectionId = getVal(unit(26))
+                        prceList(index).sp = getVal(unit(27))
                     End If
                 Next
                 Return prceList
@@ -1568,6 +1583,7 @@ nextSel:
                 Trace.Listeners.Remove(objTraceListener)
                 objTraceListener.Close()
                 objTraceListener.Dispose()
+                objTraceListener = Nothing
             End If
         End If
     End Sub
