@@ -75,7 +75,8 @@ Public Class PipeRequestClient : Implements IDisposable
     Private eventsPipeInitialised As New ManualResetEvent(False)
     Private serverRequest As New ServerRequestStuct
     Private requestSync As New Object
-    Private instanceCount As Integer
+    Private Shared instanceCount As Integer
+    Private awaitingReply As Boolean
     Private eventsId As String
 
     Public thisInstance As Integer
@@ -91,9 +92,9 @@ Public Class PipeRequestClient : Implements IDisposable
         initEventsClient(serverPort)
     End Sub
 
-    Public Sub initRequestClient(Optional port As String = "9000")
+    Public Sub initRequestClient(Optional port As String = Nothing)
         Try
-            serverPort = port
+            If port IsNot Nothing Then serverPort = port
             ' WaitOne(0) only tests the flag, so a call while the request thread is connected
             ' starts nothing.
             If Not initialised.WaitOne(0) Then
@@ -112,9 +113,9 @@ Public Class PipeRequestClient : Implements IDisposable
         End Try
     End Sub
 
-    Public Sub initEventsClient(Optional port As String = "9000")
+    Public Sub initEventsClient(Optional port As String = Nothing)
         Try
-            serverPort = port
+            If port IsNot Nothing Then serverPort = port
             If Not eventsPipeInitialised.WaitOne(0) Then
                 ComClass.logDiagnostic($"Events initialisation started. Port:{serverPort}", thisInstance, Nothing)
                 inPipeThread = New Thread(AddressOf inPipeListen)
@@ -222,6 +223,10 @@ Public Class PipeRequestClient : Implements IDisposable
             initRequestClient(serverPort)
             initEventsClient(serverPort)
             If Not initialised.WaitOne(500) Then Return Nothing
+            ' A request that timed out may still be awaiting its reply; that reply is taken
+            ' here so it never reaches this caller.
+            If awaitingReply AndAlso Not respReady.WaitOne(20000) Then Return Nothing
+            awaitingReply = False
             ' Cleared before publishing so a Set left by an earlier request or a thread exit
             ' doesn't end this wait early.
             respReady.Reset()
@@ -230,7 +235,7 @@ Public Class PipeRequestClient : Implements IDisposable
             serverRequest.logResponse = logResponse
             msgReady.Set()
             ' On a 20 s timeout the response is still "" and the result stays Nothing.
-            respReady.WaitOne(20000)
+            awaitingReply = Not respReady.WaitOne(20000)
             sw.Stop()
             ' In VB a Nothing string equals "", so an end-of-stream read also yields Nothing.
             If serverRequest.response <> "" Then
@@ -255,8 +260,11 @@ Public Class PipeRequestClient : Implements IDisposable
             Dim f As String = assemblyDirectory() & "\ServerPort.config"
             If File.Exists(f) Then
                 FileOpen(1, f, OpenMode.Input, OpenAccess.Read)
-                serverPort = LineInput(1)
-                FileClose(1)
+                Try
+                    serverPort = LineInput(1)
+                Finally
+                    FileClose(1)
+                End Try
             Else
                 serverPort = "9000"
             End If
@@ -381,7 +389,11 @@ Public Class FunctionRequest
                         j.Append("[")
                         For Each b In a
                             If TypeOf b Is String Then
-                                j.Append(""""c & b & """,")
+                                j.Append(""""c & jsonEscape(CStr(b)) & """,")
+                            ElseIf TypeOf b Is Boolean Then
+                                j.Append(b.ToString().ToLower() + ",")
+                            ElseIf IsNothing(b) Then
+                                j.Append("null,")
                             Else
                                 j.Append(b & ",")
                             End If
@@ -392,7 +404,7 @@ Public Class FunctionRequest
                     Else
                         If Not IsNothing(a) Then
                             If TypeOf a Is String Then
-                                j.Append(""""c & a & """,")
+                                j.Append(""""c & jsonEscape(CStr(a)) & """,")
                             ElseIf (TypeOf a Is Boolean) Then
                                 j.Append(a.ToString().ToLower() + ",")
                             Else
@@ -414,6 +426,10 @@ Public Class FunctionRequest
         Finally
             Thread.CurrentThread.CurrentCulture = culture
         End Try
+    End Function
+
+    Private Shared Function jsonEscape(s As String) As String
+        Return s.Replace("\", "\\").Replace("""", "\""").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace(vbTab, "\t")
     End Function
 
 End Class
