@@ -56,7 +56,13 @@ Public Class BetfairAPI
     Private listeningForEvents As New Threading.ManualResetEvent(False)
     Private initialised As New Threading.ManualResetEvent(False)
 
-    Private instanceCount As Integer
+    Private Shared instanceCount As Integer
+
+    Private senderThread As System.Threading.Thread
+
+    Private answeredRequest As Object
+
+    Private eventsPipe As New Threading.ThreadLocal(Of NamedPipeServerStream)
 
     Sub New()
 
@@ -70,7 +76,7 @@ Public Class BetfairAPI
 
         decimalSeparator = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
-        instanceCount += 1
+        Threading.Interlocked.Increment(instanceCount)
 
         init()
 
@@ -81,7 +87,7 @@ Public Class BetfairAPI
     End Sub
 
     ''' <summary>
-    ''' Starts a new sender thread on every call, including reinitialisation from sendRequest. It
+    ''' Starts a new sender thread unless one is still running, also on reinitialisation from sendRequest. It
     ''' registers an events id only while none is set.
     ''' </summary>
     Private Sub init()
@@ -95,7 +101,10 @@ Public Class BetfairAPI
             'setEventsId will usually be called from the VBA-side and will set the process ID on which to listen for callbacks. In 
             'some cases, for VSTO, this VBA-side callback will not work, so need also to check at the start-up of each 
             'ComVisible class created, whether an events ID has been set.
-            outThread.Start()
+            If senderThread Is Nothing OrElse Not senderThread.IsAlive Then
+                senderThread = outThread
+                outThread.Start()
+            End If
 
             'First instance created by this process in this app-domain, will set the eventsId, in VSTO this suffices 
             'instead of calling setEvents from VBA-side.
@@ -131,14 +140,15 @@ Public Class BetfairAPI
     ''' </summary>
     Private Sub inPipeListen(ByVal id As String)
         Try
-            pipeServerIn = New NamedPipeServerStream("raldador_api_client_" & id, PipeDirection.In, 200)
+            eventsPipe.Value = New NamedPipeServerStream("raldador_api_client_" & id, PipeDirection.In, 200)
+            pipeServerIn = eventsPipe.Value
 
             ' Set before WaitForConnection, because setEventsId must tell the server the id while
             ' this thread is still waiting for it to connect.
             listeningForEvents.Set()
 
             logDiagnostic(String.Format("Waiting for client connection to raldador_api_client_{0} ...", id))
-            pipeServerIn.WaitForConnection()
+            eventsPipe.Value.WaitForConnection()
             logDiagnostic(String.Format("Client connected to raldador_api_client_{0}", id))
 
             handleConnection(id)
@@ -149,7 +159,7 @@ Public Class BetfairAPI
             logDiagnostic(ex.ToString)
         End Try
 
-        pipeServerIn?.Dispose()
+        eventsPipe.Value?.Dispose()
 
         listeningForEvents.Reset()
 
@@ -162,7 +172,7 @@ Public Class BetfairAPI
     Private Sub handleConnection(id As String)
 
         Try
-            Dim sr As StreamReader = New StreamReader(pipeServerIn)
+            Dim sr As StreamReader = New StreamReader(eventsPipe.Value)
 
             Dim temp = ""
 
@@ -203,8 +213,8 @@ Public Class BetfairAPI
 
             logDiagnostic(String.Format("raldador_api_client_{0} pipe disconnected.", id))
 
-            pipeServerIn.Close()
-            pipeServerIn.Dispose()
+            eventsPipe.Value.Close()
+            eventsPipe.Value.Dispose()
 
             listeningForEvents.Reset()
 
@@ -245,6 +255,7 @@ Public Class BetfairAPI
                     logDiagnostic(String.Format("Waiting for API function to send to raldador_api_server_{0} ...", serverPort))
 
                     msgReady.WaitOne()
+                    msgReady.Reset()
 
                     While msgQueue.Count > 0
 
@@ -257,6 +268,7 @@ Public Class BetfairAPI
                             Exit While
                         End If
 
+                        Dim sentRequest As Object = msgQueue(0)
                         sw.WriteLine(msgQueue(0))
                         sw.Flush()
                         msgQueue.RemoveAt(0)
@@ -264,13 +276,12 @@ Public Class BetfairAPI
                         ' The reply is stored before respReady is set, so the waiting caller reads
                         ' this response.
                         serverResponse = DirectCast(JSON.JSON.JsonDecode(jsonResponse), Hashtable)
+                        answeredRequest = sentRequest
                         logDiagnostic(String.Format("Server response length:{0} chars.", jsonResponse.Length))
 
                         respReady.Set()
 
                     End While
-
-                    msgReady.Reset()
 
                 End While
 
@@ -356,8 +367,11 @@ Public Class BetfairAPI
 
             If File.Exists(configFull) Then
                 FileOpen(1, configFull, OpenMode.Input, OpenAccess.Read)
-                serverPort = LineInput(1)
-                FileClose(1)
+                Try
+                    serverPort = LineInput(1)
+                Finally
+                    FileClose(1)
+                End Try
             Else
                 serverPort = "8000"
             End If
@@ -754,9 +768,14 @@ Public Class BetfairAPI
 
         msgReady.Set()
 
-        ' Waits at most 20000 ms. On timeout the method returns anyway, and serverResponse may
-        ' still be Nothing or may be filled in later by the sender thread.
-        respReady.WaitOne(20000)
+        ' Waits at most 20000 ms in all for the reply to this request; late replies to earlier
+        ' requests are skipped. If this request's reply does not come, serverResponse is Nothing.
+        Dim waitTime = Stopwatch.StartNew
+        Do Until answeredRequest Is json OrElse Not initialised.WaitOne(0)
+            If Not respReady.WaitOne(Math.Max(0, 20000 - CInt(waitTime.ElapsedMilliseconds))) Then Exit Do
+            respReady.Reset()
+        Loop
+        If answeredRequest IsNot json Then serverResponse = Nothing
 
         sw.Stop()
         logDiagnostic(String.Format("Request time:{0} ms", sw.ElapsedMilliseconds))
