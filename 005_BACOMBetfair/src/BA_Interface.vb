@@ -7,7 +7,7 @@ Imports System.Runtime.InteropServices
 ''' only what IMarketDepth declares. A new property must also be added to that interface.
 ''' </summary>
 <ClassInterface(ClassInterfaceType.None)>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.MarketDepth")>
 Public Class MarketDepth
     Implements IMarketDepth
 
@@ -69,7 +69,7 @@ End Class
 ''' Holds one selection of a market-depth reply, with its depth levels kept in prices.
 ''' </summary>
 <ClassInterface(ClassInterfaceType.None)>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.DepthSelection")>
 Public Class MarketDepthSelection
     Implements IMarketDepthSelection
 
@@ -173,7 +173,7 @@ End Class
 ''' this class can change them afterwards.
 ''' </summary>
 <ClassInterface(ClassInterfaceType.None)>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.BfSport")>
 Public Class BfSport
     Implements IBfSport
 
@@ -206,7 +206,7 @@ End Class
 ''' A read-only event or market entry. All fields are set once in the constructor.
 ''' </summary>
 <ClassInterface(ClassInterfaceType.None)>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.BfEvent")>
 Public Class BfEvent
     Implements IBfEvent
 
@@ -285,7 +285,7 @@ End Class
 ''' fields alongside.
 ''' </summary>
 <ClassInterface(ClassInterfaceType.None)>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.Price")>
 Public Class Price
     Implements IPrice
 
