@@ -73,10 +73,12 @@ Public Class BetdaqSelectionStatusTracker
                 selecStatus.isHidden = selec.IsHidden
                 selecStatus.status = selec.Status
                 selecStatus.cancelOrdersTime = selec.CancelOrdersTime
-                ' An empty SettlementInformation array throws here. The selections after it in
-                ' this response are then skipped.
-                selecStatus.settledTime = selec.SettlementInformation(0).SettledTime
-                selecStatus.result = selec.SettlementInformation(0).SettlementResultString
+                ' An unsettled selection has no SettlementInformation entry, so its settled time
+                ' and result stay empty.
+                If Not IsNothing(selec.SettlementInformation) AndAlso selec.SettlementInformation.Length > 0 Then
+                    selecStatus.settledTime = selec.SettlementInformation(0).SettledTime
+                    selecStatus.result = selec.SettlementInformation(0).SettlementResultString
+                End If
                 selecStatus.marketId = selec.MarketId
                 selecStatus.selectionSequenceNumber = selec.SelectionSequenceNumber
 
@@ -92,6 +94,7 @@ Public Class BetdaqSelectionStatusTracker
                 If selec.SelectionSequenceNumber > seqNr Then seqNr = selec.SelectionSequenceNumber
             Next
         Catch ex As Exception
+            logDiagnostic(Nothing, "ListSelectionsChangedSince processing failed: " & ex.ToString())
         End Try
     End Sub
 End Class
