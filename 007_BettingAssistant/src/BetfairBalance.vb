@@ -81,8 +81,8 @@ Public Class BetfairBalance
         Finally
             SyncLock sync1
                 updateBalanceThreadCount -= 1
+                refreshInProgress = (updateBalanceThreadCount > 0)
             End SyncLock
-            refreshInProgress = False
         End Try
     End Sub
 
