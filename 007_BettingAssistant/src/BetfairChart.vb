@@ -31,7 +31,7 @@ Public Class BetfairChart
 
             Dim highlightCell As Rectangle = e.CellBounds
             'use a stringformat to right align the text in the cell 
-            Dim sf As New StringFormat
+            Using sf As New StringFormat
             sf.Alignment = StringAlignment.Far
 
             ' Header cells carry the header text as their value, so these strings must match the
@@ -142,6 +142,7 @@ Public Class BetfairChart
                 e.Handled = True
                 e.Graphics.DrawRectangle(Pens.Gray, e.CellBounds)
             End If
+            End Using
         Catch ex As Exception
 
         End Try
