@@ -164,7 +164,8 @@ Imports System.Threading
 
             initialised.Set()
         Catch ex As Exception
-
+            logDiagnostic(Nothing, $"Error initialising chart view: {ex.Message}")
+            initialised.Set()
         End Try
     End Sub
 
@@ -177,7 +178,7 @@ Imports System.Threading
         Try
 
             ' Only set the URL if it is different from the current one.
-            If currentSelecId = selecId Then Return
+            If currentSelecId = selecId AndAlso currentMarketId = marketId Then Return
 
             ' The IDs are set before waiting, so responses are matched against the new market as
             ' soon as they arrive.
@@ -265,8 +266,10 @@ Imports System.Threading
                     Dim imageBytes As Byte() = Convert.FromBase64String(base64Data)
 
                     Using ms As New MemoryStream(imageBytes)
-                        Dim image As Image = Image.FromStream(ms)
-                        RaiseEvent chartImageRetrieved(currentMarketId, currentSelecId, image)
+                        Using src As Image = Image.FromStream(ms)
+                            Dim image As Image = New Bitmap(src)
+                            RaiseEvent chartImageRetrieved(currentMarketId, currentSelecId, image)
+                        End Using
                     End Using
                 End If
             End If
