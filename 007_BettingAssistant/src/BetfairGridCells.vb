@@ -79,10 +79,14 @@ Class altBackStakeCell
                 ' The rectangle is inset 2 pixels and shrunk by 3, so the 2-pixel red pen stays
                 ' inside the grid line. For an 80x20 cell at (0,0) it covers (2,2) to (79,19).
                 Dim highlightingCell As Rectangle = New Rectangle(cellBounds.X + 2, cellBounds.Y + 2, cellBounds.Width - 3, cellBounds.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), highlightingCell)
+                Using hlPen As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(hlPen, highlightingCell)
+                End Using
             End If
             ' The grid line is drawn last so it sits on top of the fill and the highlight.
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+            fnt.Dispose()
+            fmt.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -126,9 +130,13 @@ Class altLayStakeCell
             graphics.DrawString(My.Settings.altLayStake.ToString, fnt, Brushes.White, CType(cellBounds, RectangleF), fmt)
             If hilite_ Then
                 Dim highlightingCell As Rectangle = New Rectangle(cellBounds.X + 2, cellBounds.Y + 2, cellBounds.Width - 3, cellBounds.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), highlightingCell)
+                Using hlPen As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(hlPen, highlightingCell)
+                End Using
             End If
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+            fnt.Dispose()
+            fmt.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -172,9 +180,13 @@ Class lay1000Cell
             graphics.DrawString(layAt1000Stake.ToString, fnt, Brushes.White, CType(cellBounds, RectangleF), fmt)
             If hilite_ Then
                 Dim highlightingCell As Rectangle = New Rectangle(cellBounds.X + 2, cellBounds.Y + 2, cellBounds.Width - 3, cellBounds.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), highlightingCell)
+                Using hlPen As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(hlPen, highlightingCell)
+                End Using
             End If
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+            fnt.Dispose()
+            fmt.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -516,6 +528,7 @@ Class levelProfitCell
             ' A new font and formats are built on every paint here, so grid font settings apply at
             ' once.
             Dim fnt As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize))
+            Dim smallFnt As New Font("Courier", 7)
             Dim fmt As New StringFormat()
 
             fmt.Alignment = StringAlignment.Center
@@ -547,18 +560,24 @@ Class levelProfitCell
                     ' bottom is at 40 gets a band from y 28 to 41.
                     rectTop = New Rectangle(cellBounds.X, cellBounds.Bottom - 12, cellBounds.Width, 13)
                     If getVal(profit2) >= 0 Then
-                        graphics.DrawString(FormatNumber(getVal(profit2)), New Font("Courier", 7), Brushes.Black, CType(rectTop, RectangleF), fmtRight)
+                        graphics.DrawString(FormatNumber(getVal(profit2)), smallFnt, Brushes.Black, CType(rectTop, RectangleF), fmtRight)
                     Else
-                        graphics.DrawString(FormatNumber(getVal(profit2)), New Font("Courier", 7), Brushes.Red, CType(rectTop, RectangleF), fmtRight)
+                        graphics.DrawString(FormatNumber(getVal(profit2)), smallFnt, Brushes.Red, CType(rectTop, RectangleF), fmtRight)
                     End If
                 End If
             End If
             If hilite_ Then
                 Dim highlightingCell As Rectangle = New Rectangle(cellBounds.X + 2, cellBounds.Y + 2, cellBounds.Width - 3, cellBounds.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), highlightingCell)
+                Using hlPen As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(hlPen, highlightingCell)
+                End Using
             End If
 
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+            smallFnt.Dispose()
+            fnt.Dispose()
+            fmt.Dispose()
+            fmtRight.Dispose()
         Catch ex As Exception
         End Try
     End Sub
