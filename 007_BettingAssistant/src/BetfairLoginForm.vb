@@ -56,6 +56,7 @@ Public Class BetfairLoginForm
                 If Trim(profileName) = "" Then  'presumably they hit cancel button
                     DialogResult = DialogResult.Cancel
                     Close()
+                    Exit Sub
                 End If
                 Dim changedIt As Boolean
                 ' "_2" is appended until no existing name matches, ignoring case; with "Main" and
@@ -99,7 +100,7 @@ Public Class BetfairLoginForm
             Dim mutexResult As Boolean
 
             ' mutexResult is True only when this call created the mutex, meaning no other instance
-            ' owns that name; the fresh handle is closed at once so it is not kept.
+            ' owns that name; the handle is closed at once so it is not kept.
             mutex = New Threading.Mutex(False, instName, mutexResult)
 
             If mutexResult = True Then
@@ -108,9 +109,7 @@ Public Class BetfairLoginForm
                 result = True
             End If
 
-            If mutexResult Then
-                mutex.Close()
-            End If
+            mutex.Close()
 
             Return result
         Catch ex As Exception
@@ -253,7 +252,7 @@ Public Class BetfairLoginForm
     Private Async Sub WebView2_NavigationCompleted(ByVal sender As Object, ByVal e As CoreWebView2NavigationCompletedEventArgs) Handles WebView2.NavigationCompleted
         Try
             Dim result As String = Await WebView2.ExecuteScriptAsync("document.cookie")
-            Dim flds() As String = Split(result, ";")
+            Dim flds() As String = Split(result.Trim(""""c), ";")
             Dim s As String
             Dim pos As Integer
             Dim n As String
@@ -302,7 +301,7 @@ Public Class BetfairLoginForm
                         ' again with AES and flagged, so later loads take the AES branch.
                         Await WebView2.ExecuteScriptAsync("document.getElementById('username').value='" & HttpUtility.JavaScriptStringEncode(DecryptStr(My.MySettings.Default.autoUserNameStr, "magic")) & "';")
                         With My.MySettings.Default
-                            .autoUserNameStr = StringEncryption.AES_Encrypt(Await WebView2.ExecuteScriptAsync("document.getElementById('username').value"))
+                            .autoUserNameStr = StringEncryption.AES_Encrypt(DecryptStr(.autoUserNameStr, "magic"))
                         End With
                         My.MySettings.Default.userNameAESEncrypted = True
                     End If
