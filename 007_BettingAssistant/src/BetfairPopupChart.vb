@@ -1,3 +1,6 @@
+Imports System.Threading
+Imports System.Threading.Tasks
+
 Public Class BetfairPopupChart
 
     Private sessCookieSet As Boolean
@@ -6,10 +9,12 @@ Public Class BetfairPopupChart
     Public Sub showChart(url As String, marketName As String)
 
         Try
-            WebControl1.EnsureCoreWebView2Async(webView2Environment)
+            WebControl1.EnsureCoreWebView2Async(webView2Environment).ContinueWith(
+                Sub(t) MessageBox.Show("Unable to open chart: " & t.Exception.GetBaseException().Message),
+                CancellationToken.None, TaskContinuationOptions.OnlyOnFaulted, TaskScheduler.FromCurrentSynchronizationContext())
             WebControl1.Source = New Uri(url)
         Catch ex As Exception
-
+            MessageBox.Show("Unable to open chart: " & ex.Message)
         End Try
 
     End Sub
@@ -32,7 +37,7 @@ Public Class BetfairPopupChart
             cookieManager.AddOrUpdateCookie(loggedInCookie)
 
         Catch ex As Exception
-
+            MessageBox.Show("Unable to set chart login cookies: " & ex.Message)
         End Try
     End Sub
 
@@ -41,6 +46,6 @@ Public Class BetfairPopupChart
     ''' until initialization completes.
     ''' </summary>
     Private Sub WebControl1_CoreWebView2InitializationCompleted(sender As Object, e As Microsoft.Web.WebView2.Core.CoreWebView2InitializationCompletedEventArgs) Handles WebControl1.CoreWebView2InitializationCompleted
-        setCookies()
+        If e.IsSuccess Then setCookies()
     End Sub
 End Class
