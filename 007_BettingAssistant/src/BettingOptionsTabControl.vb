@@ -28,7 +28,9 @@ Public Class BettingOptionsTabControl
         Dim ww As Integer = 0
 
         ' Fill background of tab area
-        e.Graphics.FillRectangle(New SolidBrush(My.Settings.bettingOptionsBackColor), e.ClipRectangle)
+        Using backBrush As New SolidBrush(My.Settings.bettingOptionsBackColor)
+            e.Graphics.FillRectangle(backBrush, e.ClipRectangle)
+        End Using
 
 
 
@@ -63,9 +65,13 @@ Public Class BettingOptionsTabControl
         End If
 
         e.Graphics.FillRectangle(bb, e.Bounds)
-        e.Graphics.DrawString(Me.TabPages(e.Index).Text, Me.Font, New SolidBrush(My.Settings.bettingOptionsForeColor), e.Bounds)
+        Using foreBrush As New SolidBrush(My.Settings.bettingOptionsForeColor)
+            e.Graphics.DrawString(Me.TabPages(e.Index).Text, Me.Font, foreBrush, e.Bounds)
+        End Using
         If Me.SelectedIndex <> e.Index Then
             e.Graphics.DrawRectangle(pp, e.Bounds)
         End If
+        pp.Dispose()
+        bb.Dispose()
     End Sub
 End Class
