@@ -12,7 +12,7 @@ Class totalTradedColumn : Inherits DataGridViewTextBoxCell
         g = My.Settings.ladderInterfaceForeColor.G
         b = My.Settings.ladderInterfaceForeColor.B
         ' If any channel is 50 or less, all three are raised by 50; otherwise all are lowered by
-        ' 100. For example, (30, 120, 200) becomes (80, 170, 250), and (200, 200, 200) becomes
+        ' 100, each kept within 0 to 255. For example, (30, 120, 200) becomes (80, 170, 250), and (200, 200, 200) becomes
         ' (100, 100, 100).
         If r <= 50 Or g <= 50 Or b <= 50 Then
             r += 50
@@ -23,7 +23,7 @@ Class totalTradedColumn : Inherits DataGridViewTextBoxCell
             g -= 100
             b -= 100
         End If
-        Return New SolidBrush(Color.FromArgb(r, g, b))
+        Return New SolidBrush(Color.FromArgb(Math.Min(255, Math.Max(0, r)), Math.Min(255, Math.Max(0, g)), Math.Min(255, Math.Max(0, b))))
     End Function
     Protected Overrides Sub Paint(graphics As Graphics, clipBounds As Rectangle, cellBounds As Rectangle, rowIndex As Integer, cellState As DataGridViewElementStates,
                                   value As Object, formattedValue As Object,
@@ -52,26 +52,32 @@ Class totalTradedColumn : Inherits DataGridViewTextBoxCell
                 ' With the setting off, only the total bar is drawn. With it on, the recent bar is
                 ' added over it.
                 If Not My.Settings.highlightLast60SecsTradedVolLadder Then
-                    graphics.FillRectangle(New SolidBrush(Color.Yellow), New Rectangle(adjCellBounds.Left, adjCellBounds.Top, newWidth, adjCellBounds.Height))
+                    graphics.FillRectangle(Brushes.Yellow, New Rectangle(adjCellBounds.Left, adjCellBounds.Top, newWidth, adjCellBounds.Height))
                 Else
-                    graphics.FillRectangle(New SolidBrush(Color.Yellow), New Rectangle(adjCellBounds.Left, adjCellBounds.Top, newWidth, adjCellBounds.Height))
+                    graphics.FillRectangle(Brushes.Yellow, New Rectangle(adjCellBounds.Left, adjCellBounds.Top, newWidth, adjCellBounds.Height))
 
                     ' The green bar is drawn from the same left edge over the yellow one. The
                     ' yellow shows only where the part 0 width exceeds the part 2 width.
                     newWidth = Int(adjCellBounds.Width * getVal(parts(2)))
-                    graphics.FillRectangle(New SolidBrush(Color.FromArgb(150, 255, 150)), New Rectangle(adjCellBounds.Left, adjCellBounds.Top, newWidth, adjCellBounds.Height))
+                    Using greenBr As New SolidBrush(Color.FromArgb(150, 255, 150))
+                        graphics.FillRectangle(greenBr, New Rectangle(adjCellBounds.Left, adjCellBounds.Top, newWidth, adjCellBounds.Height))
+                    End Using
                 End If
                 Dim vstr As String
                 ' 1000 or more shows in thousands with one decimal, so 1500 becomes "1.5K".
                 ' Smaller values are rounded to a whole number, and a result of "0" draws no text.
                 If getVal(parts(1)) >= 1000 Then vstr = Format(getVal(parts(1)) / 1000, "0.0K") Else vstr = Format(getVal(parts(1)), "0")
                 If vstr <> "0" Then
-                    graphics.DrawString(vstr, New Font(My.Settings.ladderFont, 8, FontStyle.Bold), getHighLightForeBr, adjCellBounds)
+                    Using labelFont As New Font(My.Settings.ladderFont, 8, FontStyle.Bold), labelBr As SolidBrush = getHighLightForeBr()
+                        graphics.DrawString(vstr, labelFont, labelBr, adjCellBounds)
+                    End Using
                 End If
             Else
                 graphics.FillRectangle(backBr, cellBounds)
             End If
-            graphics.DrawRectangle(New Pen(Me.DataGridView.GridColor), cellBounds)
+            Using gridPen As New Pen(Me.DataGridView.GridColor)
+                graphics.DrawRectangle(gridPen, cellBounds)
+            End Using
         Catch ex As Exception
 
         End Try
@@ -103,7 +109,9 @@ Class tickOffsetColumn : Inherits DataGridViewTextBoxCell
             End If
             graphics.FillRectangle(br, cellBounds)
 
-            graphics.DrawRectangle(New Pen(Me.DataGridView.GridColor), cellBounds)
+            Using gridPen As New Pen(Me.DataGridView.GridColor)
+                graphics.DrawRectangle(gridPen, cellBounds)
+            End Using
         Catch ex As Exception
 
         End Try
@@ -150,7 +158,9 @@ Class stopLossColumn : Inherits DataGridViewTextBoxCell
             End If
             graphics.FillRectangle(br, cellBounds)
 
-            graphics.DrawRectangle(New Pen(Me.DataGridView.GridColor), cellBounds)
+            Using gridPen As New Pen(Me.DataGridView.GridColor)
+                graphics.DrawRectangle(gridPen, cellBounds)
+            End Using
 
         Catch ex As Exception
 
@@ -217,8 +227,11 @@ Class ladderStakeColumn : Inherits DataGridViewTextBoxCell
             End If
         End If
         graphics.FillRectangle(backSelectedRunnerBrush, cellBounds)
+        If backSelectedRunnerBrush IsNot backBr Then backSelectedRunnerBrush.Dispose()
 
-        graphics.DrawRectangle(New Pen(Me.DataGridView.GridColor), cellBounds)
+        Using gridPen As New Pen(Me.DataGridView.GridColor)
+            graphics.DrawRectangle(gridPen, cellBounds)
+        End Using
 
 
         layStake = ladderData.Rows(rowIndex)(cName)
@@ -228,6 +241,7 @@ Class ladderStakeColumn : Inherits DataGridViewTextBoxCell
         Else
             graphics.DrawString("", cellStyle.Font, foreBr, cellBounds, fmt)
         End If
+        fmt.Dispose()
 
         ' The key is the upper-cased first letter of the column name, the grid's selectionIndex
         ' and the price as given by getVal, joined by underscores. It must match the keys put into
@@ -463,10 +477,14 @@ Class ladderPriceColumn : Inherits DataGridViewTextBoxCell
             End Select
         End If
 
-        graphics.FillRectangle(New SolidBrush(back), cellBounds)
+        Using backBrush As New SolidBrush(back), gridPen As New Pen(Me.DataGridView.GridColor), foreBrush As New SolidBrush(fore)
+            graphics.FillRectangle(backBrush, cellBounds)
 
-        graphics.DrawRectangle(New Pen(Me.DataGridView.GridColor), cellBounds)
-        graphics.DrawString(price.ToString, f, New SolidBrush(fore), cellBounds, fmt)
+            graphics.DrawRectangle(gridPen, cellBounds)
+            graphics.DrawString(price.ToString, f, foreBrush, cellBounds, fmt)
+        End Using
+        If f IsNot cellStyle.Font Then f.Dispose()
+        fmt.Dispose()
 
     End Sub
 End Class
