@@ -153,16 +153,23 @@ Partial Public Class Chart
             Next
 
             ' Alpha 100 of 255 keeps the candles visible under the fill.
-            If Not My.Settings.bollingerNoFill Then g.FillPolygon(New SolidBrush(Color.FromArgb(100, My.Settings.bollingerFillColour.R,
+            If Not My.Settings.bollingerNoFill Then
+                Using fillBrush As New SolidBrush(Color.FromArgb(100, My.Settings.bollingerFillColour.R,
                                                 My.Settings.bollingerFillColour.G,
-                                                My.Settings.bollingerFillColour.B)), bollPolygon)
+                                                My.Settings.bollingerFillColour.B))
+                    g.FillPolygon(fillBrush, bollPolygon)
+                End Using
+            End If
             Dim p As New Pen(My.Settings.chartBollingerBandsColour)
             p.DashStyle = DashStyle.Dash
             g.DrawLines(p, bollMiddle1)
+            p.Dispose()
 
             'Now draw the upper/lower lines of the bands
-            g.DrawLines(New Pen(My.Settings.bollingerOuterColour), bollLower1)
-            g.DrawLines(New Pen(My.Settings.bollingerOuterColour), bollUpper1)
+            Using outerPen As New Pen(My.Settings.bollingerOuterColour)
+                g.DrawLines(outerPen, bollLower1)
+                g.DrawLines(outerPen, bollUpper1)
+            End Using
         End If
     End Sub
 
