@@ -141,7 +141,7 @@ Partial Public Class Chart
                     End If
                 Loop Until breakFlag
                 If priceDrawn = False And (lastY - maxY) > 10 Then
-                    If Not IsNothing(leftAxisColor) Then
+                    If yFactorV <> 0 Then
                         If maxPrice < 10 Then
                             displayFormat = "0.00"
                         Else
@@ -217,7 +217,7 @@ Partial Public Class Chart
                         End If
                         If (lastY2 - y >= 20 Or lastY2 = 0) And Not breakFlag Then
 
-                            If vertGridLines Then
+                            If horizGridLines Then
                                 g.DrawLine(faintGridPen, clipRectangle.Left + leftBorder - 5, y, clipRectangle.Right - (rightBorder - 5), y)
                             End If
                             g.DrawString(Format(Math.Round(x, 4, MidpointRounding.AwayFromZero), "0.0000"), New Font("Arial", 6.5), New SolidBrush(My.Settings.chartAxisColour), clipRectangle.Left + topBorder, y - 8)
