@@ -84,18 +84,20 @@ Public Class ComClient
                 End If
 
             End While
-            RemoveHandler APIRemoteLib.tabBetsUpdated, AddressOf betsUpdated
-            RemoveHandler betfairTabPage.marketSettled, AddressOf marketSettled
-            RemoveHandler RefreshBets.cancelledBetsChanged, AddressOf betsCancelled
             logDiagnostic(Nothing, String.Format("Pipe disconnected on thread:{0}", thrName), Nothing)
         Catch e As Exception
             logDiagnostic(Nothing, e.ToString, Nothing)
         End Try
+        RemoveHandler APIRemoteLib.tabBetsUpdated, AddressOf betsUpdated
+        RemoveHandler betfairTabPage.marketSettled, AddressOf marketSettled
+        RemoveHandler RefreshBets.cancelledBetsChanged, AddressOf betsCancelled
 
         pipeServerIn?.Dispose()
 
         ' Kill off the sender thread.
-        msgQueue.Add("shutdown")
+        SyncLock msqQueueSync
+            msgQueue.Add("shutdown")
+        End SyncLock
         msgReady.Set()
     End Sub
 
@@ -165,7 +167,7 @@ Public Class ComClient
             Dim args As ArrayList
             args = cmd("Arguments")
             Dim commRate As Decimal = getCommissionRate(CInt(args(0)))
-            json = "{""result"":" & commRate & "}"
+            json = "{""result"":" & commRate.ToString(System.Globalization.CultureInfo.InvariantCulture) & "}"
         Catch e As Exception
 
         End Try
@@ -179,7 +181,7 @@ Public Class ComClient
             Dim args As ArrayList
             args = cmd("Arguments")
             Dim exchRate As Double = MainForm.Invoke(Function() exchAPI.bfStream.getExchangeRate(sessionCurrency))
-            json = "{""result"":" & exchRate & "}"
+            json = "{""result"":" & exchRate.ToString(System.Globalization.CultureInfo.InvariantCulture) & "}"
         Catch e As Exception
 
         End Try
@@ -263,7 +265,7 @@ Public Class ComClient
             sendEvent(json)
 
         Catch e As Exception
-
+            sendEvent(objectToJson(New tradedVolumeStruc With {.eventName = "getAllTradedVolumeComplete", .resultCode = "UNKNOWN_ERROR", .data = "", .selecNames = New String() {}, .selecIds = New String() {}}))
         End Try
 
     End Sub
@@ -795,6 +797,7 @@ Public Class ComClient
             outPipeClient.Dispose()
             logDiagnostic(Nothing, String.Format("raldador_api_client_{0} disconnected", id), Nothing)
         Catch e As Exception
+            outPipeClient?.Dispose()
             logDiagnostic(Nothing, e.ToString, Nothing)
         End Try
 
@@ -874,9 +877,9 @@ Public Class ComClient
                         jsonBuild.Append("""placedDate"":""" & mubet.placedDate & """,")
                         jsonBuild.Append("""matchedDate"":""" & mubet.matchedDate & """,")
                         jsonBuild.Append("""type"":""" & mubet.betType.ToString & """,")
-                        jsonBuild.Append("""size"":" & mubet.size & ",")
-                        jsonBuild.Append("""price"":" & mubet.price & ",")
-                        jsonBuild.Append("""profit"":" & mubet.profit & ",")
+                        jsonBuild.Append("""size"":" & mubet.size.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",")
+                        jsonBuild.Append("""price"":" & mubet.price.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",")
+                        jsonBuild.Append("""profit"":" & mubet.profit.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",")
                         jsonBuild.Append("""betOutcome"":""" & mubet.betOutcome & """,")
                         jsonBuild.Append("""selecId"":""" & mubet.selectionId.ToString & """,")
                         jsonBuild.Append("""handicap"":""" & mubet.handicap.ToString & """}")
@@ -898,11 +901,11 @@ Public Class ComClient
                     Thread.Sleep(1000)
                 End If
             Loop While Not (res = "OK" Or res = "NO_RESULTS")
+
+            sendEvent(jsonBuild.ToString)
         Catch e As Exception
-
+            logDiagnostic(Nothing, e.ToString, Nothing)
         End Try
-
-        sendEvent(jsonBuild.ToString)
     End Sub
 
     Private Sub betsCancelled(cancelledBets As Hashtable, tabIndex As Integer)
@@ -1051,7 +1054,7 @@ Public Class ComClient
             newBetData.Append("""}")
 
         Catch e As Exception
-
+            Return "{""error"":""unknown""}"
         End Try
         Return newBetData.ToString
     End Function
