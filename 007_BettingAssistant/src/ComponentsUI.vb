@@ -218,6 +218,8 @@ Public Class MyHScrollBar
 
         g.FillRectangle(leftArrowBrush, leftButtonBounds)
         g.FillRectangle(rightArrowBrush, rightButtonBounds)
+        leftArrowBrush.Dispose()
+        rightArrowBrush.Dispose()
 
         ' Draw arrow glyphs
         Using arrowGlyphBrush As New SolidBrush(arrowGlyphColor)
