@@ -120,13 +120,7 @@ Public Class CustomScrollablePanel
             Dim listBox As ListBox = CType(_contentControl, ListBox)
             AddHandler listBox.KeyDown, AddressOf listBox_KeyDown
             AddHandler listBox.MouseWheel, AddressOf listBox_MouseWheel
-            AddHandler listBox.BackColorChanged, Sub()
-                                                     ' Only a ListBox keeps the bar background in step
-                                                     ' with its BackColor; other content keeps the
-                                                     ' default white.
-                                                     scrollBarPanel.backBrush = New SolidBrush(listBox.BackColor)
-                                                     scrollBarPanelH.backBrush = New SolidBrush(listBox.BackColor)
-                                                 End Sub
+            AddHandler listBox.BackColorChanged, AddressOf listBox_BackColorChanged
         End If
         If TypeOf _contentControl Is MyTreeView Then
             Dim myTreeView As MyTreeView = CType(_contentControl, MyTreeView)
@@ -142,6 +136,7 @@ Public Class CustomScrollablePanel
             Dim listBox As ListBox = CType(_contentControl, ListBox)
             RemoveHandler listBox.KeyDown, AddressOf listBox_KeyDown
             RemoveHandler listBox.MouseWheel, AddressOf listBox_MouseWheel
+            RemoveHandler listBox.BackColorChanged, AddressOf listBox_BackColorChanged
         End If
         If TypeOf _contentControl Is MyTreeView Then
             Dim myTreeView As MyTreeView = CType(_contentControl, MyTreeView)
@@ -154,6 +149,14 @@ Public Class CustomScrollablePanel
     End Sub
     Private Sub listBox_MouseWheel(sender As Object, e As MouseEventArgs)
         setScrollValues()
+    End Sub
+    Private Sub listBox_BackColorChanged(sender As Object, e As EventArgs)
+        ' Only a ListBox keeps the bar background in step
+        ' with its BackColor; other content keeps the
+        ' default white.
+        Dim listBox As ListBox = CType(sender, ListBox)
+        scrollBarPanel.backBrush = New SolidBrush(listBox.BackColor)
+        scrollBarPanelH.backBrush = New SolidBrush(listBox.BackColor)
     End Sub
     Private Sub treeView_MouseWheel(sender As Object, e As MouseEventArgs)
         setScrollValues()
@@ -577,6 +580,8 @@ Public Class CustomScrollablePanel
                 }
                 g.FillPolygon(arrowBrush, arrowRight)
             End If
+            whiteBrush.Dispose()
+            arrowBrush.Dispose()
 
             ' Draw the thumb with a rounded rectangle.
             If isVertical Then
@@ -702,15 +707,16 @@ Public Class CustomScrollablePanel
             If _dragging Then
                 ' Compute geometry on the fly.
                 If Me.Dock = DockStyle.Right OrElse Me.Height > Me.Width Then
-                    Dim trackLength As Integer = Me.Height
-                    ' While dragging, the track here is the whole bar length, measured from the
-                    ' bar's own edge.
-                    Dim thumbLength As Integer = Math.Max(CInt((CDbl(LargeChange) / (Maximum + LargeChange)) * trackLength), 20)
+                    Dim arrowThickness As Integer = Math.Min(Me.Width, 16)
+                    Dim trackLength As Integer = Me.Height - arrowThickness * 2
+                    ' While dragging, the track lies between the arrow buttons, as in OnPaint,
+                    ' measured from the end of the first arrow button.
+                    Dim thumbLength As Integer = If(_maximum > 0, Math.Max(CInt((CDbl(LargeChange) / (Maximum + LargeChange)) * trackLength), 20), trackLength)
                     Dim thumbTrackLength As Integer = trackLength - thumbLength
-                    Dim newThumbPos As Integer = e.Y - _dragOffset
+                    Dim newThumbPos As Integer = e.Y - _dragOffset - arrowThickness
                     newThumbPos = Math.Max(0, Math.Min(newThumbPos, thumbTrackLength))
                     If thumbTrackLength > 0 Then
-                        ' This maps the thumb position back to a value. For example, a height of
+                        ' This maps the thumb position back to a value. For example, a track of
                         ' 200 with LargeChange 20 and Maximum 80 gives a thumb of 40 and a free
                         ' track of 160. A thumb at 80 then gives 80/160*80 = 40.
                         ScrollValue = CInt((CSng(newThumbPos) / thumbTrackLength) * Maximum)
@@ -720,14 +726,15 @@ Public Class CustomScrollablePanel
                         ScrollValue = 0
                     End If
                 Else
-                    Dim trackLength As Integer = Me.Width
-                    Dim thumbLength As Integer = Math.Max(CInt((CDbl(LargeChange) / (Maximum + LargeChange)) * trackLength), 20)
+                    Dim arrowThickness As Integer = Math.Min(Me.Height, 16)
+                    Dim trackLength As Integer = Me.Width - arrowThickness * 2
+                    Dim thumbLength As Integer = If(_maximum > 0, Math.Max(CInt((CDbl(LargeChange) / (Maximum + LargeChange)) * trackLength), 20), trackLength)
                     Dim thumbTrackLength As Integer = trackLength - thumbLength
-                    Dim newThumbPos As Integer = e.X - _dragOffset
+                    Dim newThumbPos As Integer = e.X - _dragOffset - arrowThickness
                     newThumbPos = Math.Max(0, Math.Min(newThumbPos, thumbTrackLength))
                     If thumbTrackLength > 0 Then
-                        ' Horizontal counterpart of the vertical mapping, using X and the bar
-                        ' width.
+                        ' Horizontal counterpart of the vertical mapping, using X and the track
+                        ' between the arrow buttons.
                         ScrollValue = CInt((CSng(newThumbPos) / thumbTrackLength) * Maximum)
                     Else
                         ScrollValue = 0
