@@ -45,6 +45,7 @@ Partial Public Class Excel
                             xlWSCount = xlWSTemp.Count
                             NAR(xlWSTemp)
                         End If
+                        NAR(xlWBTemp)
                     Next
                     NAR(xlWBTemp)
                     NAR(xlWBs)
@@ -203,6 +204,7 @@ Partial Public Class Excel
                             xlWSCount = xlWSTemp.Count
                             NAR(xlWSTemp)
                         End If
+                        NAR(xlWBTemp)
                     Next
                     NAR(xlWBTemp)
                     NAR(xlWBs)
