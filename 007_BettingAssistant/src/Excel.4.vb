@@ -378,9 +378,15 @@ Partial Public Class Excel
                 id = -1
                 For n As Integer = 0 To pricesData.Count - 1
                     ' Mid drops the first character of the name cell, which is the apostrophe
-                    ' setOddsCells adds when race card numbers are not shown. If several entries
-                    ' match, the last one wins. No match leaves id at -1, which writes 0 for P&L.
-                    If pricesData(n).selectionName = Mid(wCells(rCount + 4, 0), 2) Then id = n
+                    ' setOddsCells adds when race card numbers are not shown. When they are shown,
+                    ' the name is the whole cell or the text after the "N. " prefix. If several
+                    ' entries match, the last one wins. No match leaves id at -1, which writes 0 for P&L.
+                    If tb.showRaceCardNrsInExcel Then
+                        Dim cellText As String = Str1(wCells(rCount + 4, 0))
+                        If pricesData(n).selectionName = cellText Or (InStr(cellText, ". ") <> 0 AndAlso pricesData(n).selectionName = Mid(cellText, InStr(cellText, ". ") + 2)) Then id = n
+                    Else
+                        If pricesData(n).selectionName = Mid(wCells(rCount + 4, 0), 2) Then id = n
+                    End If
                 Next
                 ' A market with one winner uses excelWinPandL, otherwise excelPlacePandL. When the
                 ' flag is set the cell gets "profit;liability" as text, e.g. profit 12 and
