@@ -249,7 +249,7 @@ Partial Public Class Excel
                         i = InStr(cmd, "IFW")
                         If i <> 0 Then
                             i = i + 3
-                            posScan = i
+                            posScan = i - 1
                             Do
                                 posScan = posScan + 1
                             Loop Until (posScan = Len(cmd)) Or (Char.IsNumber(cmd(posScan - 1)) = False)
