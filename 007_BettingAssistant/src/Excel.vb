@@ -169,6 +169,7 @@ Partial Public Class Excel
                 End If
             End If
         Catch ex2 As Exception
+            logDiagnostic(tb, "Error saving bet references:" & ex2.ToString, Nothing)
         End Try
     End Sub
 
@@ -210,9 +211,13 @@ Partial Public Class Excel
                     End If
                     If line.Length >= 4 Then
                         ausMarketStr = line(3)
+                    Else
+                        ausMarketStr = ""
                     End If
                     If line.Length >= 5 Then
                         marketId = line(4)
+                    Else
+                        marketId = ""
                     End If
                     If ausMarketStr = "Y" Then
                         ausMarket = True
@@ -224,6 +229,7 @@ Partial Public Class Excel
                 FileClose(1)
             End If
         Catch ex2 As Exception
+            logDiagnostic(tb, "Error loading bet references:" & ex2.ToString, Nothing)
         End Try
     End Sub
 
@@ -244,7 +250,11 @@ Partial Public Class Excel
                 ' Row 1 is left alone. For example, 3 references with 5 columns give A2:F4. With
                 ' pre-settled and name both on, colCount is 10 and the range spans A to K.
                 Dim xlRange As Object = getXLRange("A2", rowColToExcelRef(logRefs.Count + 1, colCount + 1), "Getting bet results range", xlResultsWS)
-                setCells(xlRange, xlcells, "Clearing bet results")
+                Dim setErr As String = setCells(xlRange, xlcells, "Clearing bet results")
+                If setErr <> "" Then
+                    logDiagnostic(tb, "Error clearing bet results:" & setErr, Nothing)
+                    Exit Sub
+                End If
                 logRefs.Clear()
                 logDiagnostic(tb, "Bet results cleared. Workbook:" & tb.excelWorkBook & ", Worksheet:" & tb.excelSheet, Nothing)
             End If
