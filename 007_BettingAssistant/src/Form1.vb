@@ -7,15 +7,19 @@ Public Class Form1
             If Not webView2Installed() Then
                 ' Runs the bundled installer and blocks the UI thread until it exits. The page
                 ' loads afterwards whether or not installation succeeded.
-                Dim proc As Process = Process.Start(New ProcessStartInfo() With {.FileName = Application.StartupPath & "\MicrosoftEdgeWebview2Setup.exe"})
-                proc.WaitForInputIdle()
-                proc.WaitForExit()
+                Using proc As Process = Process.Start(New ProcessStartInfo() With {.FileName = Application.StartupPath & "\MicrosoftEdgeWebview2Setup.exe"})
+                    Try
+                        proc.WaitForInputIdle()
+                    Catch idleEx As InvalidOperationException
+                    End Try
+                    proc.WaitForExit()
+                End Using
                 loadBetfair()
             Else
                 loadBetfair()
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub loadBetfair()
@@ -24,7 +28,7 @@ Public Class Form1
             Me.Controls.Add(webV)
             webV.Source = New Uri("https://www.betfair.com")
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
