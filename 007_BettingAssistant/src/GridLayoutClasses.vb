@@ -268,7 +268,9 @@ Class layOddsCell
                 ' The 2 px red frame is inset by 2 px so it sits inside the grid line drawn
                 ' next.
                 rX = New Rectangle(rX.X + 2, rX.Y + 2, rX.Width - 3, rX.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), rX)
+                Using hilitePen As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(hilitePen, rX)
+                End Using
             End If
 
             graphics.DrawRectangle(DirectCast(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
@@ -291,6 +293,18 @@ Class layOddsCell
                     graphics.FillEllipse(hiliteClickBrush, hiliteCrosshairRct)
                 End If
             End If
+            backgndPen.Dispose()
+            hiliteCrossAreaPen.Dispose()
+            bodsBr.Dispose()
+            oddsBr1.Dispose()
+            oddsBr2.Dispose()
+            oddsBr3.Dispose()
+            oddsBr4.Dispose()
+            backBr.Dispose()
+            layBr.Dispose()
+            fnt.Dispose()
+            fnt3.Dispose()
+            format.Dispose()
         Catch ex As Exception
             ' Paint errors are logged and swallowed so one bad row does not stop the grid
             ' painting.
@@ -382,6 +396,10 @@ Class autoBetCell
         ' ellipse.
         graphics.DrawString("A", fnt3, backBr, cellBounds, fmt)
         graphics.DrawRectangle(DirectCast(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+        backBr.Dispose()
+        foreBr.Dispose()
+        fnt3.Dispose()
+        fmt.Dispose()
     End Sub
 
 End Class
@@ -507,6 +525,7 @@ Class reverseCell
                 ' corner, past the box outline.
                 graphics.DrawLine(revBarPen, cellBounds.X + 10, cellBounds.Y + 15, cellBounds.X + 15, cellBounds.Y + 20)
                 graphics.DrawLine(revBarPen, cellBounds.X + 15, cellBounds.Y + 20, cellBounds.X + cellBounds.Width - 7, cellBounds.Y + 7)
+                revBarPen.Dispose()
             End If
 
             graphics.DrawRectangle(DirectCast(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
