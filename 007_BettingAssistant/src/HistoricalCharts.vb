@@ -11,12 +11,13 @@ Public Class HistoricalCharts
     Public tb As betfairTabPage
     WithEvents refreshTimer As New System.Windows.Forms.Timer
     ''' <summary>
-    ''' When historicMarkets is set, WebView2 opens no window of its own; the link is still
-    ''' navigated here, where NavigationStarting diverts it to a pop-up.
+    ''' When historicMarkets is set, WebView2 opens no window of its own and the link is navigated
+    ''' here, where NavigationStarting diverts it to a pop-up; otherwise WebView2 opens the link in
+    ''' its own window.
     ''' </summary>
     Private Sub web_NewWindowRequested(sender As Object, e As CoreWebView2NewWindowRequestedEventArgs)
         e.Handled = historicMarkets
-        web.CoreWebView2.Navigate(e.Uri)
+        If historicMarkets Then web.CoreWebView2.Navigate(e.Uri)
     End Sub
     Private Sub web_NavigationStarting(ByVal sender As Object, ByVal e As Microsoft.Web.WebView2.Core.CoreWebView2NavigationStartingEventArgs) Handles web.NavigationStarting
         Try
@@ -75,13 +76,13 @@ Public Class HistoricalCharts
             setWindowTitleDarkMode(Handle)
 
             web.Dock = DockStyle.Fill
+            Controls.Add(web)
             ' CoreWebView2 is only usable after this completes, so the handler and Source must
             ' follow.
             Await web.EnsureCoreWebView2Async(Module1.webView2Environment)
 
             AddHandler web.CoreWebView2.NewWindowRequested, AddressOf web_NewWindowRequested
             web.Source = New Uri(startUrl)
-            Controls.Add(web)
             If isChartsPopUp Then
                 Dim cachedX As Integer = Left, cachedY As Integer = Top, cachedW As Integer = Width, cachedH As Integer = Height
                 ' A zero height means no bounds were saved; off-screen saved bounds are replaced
