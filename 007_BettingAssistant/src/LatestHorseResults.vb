@@ -15,7 +15,7 @@ Public Class LatestHorseResults
             WebControl1.Source = New Uri("https://www.timeform.com/horse-racing/widget/latestresults")
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
