@@ -63,6 +63,11 @@ Public Class MUBet
 			.requestedPrice = Me.requestedPrice
 			.sizeMatched = Me.sizeMatched
 			.matchedPortionDate = Me.matchedPortionDate
+			.isInPlay = Me.isInPlay
+			.cancelledDate = Me.cancelledDate
+			.betOutcome = Me.betOutcome
+			.profit = Me.profit
+			.hb_canLapseInPlay = Me.hb_canLapseInPlay
 		End With
 		Return newBet
 	End Function
