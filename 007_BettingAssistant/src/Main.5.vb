@@ -59,9 +59,9 @@ Partial Public Class Main
                         For i = 0 To newTeams.Length - 1
                             newTeam = Split(newTeams(i), "|")
                             ' Each ';'-separated entry must be "from|to"; an entry without '|'
-                            ' throws and stops the whole scan. Replacements run in list order, so
+                            ' is skipped. Replacements run in list order, so
                             ' a later entry can match an earlier one's output.
-                            OCrace = Replace(OCrace, newTeam(0), newTeam(1))
+                            If UBound(newTeam) >= 1 Then OCrace = Replace(OCrace, newTeam(0), newTeam(1))
                         Next
                         OCraces(pointer) = OCrace
                         pointer = pointer + 1
@@ -88,9 +88,12 @@ Partial Public Class Main
                     Dim tp As betfairTabPage
                     If File.Exists(filename) Then
                         FileOpen(1, filename, OpenMode.Input, OpenAccess.Read)
-                        ' A missing file or non-numeric first line gives 0, so no tabs are loaded.
-                        tabsToLoad = CInt(Val(LineInput(1)))
-                        FileClose(1)
+                        Try
+                            ' A missing file or non-numeric first line gives 0, so no tabs are loaded.
+                            tabsToLoad = CInt(Val(LineInput(1)))
+                        Finally
+                            FileClose(1)
+                        End Try
                     End If
 
                     If tabsToLoad > 0 Then
@@ -199,11 +202,13 @@ Partial Public Class Main
             HttpWReq.CachePolicy = New System.Net.Cache.RequestCachePolicy(System.Net.Cache.RequestCacheLevel.NoCacheNoStore)
             HttpWReq.ReadWriteTimeout = 5000
 
-            Dim HttpWResp As HttpWebResponse = CType(HttpWReq.GetResponse(), HttpWebResponse)
-            Dim Reader As New StreamReader(HttpWResp.GetResponseStream)
-            getPage = Reader.ReadToEnd
-            Reader.Close()
-            HttpWResp.Close()
+            Using HttpWResp As HttpWebResponse = CType(HttpWReq.GetResponse(), HttpWebResponse)
+                Using Reader As New StreamReader(HttpWResp.GetResponseStream)
+                    getPage = Reader.ReadToEnd
+                    Reader.Close()
+                End Using
+                HttpWResp.Close()
+            End Using
 
         Catch ex As WebException
             getPage = ""
