@@ -55,7 +55,7 @@ Partial Public Class Main
             {"H", Nothing}}
         End If
 
-        ' Any exception ends processing of this key without a message, so the checks after the
+        ' Any exception ends processing of this key and is logged, so the checks after the
         ' failing one do not run for this key.
         Try
             ' With no exchange session, every hot key is ignored, including screen recording.
@@ -373,7 +373,7 @@ processHotkey:
                 End If
             End If
         Catch ex As Exception
-
+            logDiagnostic(Nothing, "Error processing hot key." & vbCrLf & ex.ToString, Nothing)
         End Try
 
     End Sub
@@ -422,6 +422,9 @@ processHotkey:
                     recordScreenCommand(0) = Replace(recordScreenCommand(0), "  ", " ")
                     recordScreenCommand(0) = Replace(recordScreenCommand(0), " ", "_")
                     recordScreenCommand(0) = Replace(recordScreenCommand(0), ":", "")
+                    For Each badChar As Char In System.IO.Path.GetInvalidFileNameChars()
+                        recordScreenCommand(0) = Replace(recordScreenCommand(0), badChar, "")
+                    Next
                     recordScreenCommand(0) = Environment.GetFolderPath(Environment.SpecialFolder.MyVideos) & "\" & recordScreenCommand(0)
                     recordScreenCommand(1) = ""
                     ' With main and ladder recording, two files are produced, _main.mp4 and
