@@ -22,9 +22,13 @@ Public Class MainMenuRenderer
         ' The item paints in its own coordinates, so the fill starts at the origin.
         Dim rc As System.Drawing.Rectangle = New Rectangle(Point.Empty, e.Item.Size)
         If e.Item.Selected Then
-            e.Graphics.FillRectangle(New SolidBrush(lightenColor(mainMenu.BackColor)), rc)
+            Using br As New SolidBrush(lightenColor(mainMenu.BackColor))
+                e.Graphics.FillRectangle(br, rc)
+            End Using
         Else
-            e.Graphics.FillRectangle(New SolidBrush(mainMenu.BackColor), rc)
+            Using br As New SolidBrush(mainMenu.BackColor)
+                e.Graphics.FillRectangle(br, rc)
+            End Using
         End If
     End Sub
 
