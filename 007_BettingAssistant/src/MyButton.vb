@@ -94,9 +94,9 @@ Public Class MyButton
 			Dim borderBrush As New SolidBrush(Me.FlatAppearance.BorderColor)
 			Dim backBrush As New SolidBrush(Me.Parent.BackColor)
 
-			' Inset by 1 px. With a 40x20 clip and a border of 2, bounds is 38x18 at (1,1) and
+			' Inset by 1 px. With a 40x20 client area and a border of 2, bounds is 38x18 at (1,1) and
 			' bounds2 is 35x15 at (3,3).
-			Dim bounds As Rectangle = New Rectangle(e.ClipRectangle.X + 1, e.ClipRectangle.Y + 1, e.ClipRectangle.Width - 2, e.ClipRectangle.Height - 2)
+			Dim bounds As Rectangle = New Rectangle(Me.ClientRectangle.X + 1, Me.ClientRectangle.Y + 1, Me.ClientRectangle.Width - 2, Me.ClientRectangle.Height - 2)
 
 			e.Graphics.FillRectangle(backBrush, e.ClipRectangle)
 			e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
@@ -111,15 +111,19 @@ Public Class MyButton
 			backBrush.Dispose()
 		ElseIf Not IsNothing(Me.Image) And Not imageNoBorder Then
 		ElseIf imageNoBorder Then
-			e.Graphics.FillRectangle(New SolidBrush(Me.Parent.BackColor), e.ClipRectangle)
+			Using parentBrush As New SolidBrush(Me.Parent.BackColor)
+				e.Graphics.FillRectangle(parentBrush, e.ClipRectangle)
+			End Using
 			If Not IsNothing(Me.Image) Then
-				Dim imageBounds As New Rectangle(e.ClipRectangle.X + 2, e.ClipRectangle.Y + 2, e.ClipRectangle.Width - 4, e.ClipRectangle.Height - 4)
+				Dim imageBounds As New Rectangle(Me.ClientRectangle.X + 2, Me.ClientRectangle.Y + 2, Me.ClientRectangle.Width - 4, Me.ClientRectangle.Height - 4)
 				e.Graphics.DrawImage(Me.Image, imageBounds)
 			End If
 		Else
 			e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 			e.Graphics.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
-			e.Graphics.FillRectangle(New SolidBrush(Me.Parent.BackColor), e.ClipRectangle)
+			Using parentBrush As New SolidBrush(Me.Parent.BackColor)
+				e.Graphics.FillRectangle(parentBrush, e.ClipRectangle)
+			End Using
 			Dim bounds As Rectangle = Me.ClientRectangle
 			Dim textBounds As New Rectangle(bounds.X, bounds.Y, bounds.Width - 1, bounds.Height - 1)
 			Dim textBounds2 As New Rectangle(textBounds.X + 2, textBounds.Y + 2, textBounds.Width - 3, textBounds.Height - 3)
@@ -142,6 +146,7 @@ Public Class MyButton
 			If mouseIsOver Then bgColor = darkenColor(bgColor)
 			Dim backBrush As New SolidBrush(bgColor)
 			drawFilledRoundedRectangle(e.Graphics, textBounds, 10, backBrush)
+			backBrush.Dispose()
 			Dim foreBrush As SolidBrush
 			' An empty Color means fixedForeColor was never set.
 			If Not fixedForeColor_.IsEmpty Then
@@ -155,14 +160,13 @@ Public Class MyButton
 					End If
 				ElseIf ForeColor = Color.White Then
 					If bgColor.GetBrightness < 0.5 Then
-						foreBrush = New SolidBrush(Color.Black)
-					Else
 						foreBrush = New SolidBrush(Color.White)
+					Else
+						foreBrush = New SolidBrush(Color.Black)
 					End If
 				Else
 					foreBrush = New SolidBrush(ForeColor)
 				End If
-				foreBrush = New SolidBrush(ForeColor)
 			End If
 			If My.Settings.drawButtonBorders Then
 				Dim col As Color = darkenColor(foreBrush.Color)
@@ -181,6 +185,8 @@ Public Class MyButton
 				e.Graphics.DrawString(textArray(0), Me.Font, foreBrush, bounds1, sf)
 				e.Graphics.DrawString(textArray(1), Me.Font, foreBrush, bounds2, sf)
 			End If
+			foreBrush.Dispose()
+			sf.Dispose()
 		End If
 	End Sub
 
