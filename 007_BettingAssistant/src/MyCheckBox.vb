@@ -61,6 +61,7 @@ Public Class MyCheckBox
         'Rounded checkbox border
         Dim path As GraphicsPath = RoundedRect(boxArea, 4)
         pevent.Graphics.DrawPath(baseLine, path)
+        path.Dispose()
 
         'Draw text
         pevent.Graphics.DrawString(Text, Font, baseText, boxArea.Right + 3, boxArea.Top)
