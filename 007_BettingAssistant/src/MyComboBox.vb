@@ -40,13 +40,20 @@ Public Class MyComboBox
 		e.Graphics.DrawLine(pen, x1, y1, x2, y2)
 		x1 = CSng(Me.ClientRectangle.Right - 5)
 		e.Graphics.DrawLine(pen, x1, y1, x2, y2)
+		textBrush.Dispose()
+		backBrush.Dispose()
+		pen.Dispose()
+		stringFormat.Dispose()
 	End Sub
 
 	Private Sub MyComboBox_DrawItem(sender As Object, e As DrawItemEventArgs) Handles MyBase.DrawItem
 		Dim textBrush As New SolidBrush(ForeColor)
 		e.DrawBackground()
-		e.Graphics.DrawString(Items(e.Index).ToString(), e.Font, textBrush, e.Bounds, StringFormat.GenericDefault)
+		If e.Index >= 0 Then
+			e.Graphics.DrawString(Items(e.Index).ToString(), e.Font, textBrush, e.Bounds, StringFormat.GenericDefault)
+		End If
 		e.DrawFocusRectangle()
+		textBrush.Dispose()
 	End Sub
 
 	''' <summary>
