@@ -215,19 +215,23 @@ Public Class MyRoundedButton
             '*********************************************************************
 
             If FlatStyle = FlatStyle.Flat Then
-                e.Graphics.FillRectangle(New SolidBrush(FlatAppearance.BorderColor), e.ClipRectangle)
+                Using clipBrush As New SolidBrush(FlatAppearance.BorderColor)
+                    e.Graphics.FillRectangle(clipBrush, e.ClipRectangle)
+                End Using
             Else
-                e.Graphics.FillRectangle(New SolidBrush(Parent.BackColor), e.ClipRectangle)
+                Using clipBrush As New SolidBrush(Parent.BackColor)
+                    e.Graphics.FillRectangle(clipBrush, e.ClipRectangle)
+                End Using
             End If
 
-            ' All shapes are sized from e.ClipRectangle, so they match the button only when the
-            ' whole control is being repainted.
-            DrawRoundedRectangle(e.Graphics, e.ClipRectangle, borderRadius, imageBackGroundColor)
+            ' All shapes are sized from ClientRectangle, so they match the button even when only
+            ' part of the control is being repainted.
+            DrawRoundedRectangle(e.Graphics, ClientRectangle, borderRadius, imageBackGroundColor)
 
             ' Inset by 3 pixels on each side. A 100x40 area gives a 94x34 image box at (3,3).
-            Dim rectImage As Rectangle = New Rectangle(e.ClipRectangle.X + 3,
-                               e.ClipRectangle.Y + 3, e.ClipRectangle.Width - 6,
-                               e.ClipRectangle.Height - 6)
+            Dim rectImage As Rectangle = New Rectangle(ClientRectangle.X + 3,
+                               ClientRectangle.Y + 3, ClientRectangle.Width - 6,
+                               ClientRectangle.Height - 6)
 
             ' Image takes priority; BackgroundImage is drawn only when Image is Nothing.
             If Not IsNothing(Image) Then
@@ -273,9 +277,13 @@ Public Class MyRoundedButton
                 stringFormat.LineAlignment = StringAlignment.Center
 
                 If highlighted_ = False Then
-                    e.Graphics.FillRectangle(New SolidBrush(Me.Parent.BackColor), rect)
+                    Using backBrush As New SolidBrush(Me.Parent.BackColor)
+                        e.Graphics.FillRectangle(backBrush, rect)
+                    End Using
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(darkenColor(Parent.BackColor)), rect)
+                    Using backBrush As New SolidBrush(darkenColor(Parent.BackColor))
+                        e.Graphics.FillRectangle(backBrush, rect)
+                    End Using
                 End If
 
                 Dim topBrush As SolidBrush
@@ -314,23 +322,29 @@ Public Class MyRoundedButton
                 e.Graphics.FillRectangle(topBrush, brushRect)
                 brushRect = New Rectangle(rect3.X, rect3.Y + rect3.Height / 2, rect3.Width, rect3.Height / 2)
                 If highlighted_ = False Then
-                    e.Graphics.FillRectangle(New SolidBrush(bottomColor), brushRect)
+                    Using bottomFill As New SolidBrush(bottomColor)
+                        e.Graphics.FillRectangle(bottomFill, brushRect)
+                    End Using
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(darkenColor(bottomColor)), brushRect)
+                    Using bottomFill As New SolidBrush(darkenColor(bottomColor))
+                        e.Graphics.FillRectangle(bottomFill, brushRect)
+                    End Using
                 End If
 
-                ' Draw the border with clipped corners
-                e.Graphics.DrawRectangle(New Pen(rectColor), rect2)
-                ' At each corner, the outer pixel is repainted in the parent colour and the
-                ' diagonal inner pixel in the border colour, which cuts the corner at 45 degrees.
-                e.Graphics.FillRectangle(bottomBrush, rect2.X, rect2.Y, 1, 1)
-                e.Graphics.FillRectangle(New SolidBrush(rectColor), rect2.X + 1, rect2.Y + 1, 1, 1)
-                e.Graphics.FillRectangle(bottomBrush, rect2.Right, rect2.Y, 1, 1)
-                e.Graphics.FillRectangle(New SolidBrush(rectColor), rect2.Right - 1, rect2.Y + 1, 1, 1)
-                e.Graphics.FillRectangle(bottomBrush, rect2.Right, rect2.Bottom, 1, 1)
-                e.Graphics.FillRectangle(New SolidBrush(rectColor), rect2.Right - 1, rect2.Bottom - 1, 1, 1)
-                e.Graphics.FillRectangle(bottomBrush, rect2.X, rect2.Bottom, 1, 1)
-                e.Graphics.FillRectangle(New SolidBrush(rectColor), rect2.X + 1, rect2.Bottom - 1, 1, 1)
+                Using rectPen As New Pen(rectColor), rectBrush As New SolidBrush(rectColor)
+                    ' Draw the border with clipped corners
+                    e.Graphics.DrawRectangle(rectPen, rect2)
+                    ' At each corner, the outer pixel is repainted in the parent colour and the
+                    ' diagonal inner pixel in the border colour, which cuts the corner at 45 degrees.
+                    e.Graphics.FillRectangle(bottomBrush, rect2.X, rect2.Y, 1, 1)
+                    e.Graphics.FillRectangle(rectBrush, rect2.X + 1, rect2.Y + 1, 1, 1)
+                    e.Graphics.FillRectangle(bottomBrush, rect2.Right, rect2.Y, 1, 1)
+                    e.Graphics.FillRectangle(rectBrush, rect2.Right - 1, rect2.Y + 1, 1, 1)
+                    e.Graphics.FillRectangle(bottomBrush, rect2.Right, rect2.Bottom, 1, 1)
+                    e.Graphics.FillRectangle(rectBrush, rect2.Right - 1, rect2.Bottom - 1, 1, 1)
+                    e.Graphics.FillRectangle(bottomBrush, rect2.X, rect2.Bottom, 1, 1)
+                    e.Graphics.FillRectangle(rectBrush, rect2.X + 1, rect2.Bottom - 1, 1, 1)
+                End Using
 
                 Dim fontBrush As SolidBrush
 
@@ -354,6 +368,10 @@ Public Class MyRoundedButton
                     e.Graphics.DrawString(parts(0), Font, fontBrush, rectTop, stringFormat)
                     e.Graphics.DrawString(parts(1), Font, fontBrush, rectBottom, stringFormat)
                 End If
+                fontBrush.Dispose()
+                topBrush.Dispose()
+                bottomBrush.Dispose()
+                stringFormat.Dispose()
 
 
             End If
@@ -379,7 +397,7 @@ Public Class MyRoundedButton
                 End If
 
                 ' One less than the fill radius, so the outline sits inside the filled corners.
-                Using pathBorder As GraphicsPath = getFigurePath(recBorder, borderRadius - 1)
+                Using pathBorder As GraphicsPath = getFigurePath(recBorder, (borderRadius - 1) * 2)
                     Using penBorder As Pen = New Pen(fillColor, 2)
                         Using penBorderOutline As Pen = New Pen(borderColor)
                             Using stringFormat As New StringFormat
@@ -397,10 +415,12 @@ Public Class MyRoundedButton
 
                                 ' Clearing to the parent colour first hides whatever lies outside
                                 ' the rounded fill.
-                                e.Graphics.FillRectangle(New SolidBrush(Parent.BackColor), e.ClipRectangle)
+                                Using parentBrush As New SolidBrush(Parent.BackColor)
+                                    e.Graphics.FillRectangle(parentBrush, e.ClipRectangle)
+                                End Using
 
 
-                                DrawRoundedRectangle(e.Graphics, e.ClipRectangle, borderRadius, fillColor)
+                                DrawRoundedRectangle(e.Graphics, ClientRectangle, borderRadius, fillColor)
 
                                 ' borderSize only decides whether the outline is drawn; the pen is
                                 ' always 1 pixel wide.
@@ -413,20 +433,21 @@ Public Class MyRoundedButton
 
 
                                 If parts.Length = 1 Then
-                                    e.Graphics.DrawString(Me.Text, Font, foreBrush, e.ClipRectangle, stringFormat)
+                                    e.Graphics.DrawString(Me.Text, Font, foreBrush, ClientRectangle, stringFormat)
                                 Else
-                                    Dim recTop As Rectangle = New Rectangle(e.ClipRectangle.X,
-                                               e.ClipRectangle.Y + 2,
-                                               e.ClipRectangle.Width,
-                                               (e.ClipRectangle.Height - 4) / 2)
-                                    Dim recBottom As Rectangle = New Rectangle(e.ClipRectangle.X,
+                                    Dim recTop As Rectangle = New Rectangle(ClientRectangle.X,
+                                               ClientRectangle.Y + 2,
+                                               ClientRectangle.Width,
+                                               (ClientRectangle.Height - 4) / 2)
+                                    Dim recBottom As Rectangle = New Rectangle(ClientRectangle.X,
                                                recTop.Bottom,
-                                               e.ClipRectangle.Width,
-                                               (e.ClipRectangle.Height - 4) / 2)
+                                               ClientRectangle.Width,
+                                               (ClientRectangle.Height - 4) / 2)
 
                                     e.Graphics.DrawString(parts(0), Font, foreBrush, recTop, stringFormat)
                                     e.Graphics.DrawString(parts(1), Font, foreBrush, recBottom, stringFormat)
                                 End If
+                                foreBrush.Dispose()
 
                             End Using
                         End Using
