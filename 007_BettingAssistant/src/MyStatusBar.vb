@@ -30,7 +30,9 @@ Public Class MyStatusBar
 
     Protected Overrides Sub OnPaint(pe As PaintEventArgs)
         Dim sbdievent As StatusBarDrawItemEventArgs = Nothing
-        pe.Graphics.FillRectangle(New SolidBrush(myBackColor), pe.ClipRectangle)
+        Using clipBrush As New SolidBrush(myBackColor)
+            pe.Graphics.FillRectangle(clipBrush, pe.ClipRectangle)
+        End Using
         Dim i As Integer = -1
         Dim left As Integer = 0
         ' Panels are placed left to right from x 0 by cumulative width. The height is reduced by 1
@@ -88,12 +90,13 @@ Public Class MyStatusBar
     ''' </summary>
     Private Sub myDrawItem(sbdievent As StatusBarDrawItemEventArgs)
 
-        Try
+        Dim backBrush As New System.Drawing.SolidBrush(myBackColor)
+        Dim foreBrush As New System.Drawing.SolidBrush(myForeColor)
+        Dim foreBrushLine As New System.Drawing.Pen(myForeColor)
+        Dim blackPen As New System.Drawing.Pen(lightenColor(myBackColor))
+        Dim labelFont As System.Drawing.Font = Nothing, BoxFont As System.Drawing.Font = Nothing
 
-            Dim backBrush As New System.Drawing.SolidBrush(myBackColor)
-            Dim foreBrush As New System.Drawing.SolidBrush(myForeColor)
-            Dim foreBrushLine As New System.Drawing.Pen(myForeColor)
-            Dim blackPen As New System.Drawing.Pen(lightenColor(myBackColor))
+        Try
 
             ' Tick and X markers are drawn 20 pixels in from the panel's right edge.
             Dim right As Integer = sbdievent.Bounds.X + sbdievent.Bounds.Width - 20
@@ -106,6 +109,8 @@ Public Class MyStatusBar
             If IsNothing(MainForm.MyScale) Then Exit Sub
 
             Dim widthScale As Single = MainForm.MyScale.Width
+            labelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25 * widthScale)
+            BoxFont = New System.Drawing.Font("Courier", 10 * widthScale, FontStyle.Bold)
 
             ' paint the background as needed
 
@@ -137,7 +142,7 @@ Public Class MyStatusBar
                 InStr(myText, "AR:") <> 0 Or
                 myText = "" Then
 
-                sbdievent.Graphics.DrawString(myText, New System.Drawing.Font("Microsoft Sans Serif", 8.25 * widthScale),
+                sbdievent.Graphics.DrawString(myText, labelFont,
                                               foreBrush, sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
             Else
 
@@ -145,13 +150,12 @@ Public Class MyStatusBar
                 ' tick when it is enabled but disconnected, and a red X when it is disabled.
                 If myText = "PS" Then
 
-                    sbdievent.Graphics.DrawString(myText, New System.Drawing.Font("Microsoft Sans Serif", 8.25 * widthScale),
+                    sbdievent.Graphics.DrawString(myText, labelFont,
                                                       foreBrush, sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
 
                     ' streaming checkbox text
                     If My.Settings.streamPrices = True Then
 
-                        Dim BoxFont As New System.Drawing.Font("Courier", 10 * widthScale, FontStyle.Bold)
 
                         If pricesStreamConnected = True Then
                             sbdievent.Graphics.DrawString("√", BoxFont, Brushes.LimeGreen, right, sbdievent.Bounds.Y + 6)
@@ -163,19 +167,17 @@ Public Class MyStatusBar
 
                         ' streaming checkbox text
 
-                        Dim BoxFont As New System.Drawing.Font("Courier", 10 * widthScale, FontStyle.Bold)
                         sbdievent.Graphics.DrawString("X", BoxFont, Brushes.Red, right, sbdievent.Bounds.Y + 6)
                     End If
 
                 ElseIf myText = "OS" Then
 
-                    sbdievent.Graphics.DrawString(myText, New System.Drawing.Font("Microsoft Sans Serif", 8.25),
+                    sbdievent.Graphics.DrawString(myText, labelFont,
                                                       foreBrush, sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
 
                     ' streaming checkbox text
                     If My.Settings.streamOrders = True Then
 
-                        Dim BoxFont As New System.Drawing.Font("Courier", 10 * widthScale, FontStyle.Bold)
 
                         If orderStreamConnected = True Then
                             sbdievent.Graphics.DrawString("√", BoxFont, Brushes.LimeGreen, right, sbdievent.Bounds.Y + 6)
@@ -187,7 +189,6 @@ Public Class MyStatusBar
 
                         ' streaming checkbox text
 
-                        Dim BoxFont As New System.Drawing.Font("Courier", 10 * widthScale, FontStyle.Bold)
                         sbdievent.Graphics.DrawString("X", BoxFont, Brushes.Red, right, sbdievent.Bounds.Y + 6)
                     End If
 
@@ -195,10 +196,12 @@ Public Class MyStatusBar
 
                     ' Text containing "Stake" is drawn in blue; other SM: text is drawn in pink.
                     If InStr(myText, "Stake") <> 0 Then
-                        sbdievent.Graphics.DrawString(myText, New System.Drawing.Font("Microsoft Sans Serif", 8.25 * widthScale), New SolidBrush(Color.FromArgb(100, 100, 255)),
-                                                      sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
+                        Using stakeBrush As New SolidBrush(Color.FromArgb(100, 100, 255))
+                            sbdievent.Graphics.DrawString(myText, labelFont, stakeBrush,
+                                                          sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
+                        End Using
                     Else
-                        sbdievent.Graphics.DrawString(myText, New System.Drawing.Font("Microsoft Sans Serif", 8.25 * widthScale), Brushes.DeepPink,
+                        sbdievent.Graphics.DrawString(myText, labelFont, Brushes.DeepPink,
                                                       sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
                     End If
 
@@ -224,12 +227,14 @@ Public Class MyStatusBar
 
                     End If
 
-                    sbdievent.Graphics.DrawString(myText, New System.Drawing.Font("Microsoft Sans Serif", 8.25 * widthScale), New SolidBrush(brushColor),
-                                                          sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
+                    Using transBrush As New SolidBrush(brushColor)
+                        sbdievent.Graphics.DrawString(myText, labelFont, transBrush,
+                                                              sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
+                    End Using
 
                 ElseIf myText = "Connection quality" Then
 
-                    sbdievent.Graphics.DrawString(myText, New System.Drawing.Font("Microsoft Sans Serif", 8.25), foreBrush,
+                    sbdievent.Graphics.DrawString(myText, labelFont, foreBrush,
                                                           sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
 
                 Else
@@ -251,17 +256,15 @@ Public Class MyStatusBar
                         outText = Replace(UCase(outText), "TICK OFFSET", "TO")
 
                     End If
-                    sbdievent.Graphics.DrawString(outText, New System.Drawing.Font("Microsoft Sans Serif", 8.25 * widthScale), foreBrush,
+                    sbdievent.Graphics.DrawString(outText, labelFont, foreBrush,
                                                           sbdievent.Bounds.X, sbdievent.Bounds.Y + 6)
 
                     If InStr(sbdievent.Panel.Text, ": off") = 0 Then
 
-                        Dim BoxFont As New System.Drawing.Font("Courier", 10 * widthScale, FontStyle.Bold)
                         sbdievent.Graphics.DrawString((ChrW(&H221A)), BoxFont, Brushes.LimeGreen, right, sbdievent.Bounds.Y + 6)
 
                     Else
 
-                        Dim BoxFont As New System.Drawing.Font("Courier", 10 * widthScale, FontStyle.Bold)
                         sbdievent.Graphics.DrawString("X", BoxFont, Brushes.Red, right, sbdievent.Bounds.Y + 6)
 
                     End If
@@ -272,6 +275,13 @@ Public Class MyStatusBar
 
         Catch ex As Exception
 
+        Finally
+            backBrush.Dispose()
+            foreBrush.Dispose()
+            foreBrushLine.Dispose()
+            blackPen.Dispose()
+            If labelFont IsNot Nothing Then labelFont.Dispose()
+            If BoxFont IsNot Nothing Then BoxFont.Dispose()
         End Try
 
     End Sub
