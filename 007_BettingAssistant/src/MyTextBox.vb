@@ -77,12 +77,13 @@ Public Class MyTextBox
         End If
         ' One pixel less so the right and bottom border lines fall inside the client area.
         Dim bounds As New Rectangle(0, 0, Me.ClientRectangle.Width - 1, Me.ClientRectangle.Height - 1)
-        Dim path As GraphicsPath = RoundedRect(bounds, _cornerRadius)
+        Using path As GraphicsPath = RoundedRect(bounds, _cornerRadius)
         Using brush As New SolidBrush(backgroundColor)
             e.Graphics.FillPath(brush, path)
         End Using
         Using pen As New Pen(borderColor, 1.0F)
             e.Graphics.DrawPath(pen, path)
+        End Using
         End Using
     End Sub
     Private _cornerRadius As Integer = 5
