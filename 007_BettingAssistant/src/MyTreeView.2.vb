@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports System.Drawing.Drawing2D
 Imports System.Runtime.InteropServices
 Imports System.Net.Mail
@@ -47,14 +48,14 @@ Partial Public Class MyTreeView
                 GoTo nxt
             End If
 
-            ' The last path segment must contain one of the five day strings, from yesterday to
-            ' three days ahead.
-            If InStr(parts(3), today) <> 0 Or
-                     (InStr(parts(3), today) <> 0 Or
-                       InStr(parts(3), tomorrow1) <> 0 Or
-                       InStr(parts(3), yesterday) <> 0 Or
-                       InStr(parts(3), tomorrow2) <> 0 Or
-                       InStr(parts(3), tomorrow3) <> 0
+            ' The last path segment must contain one of the five day numbers as a whole number (so
+            ' the 5th does not match 15 or 25), from yesterday to three days ahead.
+            If containsDay(parts(3), today) Or
+                     (containsDay(parts(3), today) Or
+                       containsDay(parts(3), tomorrow1) Or
+                       containsDay(parts(3), yesterday) Or
+                       containsDay(parts(3), tomorrow2) Or
+                       containsDay(parts(3), tomorrow3)
                       ) Then
             Else
                 GoTo nxt
@@ -120,12 +121,12 @@ nxt:
                 GoTo nxt
             End If
 
-            If InStr(parts(3), today) <> 0 Or
-                     (InStr(parts(3), today) <> 0 Or
-                       InStr(parts(3), tomorrow1) <> 0 Or
-                       InStr(parts(3), yesterday) <> 0 Or
-                       InStr(parts(3), tomorrow2) <> 0 Or
-                       InStr(parts(3), tomorrow3) <> 0
+            If containsDay(parts(3), today) Or
+                     (containsDay(parts(3), today) Or
+                       containsDay(parts(3), tomorrow1) Or
+                       containsDay(parts(3), yesterday) Or
+                       containsDay(parts(3), tomorrow2) Or
+                       containsDay(parts(3), tomorrow3)
                       ) Then
             Else
                 GoTo nxt
@@ -203,12 +204,12 @@ nxt:
                 GoTo nxt
             End If
 
-            If InStr(parts(3), today) <> 0 Or
-                     (InStr(parts(3), today) <> 0 Or
-                       InStr(parts(3), tomorrow1) <> 0 Or
-                       InStr(parts(3), yesterday) <> 0 Or
-                       InStr(parts(3), tomorrow2) <> 0 Or
-                       InStr(parts(3), tomorrow3) <> 0
+            If containsDay(parts(3), today) Or
+                     (containsDay(parts(3), today) Or
+                       containsDay(parts(3), tomorrow1) Or
+                       containsDay(parts(3), yesterday) Or
+                       containsDay(parts(3), tomorrow2) Or
+                       containsDay(parts(3), tomorrow3)
                       ) Then
 
             Else
@@ -288,12 +289,12 @@ nxt:
                 GoTo nxt
             End If
 
-            If InStr(parts(3), today) <> 0 Or
-                     (InStr(parts(3), today) <> 0 Or
-                       InStr(parts(3), tomorrow1) <> 0 Or
-                       InStr(parts(3), yesterday) <> 0 Or
-                       InStr(parts(3), tomorrow2) <> 0 Or
-                       InStr(parts(3), tomorrow3) <> 0
+            If containsDay(parts(3), today) Or
+                     (containsDay(parts(3), today) Or
+                       containsDay(parts(3), tomorrow1) Or
+                       containsDay(parts(3), yesterday) Or
+                       containsDay(parts(3), tomorrow2) Or
+                       containsDay(parts(3), tomorrow3)
                       ) Then
             Else
                 GoTo nxt
@@ -322,5 +323,8 @@ nxt:
         Return eNodes
     End Function
 
+    Private Function containsDay(ByVal text As String, ByVal day As String) As Boolean
+        Return Regex.IsMatch(text, "(?<!\d)" & Regex.Escape(day) & "(?!\d)")
+    End Function
 
 End Class
