@@ -198,9 +198,13 @@ Partial Public Class MyTreeView
             If nodeRect.Width < e.Graphics.MeasureString(txt, Me.Font).Width + 10 Then nodeRect.Width = e.Graphics.MeasureString(txt, Me.Font).Width + 10
             If My.Settings.ShadedMarketTree Then
                 If marketHilited = False Then
-                    e.Graphics.FillRectangle(getGradientBrush(nodeRect, marketHilited), nodeRect)
+                    Using gradBrush As LinearGradientBrush = getGradientBrush(nodeRect, marketHilited)
+                        e.Graphics.FillRectangle(gradBrush, nodeRect)
+                    End Using
                 Else
-                    e.Graphics.FillRectangle(getGradientBrush(nodeRect, marketHilited), nodeRect)
+                    Using gradBrush As LinearGradientBrush = getGradientBrush(nodeRect, marketHilited)
+                        e.Graphics.FillRectangle(gradBrush, nodeRect)
+                    End Using
                 End If
                 ' Text like "14:30 Ascot" has its first five characters, the time, drawn on a
                 ' light blue box.
@@ -230,6 +234,8 @@ Partial Public Class MyTreeView
                     e.Graphics.DrawImage(loadingGif, nodeRect)
                 End If
             End If
+            brush.Dispose()
+            searchFormat.Dispose()
 
         Catch ex As Exception
             ' The exception is logged and not rethrown, so one bad node does not stop the rest of
@@ -449,9 +455,10 @@ Partial Public Class MyTreeView
                 For j As Integer = 0 To tmpCustomTreeCoupons.Length - 1
                     Dim tmpCustomTreeCoupon As String() = Split(tmpCustomTreeCoupons(j), "|")
                     Dim couponMatch As Boolean
-                    ' Matching ignores case on both the tab and the name. Every matching entry is
-                    ' dropped, and all others are kept in their order.
-                    If tmpCustomTreeCoupon(0).ToUpper = couponTab.ToUpper And tmpCustomTreeCoupon(1).ToUpper = Replace(parentNode.ToUpper, "&&", "&") Then
+                    ' Matching ignores case on both the tab and the name, and a leading "*" on the
+                    ' stored tab. Every matching entry is dropped, and all others are kept in their
+                    ' order.
+                    If If(Mid(tmpCustomTreeCoupon(0), 1, 1) = "*", Mid(tmpCustomTreeCoupon(0), 2), tmpCustomTreeCoupon(0)).ToUpper = couponTab.ToUpper And tmpCustomTreeCoupon(1).ToUpper = Replace(parentNode.ToUpper, "&&", "&") Then
                         couponMatch = True
                     Else
                         couponMatch = False
@@ -610,8 +617,22 @@ Partial Public Class MyTreeView
             Dim markets As eventTreeNode() = CType(arry, eventTreeNode())
             For Each mktNde In markets
 
-                myTabPage.loadCouponProgFrm.ProgressBar1.Value = cont
-                addCouponMarket(myTabPage, mktNde, Nothing)
+                Try
+                    myTabPage.Invoke(New MethodInvoker(Sub()
+                                                           myTabPage.loadCouponProgFrm.ProgressBar1.Value = cont
+                                                           addCouponMarket(myTabPage, mktNde, Nothing)
+                                                       End Sub))
+                Catch ex As Exception
+                    logDiagnostic(myTabPage, "Error loading coupon market:" & ex.ToString, Nothing)
+                    Try
+                        myTabPage.Invoke(New MethodInvoker(Sub()
+                                                               myTabPage.loadCouponProgFrm.Close()
+                                                               myTabPage.couponIsLoading = False
+                                                           End Sub))
+                    Catch
+                    End Try
+                    Exit For
+                End Try
                 cont = cont + 1
                 ' There is a 250 ms pause after each market, so n markets take at least n × 250
                 ' ms. For example, 8 markets take at least 2 s.
