@@ -93,7 +93,7 @@ Partial Public Class MyTreeView
                 address = Replace(address, "(RFC) ", "")
                 address = Replace(address, "  ", " ")
                 If nde1.bfEvent.startTime = nde.bfEvent.startTime And
-                    InStr(nde1.path, "Horse Racing") <> 0 And InStr(nde.path, "\GB\") <> 0 And
+                    InStr(nde1.path, "Horse Racing") <> 0 And InStr(nde1.path, "\GB\") <> 0 And
                     address = nextPath And nde.bfEvent.eventId <> nde1.bfEvent.eventId Then
                     nde.relatedEvents.Add(nde1)
                 End If
