@@ -151,6 +151,8 @@ Public Class MyVScrollBar
         End If
         g.FillRectangle(decArrowBrush, decArrowRect) ' Decrement arrow background
         g.FillRectangle(incArrowBrush, incArrowRect) ' Increment arrow background
+        decArrowBrush.Dispose()
+        incArrowBrush.Dispose()
         Using glyphBrush As Brush = New SolidBrush(ArrowGlyphColor)
             Dim decCenter As New PointF(decArrowRect.X + decArrowRect.Width / 2, decArrowRect.Y + decArrowRect.Height / 2)
             Dim decArrowPoints As PointF() = {
