@@ -15,7 +15,7 @@ Public Class OffsetNumericUpDownForGrid
             End If
         End Get
         Set(value As String)
-            If Val(value) > 0 And Me.Minimum < 0 Then value = "+" & value
+            If Val(value) > 0 And Me.Minimum < 0 AndAlso Not value.TrimStart().StartsWith("+") Then value = "+" & value
             MyBase.Text = value
         End Set
     End Property
