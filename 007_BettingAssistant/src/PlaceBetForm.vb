@@ -108,7 +108,7 @@ Public Class PlaceBetForm
                     Select Case sMode
                         Case arbManager.stakingModeConst.staking_mode_fixed
                         Case arbManager.stakingModeConst.staking_mode_liability
-                            If oddsVal <> 0 Then
+                            If oddsVal <> 0 And oddsVal <> 1 Then
                                 ' A lay stake is derived from the target liability, e.g. liability
                                 ' 50 at odds 3.00 gives a stake of 25.00.
                                 stakeInput.Text = Math.Round(requiredLiab / (oddsVal - 1), 2)
@@ -261,8 +261,8 @@ Public Class PlaceBetForm
                 oddsInput.Increment = 0.1D
             End If
 
-            ' Asian and binary markets skip the snapping; line markets still go through it.
-            If currentTab.binaryMarket = False And currentTab.asianMarket = False Then
+            ' Asian, binary and line markets skip the snapping.
+            If currentTab.binaryMarket = False And currentTab.asianMarket = False And currentTab.lineMarket = False Then
 
                 Select Case 1
 
