@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Docks the map and pars chart as embedded child forms. tpdParsChartLocation 1 to 4 puts the pars
-''' chart left, right, top or bottom. Any other value adds neither child.
+''' chart right of, left of, above or below the map. Any other value adds neither child.
 ''' </summary>
 Public Class RaceCourseViewWithParsChart
     Public tb As betfairTabPage
@@ -27,7 +27,7 @@ Public Class RaceCourseViewWithParsChart
 
     Private Sub saveWindowPosition()
         Try
-            If ignoreResize1 Then Exit Sub
+            If ignoreResize1 OrElse Me.WindowState = FormWindowState.Minimized Then Exit Sub
             If Not IsNothing(Me) Then
                 My.Settings.tpdBothWindowX = Me.Location.X
                 My.Settings.tpdBothWindowY = Me.Location.Y
@@ -82,7 +82,7 @@ Public Class RaceCourseViewWithParsChart
 
         Select Case My.Settings.tpdParsChartLocation
 
-            Case 1 ' PC Left
+            Case 1 ' PC Right
 
                 satMap.Dock = DockStyle.Left
                 parsChart.Dock = DockStyle.Fill
@@ -93,7 +93,7 @@ Public Class RaceCourseViewWithParsChart
                 Me.Controls.Add(parsChart)
                 Me.Controls.Add(satMap)
 
-            Case 2 ' PC Right
+            Case 2 ' PC Left
 
                 parsChart.Dock = DockStyle.Left
                 satMap.Dock = DockStyle.Fill
@@ -139,10 +139,10 @@ Public Class RaceCourseViewWithParsChart
     Private Sub calcWidthHeightPerc()
         If IsNothing(satMap) Or IsNothing(parsChart) Or ignoreResize Then Exit Sub
         Select Case My.Settings.tpdParsChartLocation
-            Case 1 ' PC Left
+            Case 1 ' PC Right
                 satMapWidthPerc = satMap.Width / Width * 100
 
-            Case 2 ' PC Right
+            Case 2 ' PC Left
                 parsChartWidthPerc = parsChart.Width / Width * 100
                 
             Case 3 ' PC Top
@@ -165,10 +165,10 @@ Public Class RaceCourseViewWithParsChart
         ' Setting the size raises the child's SizeChanged, which recomputes the percentage from
         ' the rounded size unless a drag is in progress.
         Select Case My.Settings.tpdParsChartLocation
-            Case 1 ' PC Left
+            Case 1 ' PC Right
                 satMap.Width = CInt(Me.Width / (100 / satMapWidthPerc))
 
-            Case 2 ' PC Right
+            Case 2 ' PC Left
                 parsChart.Width = CInt(Me.Width / (100 / parsChartWidthPerc))
                 
             Case 3 ' PC Top
