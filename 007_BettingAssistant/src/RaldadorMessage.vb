@@ -63,6 +63,7 @@ Public Class RaldadorMessage
             Dim tb As New RaldadorMessageBox
             flashTimer.Enabled = False
             flash = False
+            Me.ResetForeColor()
             Me.Visible = False
             Me.Visible = True
             tb.setMessage(message)
@@ -72,6 +73,7 @@ Public Class RaldadorMessage
                 My.Settings.lastRaldadorMessageId = id
                 Me.Visible = False
             End If
+            tb.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -79,9 +81,9 @@ Public Class RaldadorMessage
     Private Sub flashTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles flashTimer.Tick
         Try
             flash = Not flash
-            ' Hiding and reshowing the item every second produces the flash.
-            Me.Visible = False
-            Me.Visible = True
+            ' The text turns red on alternate ticks to flash; the item stays shown, so it can be
+            ' clicked and the menu does not shift.
+            If flash Then Me.ForeColor = Color.Red Else Me.ResetForeColor()
         Catch ex As Exception
         End Try
     End Sub
