@@ -12,9 +12,9 @@ Partial Public Class RemoteLibRemoting
             exchAPI.getPrices(thP.marketId, False, False, True, Nothing, 30000, result, 3, True, thP.historicMarket, Nothing)
 
             SyncLock callBackSync
-                For count As Integer = 0 To getAllTradedVolumeCompleteCallBack_.Count - 1
+                For Each listener In listeners(getAllTradedVolumeCompleteCallBack_)
                     Try
-                        getAllTradedVolumeCompleteCallBack_(count).Invoke(exchAPI.tradedVolumeString, result)
+                        listener.Invoke(exchAPI.tradedVolumeString, result)
                         removeCallBackError("getAllTradedVolumeComplete")
                     Catch ex As Exception
                         logCallBackError("getAllTradedVolumeComplete", ex.ToString)
@@ -44,9 +44,9 @@ Partial Public Class RemoteLibRemoting
             End If
 
             SyncLock callBackSync
-                For count As Integer = 0 To getMarketDepthCompleteCallBack_.Count - 1
+                For Each listener In listeners(getMarketDepthCompleteCallBack_)
                     Try
-                        getMarketDepthCompleteCallBack_(count).Invoke(depth, result)
+                        listener.Invoke(depth, result)
                         removeCallBackError("getMarketDepthComplete")
                     Catch ex As Exception
                         logCallBackError("getMarketDepthComplete", ex.ToString)

@@ -35,6 +35,11 @@ Partial Public Class RemoteLibRemoting
     ''' do not take it.
     ''' </summary>
     Dim callBackSync As New Object
+    ''' <summary>
+    ''' Held only while a listener list is changed or copied, never while a listener runs, so a
+    ''' client may add or remove a listener from inside its own callback.
+    ''' </summary>
+    Dim listSync As New Object
     Dim lastRefreshMarketsTime As DateTime
 
     'Keep track of exception raised in the asyn callback functions
@@ -51,6 +56,7 @@ Partial Public Class RemoteLibRemoting
 
     Public WriteOnly Property removePricesUpdatedCallBack As pricesUpdatedDeleg Implements IRemoteLib.IRemoteLib.removePricesUpdatedCallBack
         Set(ByVal value As pricesUpdatedDeleg)
+            SyncLock listSync
             If pricesUpdatedCallBack_.Contains(value) Then
                 pricesUpdatedCallBack_.Remove(value)
                 ' When the last price listener is removed while prices are streamed, the stream is
@@ -64,6 +70,7 @@ Partial Public Class RemoteLibRemoting
                     End Select
                 End If
             End If
+            End SyncLock
         End Set
     End Property
     Public WriteOnly Property pricesUpdatedCallBack As pricesUpdatedDeleg Implements IRemoteLib.IRemoteLib.pricesUpdatedCallBack
@@ -71,6 +78,7 @@ Partial Public Class RemoteLibRemoting
             ' The Contains test skips a delegate already registered, so a client that registers
             ' twice is still called once per update. The other add setters below follow the same
             ' rule.
+            SyncLock listSync
             If Not pricesUpdatedCallBack_.Contains(value) Then
                 pricesUpdatedCallBack_.Add(value)
                 ' Registering a price listener while prices are streamed marks the remote
@@ -84,72 +92,97 @@ Partial Public Class RemoteLibRemoting
                     End Select
                 End If
             End If
+            End SyncLock
         End Set
     End Property
 
     Public WriteOnly Property removeBetPlacedCallBack As betPlacedDeleg Implements IRemoteLib.IRemoteLib.removeBetPlacedCallBack
         Set(ByVal value As betPlacedDeleg)
-            If betPlacedCallBack_.Contains(value) Then betPlacedCallBack_.Remove(value)
+            SyncLock listSync
+                If betPlacedCallBack_.Contains(value) Then betPlacedCallBack_.Remove(value)
+            End SyncLock
         End Set
     End Property
     Public WriteOnly Property betPlacedCallBack As betPlacedDeleg Implements IRemoteLib.IRemoteLib.betPlacedCallBack
         Set(ByVal value As betPlacedDeleg)
-            If Not betPlacedCallBack_.Contains(value) Then betPlacedCallBack_.Add(value)
+            SyncLock listSync
+                If Not betPlacedCallBack_.Contains(value) Then betPlacedCallBack_.Add(value)
+            End SyncLock
         End Set
     End Property
 
     Public WriteOnly Property removeGetBetStatusCompleteCallBack As getBetStatusCompleteDeleg Implements IRemoteLib.IRemoteLib.removeGetBetStatusCompleteCallBack
         Set(ByVal value As getBetStatusCompleteDeleg)
-            If getBetStatusCompleteCallBack_.Contains(value) Then getBetStatusCompleteCallBack_.Remove(value)
+            SyncLock listSync
+                If getBetStatusCompleteCallBack_.Contains(value) Then getBetStatusCompleteCallBack_.Remove(value)
+            End SyncLock
         End Set
     End Property
     Public WriteOnly Property getBetStatusCompleteCallBack As getBetStatusCompleteDeleg Implements IRemoteLib.IRemoteLib.getBetStatusCompleteCallBack
         Set(ByVal value As getBetStatusCompleteDeleg)
-            If Not getBetStatusCompleteCallBack_.Contains(value) Then getBetStatusCompleteCallBack_.Add(value)
+            SyncLock listSync
+                If Not getBetStatusCompleteCallBack_.Contains(value) Then getBetStatusCompleteCallBack_.Add(value)
+            End SyncLock
         End Set
     End Property
 
     Public WriteOnly Property removeBetsUpdatedCallBack As betsUpdatedDeleg Implements IRemoteLib.IRemoteLib.removeBetsUpdatedCallBack
         Set(ByVal value As betsUpdatedDeleg)
-            If betsUpdatedCallBack_.Contains(value) Then betsUpdatedCallBack_.Remove(value)
+            SyncLock listSync
+                If betsUpdatedCallBack_.Contains(value) Then betsUpdatedCallBack_.Remove(value)
+            End SyncLock
         End Set
     End Property
     Public WriteOnly Property betsUpdatedCallBack As betsUpdatedDeleg Implements IRemoteLib.IRemoteLib.betsUpdatedCallBack
         Set(ByVal value As betsUpdatedDeleg)
-            If Not betsUpdatedCallBack_.Contains(value) Then betsUpdatedCallBack_.Add(value)
+            SyncLock listSync
+                If Not betsUpdatedCallBack_.Contains(value) Then betsUpdatedCallBack_.Add(value)
+            End SyncLock
         End Set
     End Property
 
     Public WriteOnly Property removeGetMarketDepthCompleteCallBack As getMarketDepthCompleteDeleg Implements IRemoteLib.IRemoteLib.removeGetMarketDepthCompleteCallBack
         Set(ByVal value As getMarketDepthCompleteDeleg)
-            If getMarketDepthCompleteCallBack_.Contains(value) Then getMarketDepthCompleteCallBack_.Remove(value)
+            SyncLock listSync
+                If getMarketDepthCompleteCallBack_.Contains(value) Then getMarketDepthCompleteCallBack_.Remove(value)
+            End SyncLock
         End Set
     End Property
     Public WriteOnly Property getMarketDepthCompleteCallBack As getMarketDepthCompleteDeleg Implements IRemoteLib.IRemoteLib.getMarketDepthCompleteCallBack
         Set(ByVal value As getMarketDepthCompleteDeleg)
-            If Not getMarketDepthCompleteCallBack_.Contains(value) Then getMarketDepthCompleteCallBack_.Add(value)
+            SyncLock listSync
+                If Not getMarketDepthCompleteCallBack_.Contains(value) Then getMarketDepthCompleteCallBack_.Add(value)
+            End SyncLock
         End Set
     End Property
 
     Public WriteOnly Property removeGetAllTradedVolumeCompleteCallBack As getAllTradedVolumeCompleteDeleg Implements IRemoteLib.IRemoteLib.removeGetAllTradedVolumeCompleteCallBack
         Set(ByVal value As getAllTradedVolumeCompleteDeleg)
-            If getAllTradedVolumeCompleteCallBack_.Contains(value) Then getAllTradedVolumeCompleteCallBack_.Remove(value)
+            SyncLock listSync
+                If getAllTradedVolumeCompleteCallBack_.Contains(value) Then getAllTradedVolumeCompleteCallBack_.Remove(value)
+            End SyncLock
         End Set
     End Property
     Public WriteOnly Property getAllTradedVolumeCompleteCallBack As getAllTradedVolumeCompleteDeleg Implements IRemoteLib.IRemoteLib.getAllTradedVolumeCompleteCallBack
         Set(ByVal value As getAllTradedVolumeCompleteDeleg)
-            If Not getAllTradedVolumeCompleteCallBack_.Contains(value) Then getAllTradedVolumeCompleteCallBack_.Add(value)
+            SyncLock listSync
+                If Not getAllTradedVolumeCompleteCallBack_.Contains(value) Then getAllTradedVolumeCompleteCallBack_.Add(value)
+            End SyncLock
         End Set
     End Property
 
     Public WriteOnly Property removeSoccerScoresUpdatedCallBack As soccerScoresUpdatedDeleg Implements IRemoteLib.IRemoteLib.removeSoccerScoresUpdatedCallBack
         Set(ByVal value As soccerScoresUpdatedDeleg)
-            If soccerScoresUpdatedCallBack_.Contains(value) Then soccerScoresUpdatedCallBack_.Remove(value)
+            SyncLock listSync
+                If soccerScoresUpdatedCallBack_.Contains(value) Then soccerScoresUpdatedCallBack_.Remove(value)
+            End SyncLock
         End Set
     End Property
     Public WriteOnly Property soccerScoresUpdatedCallBack As soccerScoresUpdatedDeleg Implements IRemoteLib.IRemoteLib.soccerScoresUpdatedCallBack
         Set(ByVal value As soccerScoresUpdatedDeleg)
-            If Not soccerScoresUpdatedCallBack_.Contains(value) Then soccerScoresUpdatedCallBack_.Add(value)
+            SyncLock listSync
+                If Not soccerScoresUpdatedCallBack_.Contains(value) Then soccerScoresUpdatedCallBack_.Add(value)
+            End SyncLock
         End Set
     End Property
 
@@ -684,10 +717,9 @@ Partial Public Class RemoteLibRemoting
         Try
             SyncLock callBackSync
                 If Not IsNothing(betsUpdatedCallBack_) Then
-                    Dim cnt As Integer
-                    For cnt = 0 To betsUpdatedCallBack_.Count - 1
+                    For Each listener In listeners(betsUpdatedCallBack_)
                         Try
-                            betsUpdatedCallBack_(cnt).Invoke(bets, tabIndex, marketId, marketName, port)
+                            listener.Invoke(bets, tabIndex, marketId, marketName, port)
                             removeCallBackError("betsUpdated")
                         Catch ex As Exception
                             logCallBackError("betsUpdated", ex.ToString())
@@ -706,10 +738,9 @@ Partial Public Class RemoteLibRemoting
         Try
             SyncLock callBackSync
                 If Not IsNothing(pricesUpdatedCallBack_) Then
-                    Dim cnt As Integer
-                    For cnt = 0 To pricesUpdatedCallBack_.Count - 1
+                    For Each listener In listeners(pricesUpdatedCallBack_)
                         Try
-                            pricesUpdatedCallBack_(cnt).Invoke(tabIndex)
+                            listener.Invoke(tabIndex)
                             removeCallBackError("pricesUpdated")
                         Catch ex As Exception
                             logCallBackError("pricesUpdated", ex.ToString())
@@ -722,15 +753,24 @@ Partial Public Class RemoteLibRemoting
     End Sub
 
     ''' <summary>
+    ''' The listeners registered when a notification starts, copied so that the list may change
+    ''' while they run.
+    ''' </summary>
+    Private Function listeners(list As ArrayList) As Object()
+        SyncLock listSync
+            Return list.ToArray
+        End SyncLock
+    End Function
+
+    ''' <summary>
     ''' This notifier runs without callBackSync and logs every failure, not just the first.
     ''' </summary>
     Public Sub invokeSoccerScoresUpdated(marketId As Integer, score As String, scorer As String, scorePeriod As Integer, scoreTime As Integer) Implements IRemoteLib.IRemoteLib.invokeSoccerScoresUpdated
         Try
             If Not IsNothing(soccerScoresUpdatedCallBack_) Then
-                Dim cnt As Integer
-                For cnt = 0 To soccerScoresUpdatedCallBack_.Count - 1
+                For Each listener In listeners(soccerScoresUpdatedCallBack_)
                     Try
-                        soccerScoresUpdatedCallBack_(cnt).Invoke(marketId, score, scorer, scorePeriod, scoreTime)
+                        listener.Invoke(marketId, score, scorer, scorePeriod, scoreTime)
                     Catch ex As Exception
                         logDiagnostic(Nothing, ex.ToString, Nothing)
                     End Try
@@ -1398,16 +1438,16 @@ Partial Public Class RemoteLibRemoting
             Next
 
             SyncLock callBackSync
-                ' One Try covers the whole loop, so a listener that throws stops the remaining
-                ' listeners from being called for this result.
-                Try
-                    For count2 = 0 To getBetStatusCompleteCallBack_.Count - 1
-                        getBetStatusCompleteCallBack_(count2).Invoke(retStr)
+                ' Each listener has its own Try, so a listener that throws does not stop the
+                ' remaining listeners from being called for this result.
+                For Each listener In listeners(getBetStatusCompleteCallBack_)
+                    Try
+                        listener.Invoke(retStr)
                         removeCallBackError("getBetStatusComplete")
-                    Next
-                Catch ex As Exception
-                    logCallBackError("getBetStatusComplete", ex.ToString)
-                End Try
+                    Catch ex As Exception
+                        logCallBackError("getBetStatusComplete", ex.ToString)
+                    End Try
+                Next
             End SyncLock
         Catch ex As Exception
             logDiagnostic(Nothing, ex.ToString, Nothing)
