@@ -191,7 +191,9 @@ Public Class SelectMarketTreeForm
                         End If
 
                         ' Stops the previous node's spinner and makes its retry loop give up, so
-                        ' only the latest click opens a market.
+                        ' only the latest click opens a market. A second click on a node still
+                        ' loading is ignored.
+                        If prevLoadingNode Is ame AndAlso ame.loading Then Exit Sub
                         If Not IsNothing(prevLoadingNode) Then
                             prevLoadingNode.loadingProgressTimer.Dispose()
                             prevLoadingNode.loading = False
@@ -360,11 +362,12 @@ Public Class SelectMarketTreeForm
 
             MainForm.Invoke(Sub() selectMarketTree.Invalidate())
 
-            selectMarketTree.gifFrameIndex += 1
+            Dim nextFrame As Integer = selectMarketTree.gifFrameIndex + 1
             ' Wraps to the first frame, so with 8 frames the index runs 0 to 7 and then back to 0.
-            If selectMarketTree.gifFrameIndex = selectMarketTree.gifFrameCount Then
-                selectMarketTree.gifFrameIndex = 0
+            If nextFrame >= selectMarketTree.gifFrameCount Then
+                nextFrame = 0
             End If
+            selectMarketTree.gifFrameIndex = nextFrame
 
         Catch ex As Exception
 
