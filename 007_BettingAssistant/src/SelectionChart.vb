@@ -11,6 +11,7 @@ Public Class SelectionChart
     Private initialIdx As Integer = -1
     Public handicap As Double
     Private tradedVolume As New DataTable
+    Private ReadOnly pricesGridLock As New Object
 
     Private WithEvents refreshChartTimer As New Timers.Timer
     Public autoRefresh As Boolean
@@ -513,6 +514,7 @@ Public Class SelectionChart
     Private Sub updatePricesGrid()
         Dim failed As Boolean = True, k As Integer, r As DataRow
         Dim tv() As VolumeInfo = Nothing, md() As AvailabilityInfo = Nothing
+        SyncLock pricesGridLock
         Try
             ' getInitialData clears the flag, and the flag is set again below if volume or depth
             ' is still missing, so the request repeats on each update until both arrive.
@@ -575,7 +577,7 @@ Public Class SelectionChart
                     WebBrowser1.rowVisible(k) = False
                 Next
             Else
-                setRowsAsianMarket(tv, md)
+                MainForm.Invoke(Sub() setRowsAsianMarket(tv, md))
 
             End If
             If IsNothing(tv) = False Then
@@ -622,6 +624,7 @@ Public Class SelectionChart
         Catch ex As Exception
             WebBrowser1.suspendPainting = False
         End Try
+        End SyncLock
 
     End Sub
 
@@ -754,7 +757,7 @@ Public Class SelectionChart
             placeMarketSelection = False
 
             WebBrowser1.AllRB.Checked = True
-            If tb.showPlaceMarketSelected = False Then
+            If tb.showPlaceMarketSelected = False Or tb.betfairInterfaceType <> BetFairInterFaceTypeEnum.Internet Then
                 selectionId = tb.marketDetails.runners(idx).selectionId
                 handicap = tb.marketDetails.runners(idx).handicap
                 currentMarketId = Val(tb.currentMarketId)
@@ -790,12 +793,14 @@ Public Class SelectionChart
             End If
             Me.Text = SelectionCombo.items(SelectionCombo.SelectedIndex).selecName
 
+            If IsNothing(tb.refreshPricesObj) = False Then
             If placeMarketSelection = False Then
                 If IsNothing(tb.refreshPricesObj.exchAPI.tradedVolumes) = False Then tradedVolumes = tb.refreshPricesObj.exchAPI.tradedVolumes
             Else
                 If IsNothing(tb.refreshPricesObj.exchAPI.tradedVolumesPlace) = False Then
                     tradedVolumes = tb.refreshPricesObj.exchAPI.tradedVolumesPlace
                 End If
+            End If
             End If
             If IsNothing(tb.refreshPricesObj) = False Then
                 If placeMarketSelection = False Then
