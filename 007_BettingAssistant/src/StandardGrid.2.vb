@@ -95,21 +95,28 @@ Friend Class altLevelProfitCell
                     ' This is a 13 px strip ending one pixel below the cell. For Y = 0 and height
                     ' 30 it covers 18 to 31.
                     r = New Rectangle(cellBounds.X, cellBounds.Bottom - 12, cellBounds.Width, 13)
-                    If getVal(profit2) >= 0 Then
-                        graphics.DrawString(FormatNumber(getVal(profit2)), New Font("Courier", 7), Brushes.Black, r, fmt)
-                    Else
-                        graphics.DrawString(FormatNumber(getVal(profit2)), New Font("Courier", 7), Brushes.Red, r, fmt)
-                    End If
+                    Using smallFnt As New Font("Courier", 7)
+                        If getVal(profit2) >= 0 Then
+                            graphics.DrawString(FormatNumber(getVal(profit2)), smallFnt, Brushes.Black, r, fmt)
+                        Else
+                            graphics.DrawString(FormatNumber(getVal(profit2)), smallFnt, Brushes.Red, r, fmt)
+                        End If
+                    End Using
                 End If
             End If
             If hilite_ Then
                 ' The frame is inset 2 px. The 2 px pen is centred on this path, so it stays
                 ' inside the cell.
                 Dim rect As New Rectangle(cellBounds.X + 2, cellBounds.Y + 2, cellBounds.Width - 3, cellBounds.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), rect)
+                Using pn As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(pn, rect)
+                End Using
             End If
             ' The grid line is drawn last so it sits over both the fill and the highlight frame.
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+            fmt.Dispose()
+            fmt1.Dispose()
+            fnt.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -330,16 +337,23 @@ Friend Class layToBackCell
             r2 = New Rectangle(r1.X, r1.Y + r1.Height, r1.Width, r1.Height)
             ' The setting is read by string key, so a renamed setting only fails at run time,
             ' inside the Try.
-            graphics.FillRectangle(New SolidBrush(My.Settings("backOddsColor")), cellBounds)
+            Using br As New SolidBrush(My.Settings("backOddsColor"))
+                graphics.FillRectangle(br, cellBounds)
+            End Using
             ' Odds are not passed through FormatNumber. They print as the Decimal converts to
             ' text, so digit counts can differ from the other cells.
             graphics.DrawString(odds, fnt1, Brushes.Black, r1, fmt)
             graphics.DrawString(currencySymbol & stake.ToString, fnt, Brushes.Black, r2, fmt)
             If hilite_ Then
                 Dim rect As New Rectangle(cellBounds.X + 2, cellBounds.Y + 2, cellBounds.Width - 3, cellBounds.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), rect)
+                Using pn As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(pn, rect)
+                End Using
             End If
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+            fmt.Dispose()
+            fnt.Dispose()
+            fnt1.Dispose()
 
         Catch ex As Exception
         End Try
@@ -376,9 +390,14 @@ Friend Class layToBackAvgOddsCell
             Dim fmt As New StringFormat
             fmt.Alignment = StringAlignment.Center
             fmt.LineAlignment = StringAlignment.Center
-            graphics.FillRectangle(New SolidBrush(My.Settings("backOddsColor")), cellBounds)
+            Using br As New SolidBrush(My.Settings("backOddsColor"))
+                graphics.FillRectangle(br, cellBounds)
+            End Using
             graphics.DrawString(odds, fnt1, Brushes.Black, cellBounds, fmt)
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
+            fmt.Dispose()
+            fnt.Dispose()
+            fnt1.Dispose()
 
         Catch ex As Exception
         End Try
