@@ -130,6 +130,7 @@ Friend Class dutchCell
                 ' each side.
                 graphics.DrawLine(gPen, checkBox.X + 10, checkBox.Y + 15, checkBox.X + 15, checkBox.Y + 20)
                 graphics.DrawLine(gPen, checkBox.X + 15, checkBox.Y + 20, checkBox.X + checkBox.Width - 7, checkBox.Y + 7)
+                gPen.Dispose()
 
             End If
 
@@ -434,6 +435,7 @@ Friend Class priceHistoryCell
             End If
 
             ' The lay series is drawn first, so the back line lies on top where the two cross.
+            p1.Dispose()
             p1 = New Pen(My.Settings.backOddsColor)
 
             c = Len(backPrices) / 7
@@ -455,6 +457,7 @@ Friend Class priceHistoryCell
                 graphics.DrawLines(p1, paths)
 
             End If
+            p1.Dispose()
 
             graphics.DrawRectangle(CType(DataGridView, StandardGrid).gridLinePen, cellBounds)
 
@@ -531,6 +534,10 @@ Friend Class womCell
             End Select
 
             graphics.DrawString(pom_, fnt, foreBr, cellBounds, fmt)
+            backBrush.Dispose()
+            layBrush.Dispose()
+            fnt.Dispose()
+            fmt.Dispose()
             graphics.DrawRectangle(CType(DataGridView, StandardGrid).gridLinePen, cellBounds)
 
         Catch ex As Exception
