@@ -411,8 +411,9 @@ Public Class TickOffset
             Try
                 resp = APIThread.getBet(ref, ausMarket, False, 30000, True)
                 If Not IsNothing(resp.bet) Then
-                    ' Stakes are filled only for these statuses. For any other status, or on an
-                    ' API error, the ByRef values stay as the caller passed them.
+                    ' Stakes are filled only for these statuses. For any other status the ByRef
+                    ' values stay as the caller passed them; an API error also clears betFound for
+                    ' the tracked bet, so its zero stakes are not read as a cancellation.
                     If resp.bet.betStatus = BetStatusEnum.M Or resp.bet.betStatus = BetStatusEnum.U Or resp.bet.betStatus = BetStatusEnum.MU Then
                         uStake = resp.bet.remainingSize
                         uOdds = resp.bet.price
@@ -424,7 +425,7 @@ Public Class TickOffset
                     marketId = resp.bet.marketId
                 End If
             Catch ex As Exception
-
+                If ref = betRef Then betFound = False
             End Try
         End If
 
@@ -572,7 +573,8 @@ Public Class TickOffset
                         logD("Tick offset/stop loss not processed for " & betRef & " because bet is missing from bets manager and was added " & timeElapsed & " ms ago")
                     End If
                 End If
-            ElseIf processed Then
+            ElseIf processed And sw.IsRunning Then
+                If Not IsNothing(offsetDelayTimer) Then offsetDelayTimer.Dispose()
                 updateLadderIndicator(True)
                 logD("Finalising tick offset ref:" & betRef.ToString)
                 sw.Stop()
@@ -824,7 +826,7 @@ Public Class TickOffset
                         ' In-play placement is allowed only when allowInPlay is set or the market
                         ' is not in play.
                         If allowInPlay Or Not allowInPlay And Not tb.marketInPlay Then
-                            pendingBets += 1
+                            Threading.Interlocked.Increment(pendingBets)
                             pendingBetCallBack = True
                             backLaySelection(selecId, "Tick offset (orig ref:" & betRef.ToString & ")", placeOdds, totalProfit, offsetBetType, New BetCallBack(AddressOf betPlaced, CInt(Val(tb.inPlayDelay)), False), placedBetType)
                         End If
@@ -928,7 +930,7 @@ Public Class TickOffset
                                 End If
                                 logD("Placing stop loss bet for ref:" & betRef.ToString & ". Stake:" & stopLossStake & ", odds:" & stopLossPlaceOdds)
                                 If allowStopLossInPlay Or Not allowStopLossInPlay And Not tb.marketInPlay Then
-                                    pendingBets += 1
+                                    Threading.Interlocked.Increment(pendingBets)
                                     pendingBetCallBack = True
                                     backLaySelection(selecId, "Stop loss", stopLossPlaceOdds, stopLossStake, offsetBetType, New BetCallBack(AddressOf betPlaced, CInt(Val(tb.inPlayDelay)), False), "S")
                                 End If
@@ -1115,7 +1117,7 @@ Public Class TickOffset
             ' A selecId_ of 0 applies the cancellation to every selection.
             If (selecId_ = 0 Or selecId_ = selecId) AndAlso (stopLoss <> 0 Or fixedStopLossOdds <> 0) Then
                 stopLossIsCancelled = True
-                If offset = 0 Or fixedOdds = 0 Or tickOffsetProcessed Then processed = True
+                If offset = 0 And fixedOdds = 0 Or tickOffsetProcessed Then processed = True
                 If betRef Then
                     logD("Stop loss cancelled, order id:" & betRef.ToString)
                 Else
@@ -1214,7 +1216,7 @@ Public Class TickOffset
         logD(String.Format("betPlaced called back, ref:{0}, Orig ref:{1}, Avg price:{2}, Size matched:{3}, result code:{4}", ref, betRef, avgPriceMatched, sizeMatched, resultCode))
         ' Each placement callback balances one pendingBets increment. The new ref stays pending
         ' until it appears in the bets manager.
-        pendingBets -= 1
+        Threading.Interlocked.Decrement(pendingBets)
         offsetBetIds.Add(ref)
         pendingOffsetBetIds.Add(ref)
         ' Token "S" marks a stop-loss bet; its spreadsheet reference gets an "S" suffix on the
@@ -1307,7 +1309,7 @@ Public Class TickOffset
             If inPlay Then
                 ' betPlaced will not be called for a skipped bet, so the pending count is released
                 ' here.
-                pendingBets -= 1
+                Threading.Interlocked.Decrement(pendingBets)
                 logD("Offset bet not placed for bet ref:" & betRef.ToString & " because -IPX Excel trigger modifier specified and market is in play.")
             Else
                 ref = pb.backLaySelection()
@@ -1396,7 +1398,7 @@ Public Class TickOffset
         Else
             betId = tb.refreshBetsObj.addFakeBet(0, params.betType, params.stake, params.odds, params.stake, params.odds, 0, 0)
         End If
-        pendingBets -= 1
+        Threading.Interlocked.Decrement(pendingBets)
         offsetBetIds.Add(betId)
         pendingOffsetBetIds.Add(betId)
 
