@@ -102,6 +102,7 @@ Class backOddsCell
                 hiliteClickSW.Reset()
                 hiliteClickSW.Start()
                 hiliteClickInPlayDelay = inPlayDelay
+                clickFlashTimer?.Dispose()
                 clickFlashTimer = New Threading.Timer(AddressOf clickFlashTimerElapsed, Nothing, 100, 100)
             End If
             DataGridView.InvalidateCell(Me) ' invalidate cell so that only this cell is repainted when required
@@ -262,7 +263,9 @@ Class backOddsCell
 
             If hilite_ Then
                 theBox = New Rectangle(theBox.X + 2, theBox.Y + 2, theBox.Width - 3, theBox.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), theBox)
+                Using hilitePen As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(hilitePen, theBox)
+                End Using
             End If
             graphics.DrawRectangle(DirectCast(Me.DataGridView, StandardGrid).gridLinePen, cellBounds)
 
@@ -283,6 +286,21 @@ Class backOddsCell
                     graphics.FillEllipse(hiliteClickBrush, theBounds)
                 End If
             End If
+
+            borderPen.Dispose()
+            reverseBorderPen.Dispose()
+            If flashLastMatched Then amountsBr.Dispose()
+            If My.Settings.backLayPricesShaded Then
+                backBrushS.Dispose()
+                layBrushS.Dispose()
+                backBrushSS.Dispose()
+                layBrushSS.Dispose()
+            End If
+            backBrush.Dispose()
+            layBrush.Dispose()
+            sFont.Dispose()
+            headingFont.Dispose()
+            sFormat.Dispose()
         Catch ex As Exception
             logDiagnostic(Nothing, ex.ToString, Nothing)
 
