@@ -38,8 +38,7 @@ Partial Public Class betfairTabPage
             Dim gapMultiCheck As Decimal
             Dim inPlay As Byte
 
-            ' A value of 2 runs the direct interface-type-0 path twice. It also doubles the count
-            ' in the outlay check.
+            ' A value of 2 doubles the count in the outlay check.
             If Me.showPlaceMarketSelected Then placeMarketNum = 2 Else placeMarketNum = 1
             backDlgValid = True
 
@@ -72,9 +71,9 @@ Partial Public Class betfairTabPage
                 If backDlgValid Then
                     Me.refreshBetsActive = True
                     If betfairInterfaceType = 0 Then
-                        ' The inner loop does not use i. fieldNum restarts at 0 on each pass, so
-                        ' every pass refills the arrays from index 1 and calls multiBet again.
-                        For i = 1 To placeMarketNum
+                        ' The loop makes a single pass. fieldNum starts at 0, so the arrays are
+                        ' filled from index 1 and multiBet is called once.
+                        For i = 1 To 1
                             fieldNum = 0
                             For j As Integer = 0 To Me.BetsData.Rows.Count - 1
                                 ' Only rows of the current market are used, and rows marked "(NR)"
@@ -156,8 +155,8 @@ Partial Public Class betfairTabPage
 
                         For i = 0 To Me.marketDetails.runners.Length - 1
                             ' Only runners whose ladder flag is set are backed. This path always
-                            ' uses the text boxes and the "Back field clicked" reason, whatever
-                            ' odds1 and comFunction are.
+                            ' uses the "Back field clicked" reason, whatever comFunction is.
+                            ' An odds1 of 0 means odds and stake come from the text boxes.
                             If Me.ladderRunnerUpdated(i) = True Then
                                 fieldNum += 1
 
@@ -181,8 +180,13 @@ Partial Public Class betfairTabPage
                                 selectionsIds(fieldNum) = Me.marketDetails.runners(i).selectionId
                                 selectionNames(fieldNum) = Me.marketDetails.runners(i).name
                                 betTypes(fieldNum) = "B"
-                                oddsArr(fieldNum) = getVal(backOddsInput.Text)
-                                stakes(fieldNum) = getVal(stakeInput.Text)
+                                If odds1 = 0 Then
+                                    oddsArr(fieldNum) = getVal(backOddsInput.Text)
+                                    stakes(fieldNum) = getVal(stakeInput.Text)
+                                Else
+                                    oddsArr(fieldNum) = odds1
+                                    stakes(fieldNum) = stake1
+                                End If
                                 tickOffsets(fieldNum) = Me.tickOffset.Value
                                 stopLosses(fieldNum) = Me.stopLossOptionsPanel.stopLoss
                                 stopLossOdds(fieldNum) = Me.stopLossOptionsPanel.stopLossOdds
