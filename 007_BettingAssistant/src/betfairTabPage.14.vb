@@ -8,8 +8,8 @@ Partial Public Class betfairTabPage
     ''' </summary>
     Public Sub autoLoadMarkets(ByVal separateTabs As Boolean, ByVal markets As Specialized.StringCollection, Optional ByVal altMarket As String = "", Optional ByVal openAllMarketsInCurrentTab As Boolean = False)
 
-        ' Any exception ends the method silently in the empty Catch. Markets added before the
-        ' failure stay in the list, and the check and open-all steps are skipped.
+        ' Any exception ends the method and is written to the diagnostic log. Markets added
+        ' before the failure stay in the list, and the check and open-all steps are skipped.
         Try
 
             ' With retention on, nothing is cleared or searched. The stored list is reloaded as it
@@ -29,9 +29,9 @@ Partial Public Class betfairTabPage
                 ' alternative market or search replaces the whole collection for this call.
                 If altMarket = "" Then
 
-                    ' An empty collection adds nothing. The list stays cleared, and the checks
-                    ' after the If still run.
-                    If markets.Count <> 0 Then
+                    ' An empty or missing collection adds nothing. The list stays cleared, and the
+                    ' checks after the If still run.
+                    If Not IsNothing(markets) AndAlso markets.Count <> 0 Then
 
                         ' Entries are processed in collection order, so that order decides the
                         ' order in which the addMarkets calls are made.
@@ -543,6 +543,8 @@ Partial Public Class betfairTabPage
             If openAllMarketsInCurrentTab And betfairInterfaceType = 0 Then quickPickList.openAllQuickPickMarkets(True)
 
         Catch ex As Exception
+
+            logDiagnostic(Me, "Error loading the quick pick list:" & ex.ToString, Nothing)
 
         End Try
 
