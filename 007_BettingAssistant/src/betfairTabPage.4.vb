@@ -59,12 +59,13 @@ Partial Public Class betfairTabPage
                 End If
                 If updateCashoutButton Then
                     If betfairInterfaceType = 0 Then
+                        Dim buttonPage As betfairTabPage = If(IsNothing(parentTabPage), Me, parentTabPage)
                         If MainForm.InvokeRequired Then
                             MainForm.Invoke(Sub()
-                                                autoCashoutButton.Visible = value
+                                                buttonPage.autoCashoutButton.Visible = value
                                             End Sub)
                         Else
-                            autoCashoutButton.Visible = value
+                            buttonPage.autoCashoutButton.Visible = value
                         End If
                     End If
                 End If
