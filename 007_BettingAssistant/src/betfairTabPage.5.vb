@@ -206,10 +206,10 @@ Partial Public Class betfairTabPage
                 ' The background path returns at once and records a pending row. The foreground
                 ' path runs the placement on the calling thread and adds no pending row here.
                 If runInBackGround Then
+                    placeBet.betsManagerDataRow = betsManGrid.addPendingBet(placeBet.selection, placeBet.bidType, placeBet.stake, placeBet.odds, placeBet.selecIds, placeBet.marketId, placeBet.inPlayBetType)
                     Dim t As New Thread(AddressOf placeBet.backLaySelection)
                     t.IsBackground = True
                     t.Start()
-                    placeBet.betsManagerDataRow = betsManGrid.addPendingBet(placeBet.selection, placeBet.bidType, placeBet.stake, placeBet.odds, placeBet.selecIds, placeBet.marketId, placeBet.inPlayBetType)
 
                     ' Mirroring only happens on the background path. Slots 0 to 5 are linked
                     ' accounts, and a slot with an empty token is skipped.
