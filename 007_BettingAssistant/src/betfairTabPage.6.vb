@@ -689,9 +689,9 @@ Partial Public Class betfairTabPage
 
                     Dim marketCount As Byte
 
-                    ' Runs marketIndex times. Each pass rebuilds the request arrays from slot 1
-                    ' and calls multiBet.
-                    For marketCount = 1 To marketIndex
+                    ' Runs once, because each lay row already carries its own market id. The pass
+                    ' builds the request arrays from slot 1 and calls multiBet.
+                    For marketCount = 1 To 1
 
 
                         nextplace = 0
