@@ -456,7 +456,7 @@ Partial Class betfairTabPage
                     ' "PresetLayStake" is 14 characters long, so the index digit is character 15.
                     ' For example, "PresetLayStake2" gives 2.
                     index = Val(Mid(sender.name, 15, 1))
-                    newValue = Val(displayMyInputBox("Please enter new lay stake", "Change preset stake", "", -1, -1))
+                    newValue = getVal(displayMyInputBox("Please enter new lay stake", "Change preset stake", "", -1, -1))
                     If Not newValue = 0 Then
                         Select Case index
                             Case 0
