@@ -69,7 +69,7 @@ Partial Public Class exchAPI
 
             Dim runners As String = ""
 
-            Dim rowCounterBatch As Integer = -1
+            Dim rowCounterBatch As Integer = 0
             Dim rowCounterTotal As Integer = -1
 
             getStartTimesByMarketTokens_sync.Clear()
@@ -83,8 +83,8 @@ Partial Public Class exchAPI
                 rowCounterBatch += 1
                 runners &= """" & path.id & ""","
 
-                ' The counter starts at -1, so with batchSize 1000 the first flush comes at the
-                ' 1001st market and later ones every 1000 markets. The last entry always flushes
+                ' The counter starts at 0, so with batchSize 1000 a flush comes every 1000
+                ' markets, the first at the 1000th market. The last entry always flushes
                 ' whatever remains.
                 If ((rowCounterBatch Mod batchSize = 0 And rowCounterBatch > 0) Or
                     rowCounterTotal = allMarketPaths.Count - 1) And runners <> "" Then
