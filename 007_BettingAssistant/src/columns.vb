@@ -137,6 +137,7 @@ Public Class betsTextBoxColumn
                 sf.Trimming = StringTrimming.EllipsisCharacter
                 sf.FormatFlags = StringFormatFlags.LineLimit
                 graph.DrawString(t, g.Font, ForeColorBrush, rectbounds, sf)
+                sf.Dispose()
             Else
                 ' Binary market cells other than Profit use the default string layout.
                 If MyBase.MappingName <> "Profit" Then
@@ -180,15 +181,21 @@ Public Class betsTextBoxColumn
                     Else
                         ForeColorBrush = Brushes.Black
                     End If
-                    graph.DrawString(FormatNumber(layProfit, 2), New Font("Arial", 8), ForeColorBrush, rect1)
+                    Dim profitFont As New Font("Arial", 8)
+                    graph.DrawString(FormatNumber(layProfit, 2), profitFont, ForeColorBrush, rect1)
                     If buyProfit < 0 Then
                         ForeColorBrush = Brushes.Red
                     Else
                         ForeColorBrush = Brushes.Black
                     End If
-                    graph.DrawString(FormatNumber(buyProfit, 2), New Font("Arial", 8), ForeColorBrush, rect2)
+                    graph.DrawString(FormatNumber(buyProfit, 2), profitFont, ForeColorBrush, rect2)
+                    profitFont.Dispose()
+                    br1.Dispose()
+                    br2.Dispose()
                 End If
             End If
+            st.Dispose()
+            ft.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -219,10 +226,12 @@ Public Class oddsChangeTextBoxColumn
             maxWidth = CInt(Math.Ceiling(graph.MeasureString("c", wdFont, 20, StringFormat.GenericTypographic).Width))
             Dim txt As String = Me.GetColumnValueAtRow(curmngrSrc, RowNumber).ToString
             ' An empty value gives maxChars 0, so nothing is drawn beyond the background.
-            Dim maxChars As Integer = CInt(Math.Min(txt.Length, rectbounds.Width / maxWidth))
+            Dim maxChars As Integer = CInt(Math.Floor(Math.Min(txt.Length, rectbounds.Width / maxWidth)))
             graph.FillRectangle(BackColorBrush, rectbounds)
             graph.DrawString(txt.Substring(0, maxChars), wdFont, ForeColorBrush, rectbounds.X, rectbounds.Y + 2)
         Catch ex As Exception
+        Finally
+            wdFont.Dispose()
         End Try
     End Sub
 
@@ -482,11 +491,12 @@ Public Class pictureColumn
                 ' Only the first matching name is drawn; with no match the cell shows just the
                 ' background.
                 If Not IsNothing(selecNames) And imageList.Images.Count > 0 Then
-                    ' The row is looked up in the table's own row order, not in its DefaultView.
-                    Dim selectionName As String = CStr(dt.Rows(rowNum).Item("Selection"))
+                    ' The row is looked up through the table's DefaultView, so it follows the view's sort.
+                    Dim selectionName As String = CStr(dt.DefaultView.Item(rowNum)("Selection"))
                     Dim i As Integer
                     For i = 0 To selecNames.Length - 1
                         If selecNames(i) = selectionName Then
+                            If Image IsNot Nothing Then Image.Dispose()
                             Image = imageList.Images(i)
                             g.DrawImage(Image, r)
                             Exit For
