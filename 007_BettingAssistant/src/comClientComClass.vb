@@ -137,11 +137,13 @@ Public Class ComClientComClass
                         res = "***TIMEOUT***"
                     End If
                 Else
-                    'Funtion with no parameters so invoke it.
+                    'No parameters supplied so pad them to the expected count and invoke it.
+                    ReDim parameters(numParams - 1)
                     Dim task = System.Threading.Tasks.Task(Of Object).Run(Function()
                                                                                Try
-                                                                                   Return mi.Invoke(comServer, Nothing)
+                                                                                   Return mi.Invoke(comServer, parameters)
                                                                                Catch ex As Exception
+                                                                                   logDiagnostic(Nothing, ex.ToString)
                                                                                    Return Nothing
                                                                                End Try
                                                                            End Function)
