@@ -35,8 +35,9 @@ Public Class ComClientEventServer
 
     Private Sub outPipeListen(newAPIServer As Boolean)
         Dim thrName = Threading.Thread.CurrentThread.Name
+        Dim outPipeServer As NamedPipeServerStream = Nothing
         Try
-            Dim outPipeServer = New NamedPipeServerStream(pipeName, PipeDirection.Out, 200)
+            outPipeServer = New NamedPipeServerStream(pipeName, PipeDirection.Out, 200)
             logDiagnostic(Nothing, String.Format("Waiting for client connection to {0} on thread:{1}", pipeName, thrName))
             outPipeServer.WaitForConnection()
             outClientConnected = True
@@ -46,6 +47,8 @@ Public Class ComClientEventServer
             ip.handleOutPipeClient(outPipeServer, newAPIServer)
         Catch e As Exception
             logDiagnostic(Nothing, e.ToString)
+        Finally
+            If outPipeServer IsNot Nothing Then outPipeServer.Dispose()
         End Try
 
     End Sub
