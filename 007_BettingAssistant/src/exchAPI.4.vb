@@ -74,27 +74,29 @@ Partial Public Class exchAPI
                 reqCounter.getRequestDelay(RequestCounter.requestType.getMarketPricesCompressed, My.Settings.throttleLimit, "")
             End If
 
-            betdaqExch.Timeout = timeout
-            stopWatch.Reset()
-            stopWatch.Start()
-            Try
+            SyncLock betdaqExch
+                betdaqExch.Timeout = timeout
+                stopWatch.Reset()
+                stopWatch.Start()
                 Try
-                    getPricesResponse = betdaqExch.GetPrices(getPricesReq)
-                Catch e As Exception
-                    ' Every failure here, not only timeouts, is rethrown as a timeout. The outer
-                    ' handler then returns "" with resultCode "API_ERROR".
-                    Throw New Exception("GetPrices timeout")
+                    Try
+                        getPricesResponse = betdaqExch.GetPrices(getPricesReq)
+                    Catch e As Exception
+                        ' Every failure here, not only timeouts, is rethrown as a timeout. The outer
+                        ' handler then returns "" with resultCode "API_ERROR".
+                        Throw New Exception("GetPrices timeout")
+                    End Try
+                Finally
+                    ' Runs in Finally so the response counter is updated whether the request succeeded
+                    ' or failed.
+                    SyncLock respCounter
+                        respCounter.updateExcessCount(Now)
+                    End SyncLock
+                    ' Puts the shared service back to a 30 second timeout after using the per-call
+                    ' value.
+                    betdaqExch.Timeout = 30000
                 End Try
-            Finally
-                ' Runs in Finally so the response counter is updated whether the request succeeded
-                ' or failed.
-                SyncLock respCounter
-                    respCounter.updateExcessCount(Now)
-                End SyncLock
-                ' Puts the shared service back to a 30 second timeout after using the per-call
-                ' value.
-                betdaqExch.Timeout = 30000
-            End Try
+            End SyncLock
             stopWatch.Stop()
             responseTime = stopWatch.ElapsedMilliseconds
             ' A blacklisted status is only logged, and the response is processed as usual.
@@ -131,6 +133,7 @@ Partial Public Class exchAPI
                         If Not IsNothing(getPricesResponse.MarketPrices(0).Selections) Then
                             ' Runs on the caller's thread, so the price result is returned only
                             ' after all trade batches complete.
+                            If Not IsNothing(getTradedVolumeBetdaqThread) Then getTradedVolumeBetdaqThread.Join()
                             getTradedVolumeBetdaq(getPricesResponse.MarketPrices(0))
                         End If
                     End If
@@ -279,13 +282,16 @@ Partial Public Class exchAPI
                 If finish > listReq.selectionRequests.Length - 1 Then finish = listReq.selectionRequests.Length - 1
                 ReDim listReqS.selectionRequests(finish - start)
                 Array.Copy(listReq.selectionRequests, start, listReqS.selectionRequests, 0, finish - start + 1)
-                ' The shared service keeps this 5000 ms timeout after return. getPricesBetdaq sets
-                ' its own timeout before each price request.
-                betdaqExch.Timeout = 5000
                 ' Uses its own counter with a limit of 1, separate from the price request
                 ' throttle.
                 listSelecTradesReqCounter.getRequestDelay(RequestCounter.requestType.listSelectionTrades, 1, "")
-                Dim listSelecTradesS As betdaq.ListSelectionTradesResponse = betdaqExch.ListSelectionTrades(listReqS)
+                Dim listSelecTradesS As betdaq.ListSelectionTradesResponse
+                SyncLock betdaqExch
+                    ' The shared service keeps this 5000 ms timeout after return. getPricesBetdaq sets
+                    ' its own timeout before each price request.
+                    betdaqExch.Timeout = 5000
+                    listSelecTradesS = betdaqExch.ListSelectionTrades(listReqS)
+                End SyncLock
                 If listSelecTradesS.ReturnStatus.Description = "PunterIsBlacklisted" Then
                     logDiagnostic(Nothing, "Blacklisted: listSelectionTrades", Nothing)
                 End If
