@@ -373,7 +373,7 @@ Partial Public Class exchAPI
         Try
             If currentOrdersHistory.Count > 0 Then
                 ' File number 1 is used. Any exception, including a failed open, ends the export
-                ' without a message.
+                ' with a message.
                 FileSystem.FileOpen(1, fName, OpenMode.Output, OpenAccess.Write)
                 Dim tStr As String
                 For Each tStr In currentOrdersHistory
@@ -386,7 +386,9 @@ Partial Public Class exchAPI
             End If
 
         Catch ex As Exception
-
+            FileClose(1)
+            logDiagnostic(Nothing, ex.ToString, Nothing)
+            MsgBox("Export to " & fName & " failed: " & ex.Message, MsgBoxStyle.SystemModal)
         End Try
     End Sub
 
