@@ -110,6 +110,8 @@ Partial Public Class exchAPI
                                 ' below treats Nothing and "" alike as no grade.
                                 If resp2.Markets(i).Name = "Place Market" And Not IsNothing(resp2.Markets(i).RaceGrade) Then
                                     ausPlaceMarket = True
+                                Else
+                                    ausPlaceMarket = False
                                 End If
 
                                 metadataMarket = getBetdaqMetaData(CStr(resp2.Markets(i).Id), ausPlaceMarket, locale, resp2)
@@ -298,7 +300,11 @@ Partial Public Class exchAPI
             End If
 
         Catch ex As Exception
-
+            For m = 0 To respRec.Length - 1
+                If IsNothing(respRec(m).market) Then
+                    respRec(m).errorCode = GetMarketErrorEnum.API_ERROR
+                End If
+            Next m
         End Try
 
         Return respRec
@@ -383,6 +389,8 @@ Partial Public Class exchAPI
 
                                 If resp2.Markets(i).Name = "Place Market" And Not IsNothing(resp2.Markets(i).RaceGrade) Then
                                     ausPlaceMarket = True
+                                Else
+                                    ausPlaceMarket = False
                                 End If
 
                                 metadataMarket = getBetdaqMetaData(CStr(resp2.Markets(i).Id), ausPlaceMarket, locale, resp2)
@@ -541,7 +549,11 @@ Partial Public Class exchAPI
             End If
 
         Catch ex As Exception
-
+            For m = 0 To respRec.Length - 1
+                If IsNothing(respRec(m).market) Then
+                    respRec(m).errorCode = GetMarketErrorEnum.API_ERROR
+                End If
+            Next m
         End Try
 
         Return respRec
