@@ -382,7 +382,8 @@ Partial Public Class exchAPI
     End Function
     ''' <summary>
     ''' When comInterface is False the bet comes from the cached order list, otherwise from a direct
-    ''' order-detail request. Any exception yields a response whose bet is Nothing.
+    ''' order-detail request. Any exception is logged and yields a response whose bet is Nothing
+    ''' and whose errorCode is API_ERROR.
     ''' </summary>
     Private Function getBetBetdaq(ByVal betId As String, ByVal comInterface As Boolean, ByVal getSelecName As Boolean) As GetBetResp
         Dim getBetResp As New GetBetResp()
@@ -403,6 +404,8 @@ Partial Public Class exchAPI
             End If
 
         Catch ex As Exception
+            logDiagnostic(Nothing, ex.ToString, Nothing)
+            getBetResp.errorCode = GetBetErrorEnum.API_ERROR
         End Try
         Return getBetResp
     End Function
@@ -411,8 +414,8 @@ Partial Public Class exchAPI
         Try
 
             ' When comInterface is False the bet comes from the cached matchbet order list,
-            ' otherwise from a direct order-detail request. Any exception yields a response whose
-            ' bet is Nothing.
+            ' otherwise from a direct order-detail request. Any exception is logged and yields a
+            ' response whose bet is Nothing and whose errorCode is API_ERROR.
             If comInterface = False Then
                 Me.waitForNextMatchbetListOrders()
                 ' The lookup runs under the same shared betsRefreshSync lock that is used for the
@@ -425,6 +428,8 @@ Partial Public Class exchAPI
             End If
 
         Catch ex As Exception
+            logDiagnostic(Nothing, ex.ToString, Nothing)
+            getBetResp.errorCode = GetBetErrorEnum.API_ERROR
         End Try
         Return getBetResp
     End Function
