@@ -38,7 +38,7 @@ Partial Public Class exchAPI
 
             ' The 10 s timeout covers only this request. The Finally puts 30 s back whether the
             ' call succeeds or throws.
-            betdaqExch.Timeout = 10000
+            betdaqExchSecure.Timeout = 10000
             stopWatch.Reset()
             stopWatch.Start()
             Dim betdaqResponse As betdaq.GetOrderDetailsResponse
@@ -54,7 +54,7 @@ Partial Public Class exchAPI
                 SyncLock (respCounter)
                     respCounter.updateExcessCount(Now)
                 End SyncLock
-                betdaqExch.Timeout = 30000
+                betdaqExchSecure.Timeout = 30000
             End Try
 
             ' Any status other than "Success" maps to cancelled, with no other fields filled.
@@ -178,7 +178,7 @@ Partial Public Class exchAPI
             reqCounter.getRequestDelay(RequestCounter.requestType.getMarketPricesCompressed, My.Settings.throttleLimit, "") 'reqType is not getMarketPrice but just for info
 
             ' Lowered to 10 s for this call only. The Finally restores 30 s even on failure.
-            matchbetExch.Timeout = 10000
+            matchbetExchSecure.Timeout = 10000
             stopWatch.Reset()
             stopWatch.Start()
             Dim matchbetResponse As matchbet.GetOrderDetailsResponse
@@ -191,7 +191,7 @@ Partial Public Class exchAPI
                 SyncLock (respCounter)
                     respCounter.updateExcessCount(Now)
                 End SyncLock
-                matchbetExch.Timeout = 30000
+                matchbetExchSecure.Timeout = 30000
             End Try
 
             Select Case matchbetResponse.ReturnStatus.Description
