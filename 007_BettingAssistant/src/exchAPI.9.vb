@@ -240,7 +240,7 @@ Partial Public Class exchAPI
                 thisOrder.price = thisOrderJson("priceMatched")
                 thisOrder.size = thisOrderJson("sizeSettled")
                 thisOrder.requestedPrice = thisOrderJson("priceRequested")
-                thisOrder.requestedSize = thisOrderJson("sizeSettled") - thisOrderJson("sizeCancelled")
+                thisOrder.requestedSize = thisOrderJson("sizeSettled")
                 thisOrder.matchedDate = thisOrderJson("lastMatchedDate")
                 thisOrder.betOutcome = thisOrderJson("betOutcome")
                 thisOrder.profit = thisOrderJson("profit")
