@@ -235,7 +235,7 @@ Partial Public Class exchAPI
 
             ' Case-insensitive match on the market path. Virtual markets get KillType BetDaq
             ' instead of Unmatched below.
-            If Not IsNothing(tb.currentMarketNode) Then
+            If Not IsNothing(tb) AndAlso Not IsNothing(tb.currentMarketNode) Then
                 If InStr(tb.currentMarketNode.path.ToUpper, "VIRTUAL SPORTS") <> 0 Then
                     virtualBets = True
                 End If
@@ -325,11 +325,11 @@ Partial Public Class exchAPI
             req.Orders = placeOrders
 
             Try
-                ' The whole request is sent again from its first batch each time the returned
-                ' status is OrderAPIInProgress.
+                ' The whole request is sent again while the returned status is
+                ' OrderAPIInProgress and no batch has been accepted yet.
                 Do
                     resp = placeOrdersWithReceiptBatch(req)
-                Loop While resp.ReturnStatus.Description = "OrderAPIInProgress"
+                Loop While resp.ReturnStatus.Description = "OrderAPIInProgress" AndAlso IsNothing(resp.Orders(0))
             Catch ex As Exception
                 Throw ex
             End Try
@@ -340,9 +340,9 @@ Partial Public Class exchAPI
             Me.responseTime = Me.stopWatch.ElapsedMilliseconds
 
             response.errorCode = PlaceBetsErrorEnum.OK
-            ' On MarketNotActive there are no per-bet results. The loop below then only sets
-            ' errorCode to EVENT_SUSPENDED and never indexes betResults.
-            If resp.ReturnStatus.Description <> "MarketNotActive" Then
+            ' On MarketNotActive with no accepted batch there are no per-bet results. The loop
+            ' below then only sets errorCode to EVENT_SUSPENDED and never indexes betResults.
+            If resp.ReturnStatus.Description <> "MarketNotActive" OrElse Not IsNothing(resp.Orders(0)) Then
                 ReDim response.betResults(orders.Length - 1)
             Else
                 response.betResults = Nothing
@@ -354,11 +354,11 @@ Partial Public Class exchAPI
                     response.betResults(i) = New PlaceBetsResult
                 End If
 
-                ' One status covers the whole request, so every bet gets the same result. With 15
-                ' orders, if the first batch of 10 succeeds and the second returns
-                ' InsufficientPunterFunds, all 15 are reported as over exposure and none is
-                ' recorded as pending.
-                Select Case resp.ReturnStatus.Description
+                ' Bets with a copied result came from an accepted batch and count as Success; the
+                ' rest take the request status. With 15 orders, if the first batch of 10 succeeds
+                ' and the second returns InsufficientPunterFunds, 10 are recorded as pending and 5
+                ' are reported as over exposure.
+                Select Case If(IsNothing(resp.Orders(i)), resp.ReturnStatus.Description, "Success")
                     Case "Success"
 
                         response.betResults(i).resultCode = PlaceBetsResultEnum.OK
@@ -430,7 +430,7 @@ Partial Public Class exchAPI
 
         Try
 
-            If Not IsNothing(tb.currentMarketNode) Then
+            If Not IsNothing(tb) AndAlso Not IsNothing(tb.currentMarketNode) Then
                 If InStr(tb.currentMarketNode.path.ToUpper, "VIRTUAL SPORTS") <> 0 Then
                     virtualBets = True
                 End If
@@ -515,11 +515,11 @@ Partial Public Class exchAPI
             req.Orders = placeOrders
 
             Try
-                ' The whole request is resent from its first batch each time the status is
-                ' OrderAPIInProgress.
+                ' The whole request is resent while the status is OrderAPIInProgress and no
+                ' batch has been accepted yet.
                 Do
                     resp = placeOrdersWithReceiptBatchMatchbet(req)
-                Loop While resp.ReturnStatus.Description = "OrderAPIInProgress"
+                Loop While resp.ReturnStatus.Description = "OrderAPIInProgress" AndAlso IsNothing(resp.Orders(0))
             Catch ex As Exception
                 Throw ex
             End Try
@@ -528,8 +528,8 @@ Partial Public Class exchAPI
             Me.responseTime = Me.stopWatch.ElapsedMilliseconds
 
             response.errorCode = PlaceBetsErrorEnum.OK
-            ' MarketNotActive leaves betResults Nothing; only errorCode changes in the loop below.
-            If resp.ReturnStatus.Description <> "MarketNotActive" Then
+            ' MarketNotActive with no accepted batch leaves betResults Nothing; only errorCode changes in the loop below.
+            If resp.ReturnStatus.Description <> "MarketNotActive" OrElse Not IsNothing(resp.Orders(0)) Then
                 ReDim response.betResults(orders.Length - 1)
             Else
                 response.betResults = Nothing
@@ -540,9 +540,9 @@ Partial Public Class exchAPI
                     response.betResults(i) = New PlaceBetsResult
                 End If
 
-                ' The single request status is applied to every bet, including bets from batches
-                ' that succeeded before a failing one.
-                Select Case resp.ReturnStatus.Description
+                ' Bets with a copied result came from an accepted batch and count as Success; the
+                ' rest take the single request status.
+                Select Case If(IsNothing(resp.Orders(i)), resp.ReturnStatus.Description, "Success")
                     Case "Success"
 
                         response.betResults(i).resultCode = PlaceBetsResultEnum.OK
