@@ -69,11 +69,17 @@ Public Class ladderLevelProfitColumn
                         Next
                     End If
                 End If
+                penStandard.Dispose()
+                penUp.Dispose()
+                penDown.Dispose()
             End If
             ' An empty value draws no text, but the background and bars are still drawn.
             If val.levelProfit <> "" Then graphics.DrawString(Format(getVal(val.levelProfit), "0.00"), dgv.Font, textBrush, cellBounds, formatString)
+            formatString.Dispose()
             ' The border is drawn last so it stays visible over bars at the cell edges.
-            graphics.DrawRectangle(New Pen(Me.DataGridView.GridColor), cellBounds)
+            Using borderPen As New Pen(Me.DataGridView.GridColor)
+                graphics.DrawRectangle(borderPen, cellBounds)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -126,8 +132,14 @@ Public Class ladderLastPriceMatchedChartColumn
                         Next
                     End If
                 End If
+                penStandard.Dispose()
+                penUp.Dispose()
+                penDown.Dispose()
             End If
-            graphics.DrawRectangle(New Pen(Me.DataGridView.GridColor), cellBounds)
+            formatString.Dispose()
+            Using borderPen As New Pen(Me.DataGridView.GridColor)
+                graphics.DrawRectangle(borderPen, cellBounds)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -170,8 +182,8 @@ Public Class priceMovesArrayList
             Dim price As String = Format(DirectCast(Me(i), PriceMovement).price, "0.00")
             If Not history.ContainsKey(price) Then history.Add(price, New ArrayList)
             ' The last item in the list gets 0, the rightmost slot; moves at 1.50, 1.51, 1.50 give
-            ' "1.50" -> [0, 2] and "1.51" -> [1].
-            DirectCast(history(price), ArrayList).Add(j)
+            ' "1.50" -> offsets [0, 2] and "1.51" -> [1].
+            DirectCast(history(price), ArrayList).Add(New PriceMovement(DirectCast(Me(i), PriceMovement).price, DirectCast(Me(i), PriceMovement).direction, j))
             j += 1
         Next
     End Sub
