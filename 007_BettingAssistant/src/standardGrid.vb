@@ -62,7 +62,10 @@ Class saddleClothCell
             sf.LineAlignment = StringAlignment.Center
 
             ' The text is 1.25 times the grid font size, so a size of 8 draws at 10.
-            graphics.DrawString(raceCardNo, New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Regular), Brushes.White, cellBounds, sf)
+            Using textFont As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Regular)
+                graphics.DrawString(raceCardNo, textFont, Brushes.White, cellBounds, sf)
+            End Using
+            sf.Dispose()
             graphics.DrawRectangle(CType(DataGridView, StandardGrid).gridLinePen, cellBounds)
 
         Catch ex As Exception
@@ -117,7 +120,10 @@ Class stallDrawCell
                 sf.Alignment = StringAlignment.Center
                 sf.LineAlignment = StringAlignment.Center
 
-                graphics.DrawString(stallDraw, New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Regular), Brushes.White, cellBounds, sf)
+                Using textFont As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Regular)
+                    graphics.DrawString(stallDraw, textFont, Brushes.White, cellBounds, sf)
+                End Using
+                sf.Dispose()
                 graphics.DrawRectangle(CType(DataGridView, StandardGrid).gridLinePen, cellBounds)
             End If
 
@@ -314,9 +320,9 @@ Class selectionCell
             sf.Alignment = StringAlignment.Center
             sf.LineAlignment = StringAlignment.Center
 
-            ' The cell's bottom is compared against the current clip height. Each painted cell
+            ' The cell's bottom is compared against the current clip bottom. Each painted cell
             ' overwrites the grid flag, so the last cell painted decides it.
-            If cellBounds.Bottom > graphics.ClipBounds.Height Then
+            If cellBounds.Bottom > graphics.ClipBounds.Bottom Then
                 CType(DataGridView, StandardGrid).invalidClipRegion = True
                 CType(DataGridView, StandardGrid).startFixClipRegionTimer()
 
@@ -367,7 +373,9 @@ Class selectionCell
                 End If
             End If
 
-            graphics.DrawString(selec, New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Bold), f1, cellBounds)
+            Using selecFont As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25), FontStyle.Bold)
+                graphics.DrawString(selec, selecFont, f1, cellBounds)
+            End Using
 
 
             If My.Settings.showJockeyOnGrid Then
@@ -375,7 +383,9 @@ Class selectionCell
                 ' Odd heights are rounded by the implicit Integer conversion.
                 Dim leftCellBounds As New Rectangle(cellBounds.X, cellBounds.Y + (cellBounds.Height / 2), cellBounds.Width, cellBounds.Height / 2)
 
-                graphics.DrawString(jockeyTrainer, New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 0.875), FontStyle.Regular), f4Color, leftCellBounds)
+                Using jtFont As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 0.875), FontStyle.Regular)
+                    graphics.DrawString(jockeyTrainer, jtFont, f4Color, leftCellBounds)
+                End Using
 
             End If
 
@@ -455,15 +465,24 @@ Class selectionCell
 
                 End If
 
+                wiFormat.Dispose()
             End If
 
             If hilite_ And My.Settings.gridMouseOverHighlightsSelection And Not My.Settings.solidSelectionHilite Then
                 Dim innerBounds As New Rectangle(cellBounds.X + 2, cellBounds.Y + 2, cellBounds.Width - 3, cellBounds.Height - 3)
-                graphics.DrawRectangle(New Pen(Color.Red, 2), innerBounds)
+                Using hilitePen As New Pen(Color.Red, 2)
+                    graphics.DrawRectangle(hilitePen, innerBounds)
+                End Using
             End If
 
             graphics.DrawRectangle(CType(DataGridView, StandardGrid).gridLinePen, cellBounds)
 
+            b1Color.Dispose()
+            f1Color.Dispose()
+            f4Color.Dispose()
+            headerFont.Dispose()
+            largeFont.Dispose()
+            sf.Dispose()
 
         Catch ex As Exception
         End Try
@@ -505,13 +524,18 @@ Class selectionCell
         Dim matrix As New Matrix(pathRect, PointsPara)
         g.Transform = matrix
         g.SmoothingMode = SmoothingMode.AntiAlias
-        g.FillPath(New SolidBrush(c), path)
+        Using fillBrush As New SolidBrush(c)
+            g.FillPath(fillBrush, path)
+        End Using
 
-        g.DrawPath(New Pen(c), path)
+        Using outlinePen As New Pen(c)
+            g.DrawPath(outlinePen, path)
+        End Using
 
         ' Resetting matters because Paint draws the name with this same Graphics straight
         ' afterwards.
         g.ResetTransform()
+        matrix.Dispose()
         path.Dispose()
         sf.Dispose()
         f.Dispose()
@@ -613,7 +637,9 @@ Class silksCell
                                 Else
                                     ' A missing image is covered with the cell style's back
                                     ' colour.
-                                    graphics.FillRectangle(New SolidBrush(cellStyle.BackColor), adjustedBounds)
+                                    Using backBrush As New SolidBrush(cellStyle.BackColor)
+                                        graphics.FillRectangle(backBrush, adjustedBounds)
+                                    End Using
 
                                 End If
 
@@ -650,7 +676,9 @@ Class spacerCell
 
             cellBounds.Height -= DataGridView.RowTemplate.DividerHeight
 
-            graphics.FillRectangle(New SolidBrush(cellStyle.BackColor), cellBounds)
+            Using backBrush As New SolidBrush(cellStyle.BackColor)
+                graphics.FillRectangle(backBrush, cellBounds)
+            End Using
             graphics.DrawRectangle(CType(DataGridView, StandardGrid).gridLinePen, cellBounds)
 
         Catch ex As Exception
