@@ -157,8 +157,11 @@ Public Class BetfairAPI
             If File.Exists(filePath) Then
                 ' Only the first line is read, and it is used as the port string unchanged.
                 FileOpen(1, filePath, OpenMode.Input, OpenAccess.Read)
-                Me.serverPort = LineInput(1)
-                FileClose(1)
+                Try
+                    Me.serverPort = LineInput(1)
+                Finally
+                    FileClose(1)
+                End Try
             Else
                 ' A missing config file, or any read error, falls back to port "8000".
                 serverPort = "8000"
@@ -2199,6 +2202,7 @@ Public Class BetfairAPI
                 Trace.Listeners.Remove(objTraceListener)
                 objTraceListener.Close()
                 objTraceListener.Dispose()
+                objTraceListener = Nothing
             End If
         End If
     End Sub

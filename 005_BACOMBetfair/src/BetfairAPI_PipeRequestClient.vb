@@ -63,13 +63,17 @@ Public Class FunctionRequest
             sb.Append(String.Format("{{""{0}"":""{1}"",""Arguments"":[", fn, FunctionName))
             If IsNothing(Arguments) = False Then
                 For Each arg In Arguments
-                    ' Only one level of nesting is handled. Each element is written quoted if it
-                    ' is a String and unquoted otherwise.
+                    ' Only one level of nesting is handled. Each element is written quoted and
+                    ' escaped if it is a String, as true, false or null, or else unquoted.
                     If TypeOf arg Is Array Then
                         sb.Append("[")
                         For Each item In arg
                             If TypeOf item Is String Then
-                                sb.Append("""" & item & """,")
+                                sb.Append("""" & jsonEscape(CStr(item)) & """,")
+                            ElseIf TypeOf item Is Boolean Then
+                                sb.Append(item.ToString.ToLower & ",")
+                            ElseIf IsNothing(item) Then
+                                sb.Append("null,")
                             Else
                                 sb.Append(item & ",")
                             End If
@@ -80,7 +84,7 @@ Public Class FunctionRequest
                         sb.Append("],")
                     ElseIf IsNothing(arg) = False Then
                         If TypeOf arg Is String Then
-                            sb.Append("""" & arg & """,")
+                            sb.Append("""" & jsonEscape(CStr(arg)) & """,")
                         ElseIf TypeOf arg Is Boolean Then
                             ' Boolean.ToString gives "True" or "False", which JSON needs in lower
                             ' case.
@@ -105,6 +109,10 @@ Public Class FunctionRequest
             currentThread.CurrentCulture = initialCultureInfo
         End Try
 
+    End Function
+
+    Private Shared Function jsonEscape(s As String) As String
+        Return s.Replace("\", "\\").Replace("""", "\""").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace(vbTab, "\t")
     End Function
 End Class
 
@@ -138,10 +146,8 @@ Public Class PipeRequestClient
     Private serverRequest As New ServerRequestStuct
     'locking mechanism to ensure only one sender
     Private requestSync As New Object
-    ''' <summary>
-    ''' This is an instance field, so every object logs a count of 1.
-    ''' </summary>
-    Private instanceCount As Int32
+    Private Shared instanceCount As Int32
+    Private awaitingReply As Boolean
     Private eventsId As String
     'internalId used for logging
     Public thisInstance As Integer
@@ -336,6 +342,10 @@ Public Class PipeRequestClient
             If initialised.WaitOne(500) = False Then
                 Return Nothing
             End If
+            ' A request that timed out may still be awaiting its reply; that reply is taken
+            ' here so it never reaches this caller.
+            If awaitingReply AndAlso Not respReady.WaitOne(20000) Then Return Nothing
+            awaitingReply = False
             ' This is reset before msgReady is set, so a signal left over from an earlier call
             ' cannot release this one early.
             respReady.Reset()
@@ -349,7 +359,7 @@ Public Class PipeRequestClient
             'has crashed.
             'There is no absolute guarantee that a response will be received
             'well within 20 sec.
-            respReady.WaitOne(20000)
+            awaitingReply = Not respReady.WaitOne(20000)
             sw.Stop()
             If serverRequest.response <> "" Then
                 serverResponseHash = JSON.JSON.JsonDecode(serverRequest.response)
@@ -377,8 +387,11 @@ Public Class PipeRequestClient
             Dim fn As String = assemblyDirectory() & "\ServerPort.config"
             If File.Exists(fn) Then
                 FileOpen(1, fn, OpenMode.Input, OpenAccess.Read, OpenShare.Default)
-                serverPort = LineInput(1)
-                FileClose(1)
+                Try
+                    serverPort = LineInput(1)
+                Finally
+                    FileClose(1)
+                End Try
             Else
                 serverPort = "8000"
             End If
