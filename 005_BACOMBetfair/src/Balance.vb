@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' With ClassInterfaceType.None, COM clients see only the IBalance interface, not a generated class
 ''' interface.
 ''' </summary>
-<ProgId("BettingAssistantBetfair.BetfairAPI")> _
+<ProgId("BettingAssistantBetfair.Balance")> _
 <ClassInterface(ClassInterfaceType.None)> _
 Public Class Balance
 Implements IBalance

@@ -29,7 +29,7 @@ End Interface
 ''' ClassInterfaceType.None exposes only ISelectionMetaData to COM, so a property added here must
 ''' also be declared on the interface.
 ''' </summary>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.SelectionMeta")>
 <ClassInterface(ClassInterfaceType.None)>
 Public Class SelectionMetaData
     Implements ISelectionMetaData

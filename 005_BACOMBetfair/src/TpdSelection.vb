@@ -40,7 +40,7 @@ End Interface
 ''' Only ITpdSelection reaches COM; add members to the interface at its end to keep early-bound
 ''' slots stable.
 ''' </summary>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.TpdSelection")>
 <ClassInterface(ClassInterfaceType.None)>
 Public Class TpdSelection
     Implements ITpdSelection

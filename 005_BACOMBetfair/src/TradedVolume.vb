@@ -13,7 +13,7 @@ End Interface
 ''' <summary>
 ''' Exposed to COM only through ITradedVolume.
 ''' </summary>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.TradedVolume")>
 <ClassInterface(ClassInterfaceType.None)>
 Public Class TradedVolume
     Implements ITradedVolume

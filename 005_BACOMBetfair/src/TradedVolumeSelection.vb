@@ -13,7 +13,7 @@ End Interface
 ''' <summary>
 ''' Only ITradedVolumeSelection is visible to COM clients.
 ''' </summary>
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.TVSelection")>
 <ClassInterface(ClassInterfaceType.None)>
 Public Class TradedVolumeSelection
     Implements ITradedVolumeSelection

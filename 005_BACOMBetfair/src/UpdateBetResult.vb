@@ -6,7 +6,7 @@ Public Interface IUpdateBetResult
     Property stakeCancelled As Double
 End Interface
 
-<ProgId("BettingAssistantBetfair.BetfairAPI")>
+<ProgId("BettingAssistantBetfair.UpdateBetResult")>
 <ClassInterface(ClassInterfaceType.None)>
 Public Class UpdateBetResult
     Implements IUpdateBetResult
