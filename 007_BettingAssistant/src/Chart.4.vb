@@ -264,11 +264,17 @@ Partial Public Class Chart
             lastPriceDisplayed = CType(history(last), chartPrice).price
             drawAxis(g, area, xFactor, yFactor, firstTime, Math.Max(1, CInt(seconds / 5)), lastTime, maxPrice - minPrice, 0, My.Settings.chartAxisColour)
             If (graphType = 2 Or graphType = 3) And history.candles.Count > 1 Then drawBollingerBands(g, area, firstTime, xFactor, yFactor, 0)
-            If pts.Count > 1 Then g.DrawLines(New Pen(My.Settings.lastPriceMatchedColour), pts.ToArray)
+            If pts.Count > 1 Then
+                Using lastPricePen As New Pen(My.Settings.lastPriceMatchedColour)
+                    g.DrawLines(lastPricePen, pts.ToArray)
+                End Using
+            End If
             If candleInfoDisplayed <> -1 And candleInfo <> "" Then
                 g.FillRectangle(Brushes.LightYellow, candleInfoRect)
                 g.DrawRectangle(Pens.Gray, candleInfoRect)
-                g.DrawString(candleInfo, New Font("Arial", 7), Brushes.Black, candleInfoRect)
+                Using candleInfoFont As New Font("Arial", 7)
+                    g.DrawString(candleInfo, candleInfoFont, Brushes.Black, candleInfoRect)
+                End Using
             End If
         Catch ex As Exception
         End Try

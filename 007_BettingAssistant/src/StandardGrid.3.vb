@@ -269,9 +269,12 @@ Friend Class toteDividendCell
 
             ' The first part is always drawn in black to 2 decimals. The other parts show text
             ' only for status 2 or 3, to 3 decimals.
-            graphics.DrawString(FormatNumber(dividend, 2), New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25)), Brushes.Black, rect, fmt)
-            If dividendStatus = 2 Or dividendStatus = 3 Then graphics.DrawString(FormatNumber(dividend1, 3), New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25)), CType(mainBottomBrush, Brush), rect2, fmt)
-            If dividendStatus2 = 2 Or dividendStatus2 = 3 Then graphics.DrawString(FormatNumber(dividend2, 3), New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25)), CType(placeBottomBrush, Brush), rect3, fmt)
+            Using dividendFont As New Font(My.Settings.gridFontName, CSng(My.Settings.gridFontSize * 1.25))
+                graphics.DrawString(FormatNumber(dividend, 2), dividendFont, Brushes.Black, rect, fmt)
+                If dividendStatus = 2 Or dividendStatus = 3 Then graphics.DrawString(FormatNumber(dividend1, 3), dividendFont, CType(mainBottomBrush, Brush), rect2, fmt)
+                If dividendStatus2 = 2 Or dividendStatus2 = 3 Then graphics.DrawString(FormatNumber(dividend2, 3), dividendFont, CType(placeBottomBrush, Brush), rect3, fmt)
+            End Using
+            fmt.Dispose()
 
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, rect)
             graphics.DrawRectangle(CType(Me.DataGridView, StandardGrid).gridLinePen, rect2)
