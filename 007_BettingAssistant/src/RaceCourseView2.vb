@@ -160,7 +160,7 @@ Public Class RaceCourseView2
 
     Private Sub saveWindowPosition()
         Try
-            If ignoreSizeChange Then Exit Sub
+            If ignoreSizeChange OrElse Me.WindowState = FormWindowState.Minimized Then Exit Sub
             My.Settings.tpdWindowX = Me.Location.X
             My.Settings.tpdWindowY = Me.Location.Y
             My.Settings.tpdWindowW = Me.Size.Width
