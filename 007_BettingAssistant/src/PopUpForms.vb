@@ -205,7 +205,7 @@ Public Class EditCustomCouponMenu
         For Each entry As String In Split(My.Settings.customTreeCoupons, "#")
             If entry = "" Then Continue For
             Dim parts() As String = Split(entry, "|")
-            If oldName <> "" AndAlso UCase(parts(0)) = UCase(couponTab) AndAlso UCase(parts(1)) = UCase(oldName) Then Continue For
+            If oldName <> "" AndAlso UCase(If(Mid(parts(0), 1, 1) = "*", Mid(parts(0), 2), parts(0))) = UCase(couponTab) AndAlso UCase(parts(1)) = UCase(oldName) Then Continue For
             kept.Add(entry)
         Next
         kept.Add(couponTab & "|" & name & "|" & String.Join("~", events))
