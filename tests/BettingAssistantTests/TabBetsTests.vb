@@ -136,6 +136,34 @@ Public Class TabBetsTests
                          End Sub)
     End Sub
 
+    ' Showing the place market beside the win market places the field's bets once, not once for
+    ' each market.
+    <Fact>
+    Public Sub backing_the_field_with_the_place_market_shown_places_one_bet_a_runner()
+        tab.showPlaceMarketSelected = True
+        tab.backField(False, False, 50D, 2D)
+
+        betsOnStandIn(2)
+        MarketTabTests.waitFor(Function() MainForm.LastAction.Panels(0).Text.Contains("Backed field"))
+        Assert.Equal(2, betsOnStandIn(2).Length)
+    End Sub
+
+    ' Lay to back of Alpha's back stake lays Bravo once, with the place market shown as without.
+    <Fact>
+    Public Sub lay_to_back_with_the_place_market_shown_lays_each_other_runner_once()
+        tab.showPlaceMarketSelected = True
+        showPrices(1, "4", "4.2")
+        tab.BetsData.Rows(0)("Back Stake") = "10"
+
+        tab.layToBackBetsClicked(0)
+
+        betsOnStandIn(1)
+        MarketTabTests.waitFor(Function() MainForm.LastAction.Panels(0).Text.Contains("Lay To Back"))
+        Dim bets() As MUBet = betsOnStandIn(1)
+        Assert.Single(bets)
+        Assert.Equal(102, bets(0).selectionId)
+    End Sub
+
     <Fact>
     Public Sub an_empty_stake_places_nothing()
         showPrices(0, "3", "3.2")
