@@ -44,15 +44,20 @@ Public Class AutomationPipeClientTests
         End Using
     End Sub
 
+    ' The prices reply holds a non-runner's row (field 21 is 1) ahead of a runner's: the
+    ' non-runner is left out, and the runner's prices still come back.
     <Fact>
-    Public Sub BetdaqComClassReadsBetReplyIntoBetDetail()
-        Using server As New PipeTestServer("raldador_betdaq_com_server_9000", Function(line) "{""result"":""" & betRecord & """}")
+    Public Sub BetdaqComClassReadsBetAndPriceRepliesIntoItsClasses()
+        Dim row = Function(name As String, nonRunner As String) String.Join("~", Enumerable.Range(0, 28).Select(Function(f) If(f = 0, name, If(f = 21, nonRunner, "0"))))
+        Using server As New PipeTestServer("raldador_betdaq_com_server_9000",
+                                           Function(line) "{""result"":""" & If(line.Contains("getPrices"), row("Horse A", "1") & "|" & row("Horse B", "0") & "|", betRecord) & """}")
             Dim api As New BettingAssistantBetdaqCom.Application.ComClass()
 
             Dim bet = Assert.IsType(Of BA_COM_Betfair.BetDetail)(api.getBet("1001"))
 
             assertBetRecord(bet)
             Assert.Contains("""getBet""", server.Requests.Last())
+            Assert.Equal("Horse B", Assert.IsType(Of BA_COM_Betfair.Price)(Assert.Single(api.getPrices())).selection)
         End Using
     End Sub
 
