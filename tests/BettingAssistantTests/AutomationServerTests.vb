@@ -31,6 +31,17 @@ Public Class AutomationServerTests
         Assert.NotEqual("", CStr(reply("result")))
     End Sub
 
+    ' A call that leaves out the function's argument is answered as one that gives it.
+    <Fact>
+    Public Sub baVersion_without_its_argument_is_answered_with_the_program_version()
+        serveOneClient()
+        Dim client As New BA_COM_Betfair.PipeRequestClient(3)
+
+        Dim reply = client.callAPIFunction("baVersion")
+
+        Assert.Equal(Module1.programVersion, reply("result"))
+    End Sub
+
     <Fact>
     Public Sub an_unknown_function_is_answered_FUNCTION_NOT_FOUND()
         serveOneClient()

@@ -123,6 +123,16 @@ Public Class ExcelLinkTests
         Assert.Equal(10.0, bets(0).bet.requestedSize)
     End Sub
 
+    ' A trigger whose tick offset carries a one-digit IFW figure is placed as the plain back is.
+    <Fact>
+    Public Sub a_back_trigger_with_a_one_digit_ifw_figure_places_its_bet()
+        triggeredTab()
+        typeTrigger(4, "BACK-TL3IFW5", "3", "10")
+        refresh(tb)
+        Dim ref As String = sheetRows()(4)(19)
+        Assert.Equal(101, New exchAPI().getBets({ref}, False)(0).bet.selectionId)
+    End Sub
+
     ' A back of 0.5, below the exchange's minimum of 1, is placed through the placeholder of the
     ' minimum stake, and the ref of the bet of 0.5 comes back into the bet ref cell.
     <Fact>
