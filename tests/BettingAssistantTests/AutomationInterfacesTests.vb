@@ -196,4 +196,24 @@ Public Class AutomationInterfacesTests
         ' An id of the replay's test bets, with no replay running.
         Assert.Equal("||||||||||||API_ERROR", CType(program.main.server, IRemoteLib.IRemoteLib).getBetStatus("", {"5"}, False))
     End Sub
+
+    ' Asked in the background, the status reaches each listener, though one before it fails.
+    <Fact>
+    Public Sub bet_status_in_the_background_reaches_every_listener_though_one_fails()
+        Dim server As IRemoteLib.IRemoteLib = program.main.server
+        Dim heard As String = Nothing
+        Dim failing As IRemoteLib.getBetStatusCompleteDeleg = Sub(bets) Throw New InvalidOperationException("the listener has gone")
+        Dim listening As IRemoteLib.getBetStatusCompleteDeleg = Sub(bets) heard = bets
+        server.getBetStatusCompleteCallBack = failing
+        server.getBetStatusCompleteCallBack = listening
+        Try
+            server.getBetStatus("", {"5"}, True)
+
+            Assert.True(ProgramBehindTheCheck.waitFor(Function() heard IsNot Nothing), "the second listener heard nothing")
+            Assert.Equal("||||||||||||API_ERROR", heard)
+        Finally
+            server.removeGetBetStatusCompleteCallBack = failing
+            server.removeGetBetStatusCompleteCallBack = listening
+        End Try
+    End Sub
 End Class
