@@ -100,6 +100,27 @@ Public Class BetEnginesTests
         Assert.Equal(5.0, bets(1).size)
     End Sub
 
+    ' A back of 5 at 3.5 waits unmatched with two ticks offset and a stop loss; the stop loss is
+    ' cancelled, and once a lay of 105 has taken the 100 offered at 3.2 and matched the back, the
+    ' back's lay still goes two ticks below, at 3.4.
+    <Fact>
+    Public Sub cancelling_the_stop_loss_leaves_the_tick_offset_to_lay_once_the_back_matches()
+        tab.tickOffset.Value = 2
+        tab.stopLossOptionsPanel.stopLoss = 2
+        tab.BetsData.Rows(0)("Back Odds 1") = "3.5"
+        backAlpha()
+        betsOnStandIn(1)
+        tab.clearStopLoss("")
+
+        Dim lay As New PlaceExchBets With {.selectionId = 101, .betType = BetTypeEnum.L, .betCategoryType = BetCategoryTypeEnum.E, .betPersistenceType = BetPersistenceTypeEnum.NONE, .price = 3.5, .size = 105}
+        Call New exchAPI().placeOrders("170000001", False, {lay}, 10000, Nothing, Nothing, True, False)
+
+        Dim bets() As MUBet = betsOnStandIn(3)
+        Assert.Equal(3, bets.Length)
+        Assert.Equal(BetTypeEnum.L, bets(2).betType)
+        Assert.Equal(3.4, bets(2).price)
+    End Sub
+
     <Fact>
     Public Sub a_negative_back_offset_backs_below_the_clicked_price()
         tab.backOffsetUpDown.Value = -2
