@@ -3,8 +3,7 @@
 set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
-# In the runner's default domain: the COM-style clients close their pipes on a domain unload and
-# wait there for the program's events pipe.
+# In the runner's default domain, the one that the program and its COM-style clients run in.
 xunit() { xvfb-run -a mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" "$1" -appdomains denied; }
 
 dotnet build tests/PartsTests/PartsTests.vbproj -nologo -v q

@@ -326,12 +326,18 @@ Public Class PipeRequestClient : Implements IDisposable
 
     Private Sub cleanup()
         ComClass.logDiagnostic("Cleaning up pipe connections.", thisInstance, Nothing)
-        ' Both threads check shutdown only between blocking reads or waits, so each Join returns
-        ' once its current read or wait ends.
+        ' Both threads check shutdown only between blocking reads or waits. Closing the events
+        ' pipe ends its read, and the sentinel ends the request thread's wait, which has no
+        ' timeout and gets no sentinel from an events thread that failed.
         shutdown = True
+        inPipe?.Dispose()
         ComClass.logDiagnostic("Waiting for inPipeThread to finish.", thisInstance, Nothing)
         inPipeThread.Join()
         ComClass.logDiagnostic("inPipeThread finished.", thisInstance, Nothing)
+        SyncLock requestSync
+            serverRequest.request = "shutdown"
+        End SyncLock
+        msgReady.Set()
         ComClass.logDiagnostic("Waiting for outPipeThread to finish.", thisInstance, Nothing)
         outPipeThread.Join()
         ComClass.logDiagnostic("outPipeThread finished.", thisInstance, Nothing)

@@ -451,15 +451,21 @@ Public Class PipeRequestClient
 
     End Sub
     ''' <summary>
-    ''' Join returns only after both loops end. The events thread ends after its next line from the
-    ''' server, and the request thread ends after the sentinel that the events thread then sends.
+    ''' Join returns only after both loops end. Closing the events pipe ends the events thread's
+    ''' read, and the sentinel sent here ends the request thread's wait, as an events thread that
+    ''' failed sends none.
     ''' </summary>
     Private Sub cleanup()
         BetfairAPI.logDiagnostic($"Cleaning up pipe connections.", thisInstance, Nothing)
         shutdown = True
+        inPipe?.Dispose()
         BetfairAPI.logDiagnostic($"Waiting for inPipeThread to finish.", thisInstance, Nothing)
         inPipeThread.Join()
         BetfairAPI.logDiagnostic($"inPipeThread finished.", thisInstance, Nothing)
+        SyncLock requestSync
+            serverRequest.request = "shutdown"
+        End SyncLock
+        msgReady.Set()
         BetfairAPI.logDiagnostic($"Waiting for outPipeThread to finish.", thisInstance, Nothing)
         outPipeThread.Join()
         BetfairAPI.logDiagnostic($"outPipeThread finished.", thisInstance, Nothing)

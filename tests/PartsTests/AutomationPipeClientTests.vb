@@ -1,9 +1,9 @@
+Imports System.IO.Pipes
 Imports Xunit
 
 ''' <summary>
 ''' The COM-style clients of parts 002, 004 and 005 against a test playing the program's side of
-''' their automation pipe. The clients are left open: each closes only when the program's events
-''' pipe tells it to.
+''' their automation pipe. A client that a test does not close is left open.
 ''' </summary>
 Public Class AutomationPipeClientTests
 
@@ -58,6 +58,32 @@ Public Class AutomationPipeClientTests
             assertBetRecord(bet)
             Assert.Contains("""getBet""", server.Requests.Last())
             Assert.Equal("Horse B", Assert.IsType(Of BA_COM_Betfair.Price)(Assert.Single(api.getPrices())).selection)
+        End Using
+    End Sub
+
+    ' Closing a client ends both of its pipe threads, though the program's events pipe is
+    ' connected and sends nothing.
+    <Fact>
+    Public Sub BetdaqPipeClientClosesWhileItsPipesAreIdle()
+        Using server As New PipeTestServer("raldador_betdaq_com_server_9000", Function(line) "{""result"":""OK""}"),
+              events As New NamedPipeServerStream("raldador_betdaq_com_events_server_9000", PipeDirection.Out, 1)
+            Dim connected = events.WaitForConnectionAsync()
+            Dim client As New BettingAssistantBetdaqCom.PipeRequestClient(1)
+            Assert.Equal("OK", client.callAPIFunction("getBalance"))
+            Assert.True(connected.Wait(5000))
+
+            Assert.True(Task.Run(AddressOf client.Dispose).Wait(10000))
+        End Using
+    End Sub
+
+    ' A client whose events pipe found no server still closes.
+    <Fact>
+    Public Sub PipeRequestClientClosesAfterItsEventsPipeFailed()
+        Using server As New PipeTestServer("raldador_api_server_8001", Function(line) "{""result"":""OK""}")
+            Dim client As New BA_COM_Betfair.PipeRequestClient(1, "8001")
+            Assert.Equal("OK", client.callAPIFunction("getBalance")("result"))
+
+            Assert.True(Task.Run(AddressOf client.Dispose).Wait(10000))
         End Using
     End Sub
 
