@@ -400,7 +400,7 @@ Partial Public Class Excel
                             If betParams.betType(i) = "B" Then
                                 updateBetsArr(updCount).oldPrice = 1000
                             Else
-                                updateBetsArr(updCount).oldPrice = minStkSessLay
+                                updateBetsArr(updCount).oldPrice = placeBetsArr(i - first).price
                             End If
 
                             updateBetsArr(updCount).oldSize = sessMinStake

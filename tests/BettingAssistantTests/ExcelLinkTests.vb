@@ -150,6 +150,24 @@ Public Class ExcelLinkTests
         End Try
     End Sub
 
+    ' A lay of 0.2 at 21, below the minimum, is placed at 1.01 as its placeholder and then moved
+    ' to 21, though the back of 0.5 on the next row works out placeholder odds of 21 of its own.
+    <Fact>
+    Public Sub a_lay_trigger_below_the_minimum_stake_moves_from_its_placeholder_to_its_odds()
+        setSessionCurrency("GBP", Nothing)
+        Try
+            triggeredTab()
+            typeTrigger(4, "LAY", "21", "0.2")
+            typeTrigger(5, "BACK", "30", "0.5")
+            refresh(tb)
+            Dim bets As MUBet() = New exchAPI().getCurrentBets("170000001", Nothing, Nothing, False, Nothing, 10000, "")
+            Assert.Equal(21.0, Assert.Single(bets, Function(b) b.selectionId = 101).requestedPrice)
+        Finally
+            sessMinStake = 0
+            sessMinPayout = 0
+        End Try
+    End Sub
+
     ' Odds above the ladder's 1000 are refused on both sides: the bet ref cells stay blank and
     ' nothing is placed.
     <Fact>
