@@ -132,17 +132,17 @@ End Class
 ''' </summary>
 Public Class FastGridXPanel
     Inherits Panel
-    Public Declare Function initGraphics Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64) As Boolean
-    Public Declare Sub releaseGraphics Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64)
-    Public Declare Sub bindDC Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal dc As Int64, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
-    Public Declare Sub beginDraw Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64)
-    Public Declare Sub endDraw Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64)
-    Public Declare Sub clearScreen Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer)
-    Public Declare Sub drawString Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal id As Integer, ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer)
-    Public Declare Sub drawRect Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer, ByVal strokeWidth As Integer)
-    Public Declare Sub drawLine Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal x As Integer, ByVal y As Integer, ByVal x1 As Integer, ByVal y1 As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer, ByVal strokeWidth As Integer)
-    Public Declare Sub fillRect Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer)
-    Public Declare Function initFont Lib "C:\Users\Administrator\source\repos\TestDirect2D\x64\Release\RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal name As String, ByVal size As Single, ByVal align As Integer, ByVal paragraphAlign As Integer) As Integer
+    Public Declare Function initGraphics Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64) As Boolean
+    Public Declare Sub releaseGraphics Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64)
+    Public Declare Sub bindDC Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal dc As Int64, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
+    Public Declare Sub beginDraw Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64)
+    Public Declare Sub endDraw Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64)
+    Public Declare Sub clearScreen Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer)
+    Public Declare Sub drawString Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal id As Integer, ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer)
+    Public Declare Sub drawRect Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer, ByVal strokeWidth As Integer)
+    Public Declare Sub drawLine Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal x As Integer, ByVal y As Integer, ByVal x1 As Integer, ByVal y1 As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer, ByVal strokeWidth As Integer)
+    Public Declare Sub fillRect Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer, ByVal a As Integer)
+    Public Declare Function initFont Lib "RaldadorDirectX.dll" (ByVal windowHandle As Int64, ByVal name As String, ByVal size As Single, ByVal align As Integer, ByVal paragraphAlign As Integer) As Integer
 
     Public fontLeft As Integer
     Public fontCentre As Integer
