@@ -66,13 +66,15 @@ Public Class APIRemoteLib
 
     Private Sub inPipeListen()
         Dim tName As String = Threading.Thread.CurrentThread.Name
+        Dim listenPipe As IO.Pipes.NamedPipeServerStream = Nothing
+        Dim nextListening As Boolean = False
 
         Try
 
             ' The pipe name includes the comPort setting, so copies configured with different
             ' ports use separate pipes. The limit of 200 is how many instances of this name may
             ' exist at once, one per connected client.
-            Dim listenPipe As New IO.Pipes.NamedPipeServerStream(String.Format("raldador_api_server_{0}", My.Settings.comPort), IO.Pipes.PipeDirection.InOut, 200)
+            listenPipe = New IO.Pipes.NamedPipeServerStream(String.Format("raldador_api_server_{0}", My.Settings.comPort), IO.Pipes.PipeDirection.InOut, 200)
 
             logDiagnostic(Nothing, _
                     String.Format("Waiting for client connection to raldador_api_server_{0} on thread:{1}", _
@@ -90,6 +92,7 @@ Public Class APIRemoteLib
 
             'listen for next connection
             startInPipeListen()
+            nextListening = True
 
             logDiagnostic(Nothing, _
                     String.Format("Client connected to raldador_api_server_{0} on thread:{1}", _
@@ -98,6 +101,9 @@ Public Class APIRemoteLib
             Dim fromServer As New ComClientComClass(listenPipe, tName, Module1.MainForm.newServer)
         Catch ex As Exception
             logDiagnostic(Nothing, ex.ToString, Nothing)
+            ' As in ComRemoteLib, a failed connection starts the next listener.
+            listenPipe?.Dispose()
+            If listenPipe IsNot Nothing And Not nextListening Then startInPipeListen()
         End Try
     End Sub
 

@@ -59,11 +59,13 @@ Public Class ComRemoteLib
     End Sub
     Private Sub inPipeListen()
         Dim threadName As String = System.Threading.Thread.CurrentThread.Name
+        Dim pipeServerIn As NamedPipeServerStream = Nothing
+        Dim nextListening As Boolean = False
 
         Try
             ' Up to 200 server instances may share this pipe name at once, and each thread owns
             ' one.
-            Dim pipeServerIn As New NamedPipeServerStream(pipeName, PipeDirection.InOut, 200)
+            pipeServerIn = New NamedPipeServerStream(pipeName, PipeDirection.InOut, 200)
             logDiagnostic(Nothing, String.Format("Waiting for client connection to {0} on thread:{1}", pipeName, threadName), Nothing)
             pipeServerIn.WaitForConnection()
             clientConnected = True
@@ -76,11 +78,16 @@ Public Class ComRemoteLib
             ' A new listener starts only after this one connects, so only one thread waits for the
             ' next client at a time.
             startInPipeListen()
+            nextListening = True
             logDiagnostic(Nothing, String.Format("Client connected to {0} on thread:{1}", pipeName, threadName), Nothing)
             Dim comClass As New ComClientComClass(pipeServerIn, threadName, Module1.MainForm.server)
         Catch ex As Exception
 
             logDiagnostic(Nothing, ex.ToString, Nothing)
+            ' A connection that failed before the next listener started leaves none waiting for
+            ' clients, so one starts in its place.
+            pipeServerIn?.Dispose()
+            If pipeServerIn IsNot Nothing And Not nextListening Then startInPipeListen()
 
         End Try
 

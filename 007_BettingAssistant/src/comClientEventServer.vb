@@ -36,17 +36,21 @@ Public Class ComClientEventServer
     Private Sub outPipeListen(newAPIServer As Boolean)
         Dim thrName = Threading.Thread.CurrentThread.Name
         Dim outPipeServer As NamedPipeServerStream = Nothing
+        Dim nextListening As Boolean = False
         Try
             outPipeServer = New NamedPipeServerStream(pipeName, PipeDirection.Out, 200)
             logDiagnostic(Nothing, String.Format("Waiting for client connection to {0} on thread:{1}", pipeName, thrName))
             outPipeServer.WaitForConnection()
             outClientConnected = True
             startOutPipeListen(newAPIServer)
+            nextListening = True
             Dim ip = New comClientEventServerClient(newAPIServer)
             logDiagnostic(Nothing, String.Format("Client connected to {0} on thread:{1}", pipeName, thrName))
             ip.handleOutPipeClient(outPipeServer, newAPIServer)
         Catch e As Exception
             logDiagnostic(Nothing, e.ToString)
+            ' As for the request pipes, a failed connection starts the next listener.
+            If outPipeServer IsNot Nothing And Not nextListening Then startOutPipeListen(newAPIServer)
         Finally
             If outPipeServer IsNot Nothing Then outPipeServer.Dispose()
         End Try
