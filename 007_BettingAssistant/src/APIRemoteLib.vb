@@ -103,7 +103,7 @@ Public Class APIRemoteLib
             logDiagnostic(Nothing, ex.ToString, Nothing)
             ' As in ComRemoteLib, a failed connection starts the next listener.
             listenPipe?.Dispose()
-            If listenPipe IsNot Nothing And Not nextListening Then startInPipeListen()
+            If listenPipe IsNot Nothing And Not nextListening And TypeOf ex Is IO.IOException Then startInPipeListen()
         End Try
     End Sub
 

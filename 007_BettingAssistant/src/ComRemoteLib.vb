@@ -85,9 +85,9 @@ Public Class ComRemoteLib
 
             logDiagnostic(Nothing, ex.ToString, Nothing)
             ' A connection that failed before the next listener started leaves none waiting for
-            ' clients, so one starts in its place.
+            ' clients, so one starts in its place. A thread aborted as the program ends starts none.
             pipeServerIn?.Dispose()
-            If pipeServerIn IsNot Nothing And Not nextListening Then startInPipeListen()
+            If pipeServerIn IsNot Nothing And Not nextListening And TypeOf ex Is IO.IOException Then startInPipeListen()
 
         End Try
 

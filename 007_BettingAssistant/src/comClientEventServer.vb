@@ -50,7 +50,7 @@ Public Class ComClientEventServer
         Catch e As Exception
             logDiagnostic(Nothing, e.ToString)
             ' As for the request pipes, a failed connection starts the next listener.
-            If outPipeServer IsNot Nothing And Not nextListening Then startOutPipeListen(newAPIServer)
+            If outPipeServer IsNot Nothing And Not nextListening And TypeOf e Is IO.IOException Then startOutPipeListen(newAPIServer)
         Finally
             If outPipeServer IsNot Nothing Then outPipeServer.Dispose()
         End Try
